@@ -1,0 +1,3 @@
+Partial Class ShopPanel
+    Private messagePicture As PictureBox
+End Class
