@@ -1866,6 +1866,14 @@ Public Class Hotel
         Next
         Clipboard.SetText(report)
     End Sub
+    ''' <summary>裏庭を1区画広げる (ExpandGarden)。CanExpandGarden(dmp) で確かめてから呼ばれ、BuildFloor と同じくマナと費用を払う</summary>
+    Public Sub dmh()
+        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.ExpandGarden, gardenPlots.Count, 0, 0, 0)
+        Dim moneyCost As Integer = GetGardenExpandCost()
+        SceneRenderer.Finance.ddk(manaCost)
+        SceneRenderer.Finance.dde(moneyCost)
+        AddGardenPlot()
+    End Sub
     Private Sub AddGardenPlot()
         Dim key As String = "体験版　王国裏街道の宿場街"
         Dim plot As New ItemStatSet(key)
@@ -3910,4 +3918,315 @@ Public Class Hotel
         Wide = 0
         Deep = 1
     End Enum
+    ' Names the callers use (short names in declaration order; see /work/tools/NOTES-hotel.md)
+    Public Function dju(ByVal id As Integer, Optional ByVal required As Boolean = True) As FlagRecord
+        Return FindItem(id, required)
+    End Function
+    Public Function djx(ByVal id As Integer, Optional ByVal required As Boolean = True) As InventorySlots
+        Return FindInstallation(id, required)
+    End Function
+    Public Function djy(ByVal id As Integer, Optional ByVal required As Boolean = True) As ExtendedInventory
+        Return FindStaff(id, required)
+    End Function
+    Public Function djz(ByVal id As Integer, Optional ByVal required As Boolean = True) As CounterRecord
+        Return FindRecipe(id, required)
+    End Function
+    Public Function dkz() As String
+        Return Serialize()
+    End Function
+    Public Sub dla(ByVal data As String)
+        Deserialize(data)
+    End Sub
+    Public Sub dlb()
+        StartNewGame()
+    End Sub
+    Public Function dle() As Integer
+        Return CalculateStaffIncome()
+    End Function
+    Public Function dlg() As Integer
+        Return FindPeakDayDemand()
+    End Function
+    Public Sub dlh(ByVal report As Collection)
+        SimulateDay(report)
+    End Sub
+    Public Sub dli(ByVal report As Collection)
+        ProcessDailyEvents(report)
+    End Sub
+    Public Function dlr() As Integer
+        Return GetMaxZoneValue()
+    End Function
+    Public Function dls() As Integer
+        Return GetMinZoneCost()
+    End Function
+    Public Function dlu() As ArrayList
+        Return GetRangeOptions()
+    End Function
+    Public Function dlv(ByVal occupation As TextCatalog.Occupation, ByVal rankTier As TextCatalog.RankTier, ByVal gender As Integer) As Integer
+        Return GetCropYield(occupation, rankTier, gender)
+    End Function
+    Public Function dlw(ByVal occupation As TextCatalog.Occupation, ByVal rankTier As TextCatalog.RankTier) As Integer
+        Return SumCropYield(occupation, rankTier)
+    End Function
+    Public Function dly(ByVal level As TextCatalog.PriceLevel) As Double
+        Return GetScaleFactor(level)
+    End Function
+    Public Function dlz() As TextCatalog.InnReputation
+        Return GetHotelRank()
+    End Function
+    Public Function dmb() As Double
+        Return GetRankMultiplier()
+    End Function
+    Public Function dmc(ByVal score As Integer) As String
+        Return GetPriceTierName(score)
+    End Function
+    Public Function dmj() As Integer
+        Return GetGardenPlotCount()
+    End Function
+    Public Function dmk(ByVal kind As TextCatalog.BuildingWing) As Boolean
+        Return HasRoomKind(kind)
+    End Function
+    Public Function dmp(ByRef message As String) As Boolean
+        Return CanExpandGarden(message)
+    End Function
+    Public Function dmr(ByVal action As TextCatalog.ActionType) As ArrayList
+        Return ListGardenPlots(action)
+    End Function
+    Public Function dms(ByVal action As TextCatalog.ActionType) As Collection
+        Return GetBuildableRooms(action)
+    End Function
+    Public Sub dmt(ByVal plotId As Integer, ByVal facilityId As Integer)
+        BuildRoom(plotId, facilityId)
+    End Sub
+    Public Sub dmu(ByVal plotId As Integer)
+        UpgradeGardenPlot(plotId)
+    End Sub
+    Public Sub dmv(ByVal plotId As Integer, ByVal cropId As Integer)
+        PlantCrop(plotId, cropId)
+    End Sub
+    Public Function dmw(ByVal kind As TextCatalog.BuildingWing, ByVal level As Integer) As Integer
+        Return GetRoomUpgradeCost(kind, level)
+    End Function
+    Public Function dmx(ByVal cropId As Integer) As Integer
+        Return GetCropHarvestTime(cropId)
+    End Function
+    Public Function dmy(ByVal kind As TextCatalog.BuildingWing) As Integer
+        Return GetRoomLevel(kind)
+    End Function
+    Public Function dna(ByVal facilityId As Integer) As Boolean
+        Return IsInstalled(facilityId)
+    End Function
+    Public Sub dnc()
+        BuildFloor()
+    End Sub
+    Public Function dnd(ByRef message As String) As Boolean
+        Return CanBuildFloor(message)
+    End Function
+    Public Function dnn(ByVal floor As Integer) As Collection
+        Return GetCellsOnFloor(floor)
+    End Function
+    Public Function dno() As ArrayList
+        Return GetFacilityList()
+    End Function
+    Public Function dnp(ByVal floor As Integer, ByVal maxLevel As Integer, ByVal currentFacility As Integer, ByVal allowDining As Boolean, ByVal allowBath As Boolean) As Collection
+        Return GetFacilityOptions(floor, maxLevel, currentFacility, allowDining, allowBath)
+    End Function
+    Public Function dnq(Optional ByVal excludedFloor As Integer = 0) As Integer
+        Return SumFacilityCost(excludedFloor)
+    End Function
+    Public Function dnr(Optional ByVal excludedFloor As Integer = 0) As Integer
+        Return SumFacilityValue(excludedFloor)
+    End Function
+    Public Function dnt(ByVal facilityId As Integer, ByVal grade As Integer) As Integer
+        Return GetFacilityUse(facilityId, grade)
+    End Function
+    Public Function dnw() As Integer
+        Return SumFacilityCounts()
+    End Function
+    Public Function dnx() As Integer
+        Return SumRoomCost()
+    End Function
+    Public Function doa(ByVal recipeId As Integer) As Boolean
+        Return IsRecipeUnlocked(recipeId)
+    End Function
+    Public Function dob() As Integer
+        Return CountUnlockedRecipes()
+    End Function
+    Public Function dod(ByVal ingredient As TextCatalog.Ingredient) As Integer
+        Return GetDecorationCount(ingredient)
+    End Function
+    Public Function dok(ByVal recipeId As Integer) As Integer
+        Return GetRecipeStock(recipeId)
+    End Function
+    Public Function dok() As Integer
+        Return GetTotalRecipeStock()
+    End Function
+    Public Function dol() As ArrayList
+        Return ListRecipes()
+    End Function
+    Public Sub dom(ByVal day As Integer, ByVal slot As Integer, ByVal dishId As Integer)
+        SetLodgingLevel(day, slot, dishId)
+    End Sub
+    Public Function don() As Integer
+        Return GetKitchenCapacity()
+    End Function
+    Public Function dor(ByVal day As Integer) As ArrayList
+        Return GetLodgingsOnFloor(day)
+    End Function
+    Public Function dor(ByVal excluded() As Integer, ByVal slot As Integer, ByVal season As Integer) As ArrayList
+        Return GetAvailableDishes(excluded, slot, season)
+    End Function
+    Public Sub dos(ByVal itemId As Integer, Optional ByVal amount As Integer = 1)
+        AddItemStock(itemId, amount)
+    End Sub
+    Public Function dov(ByVal itemId As Integer) As Boolean
+        Return IsItemReady(itemId)
+    End Function
+    Public Function dow() As Integer
+        Return CountReadyItems()
+    End Function
+    Public Function dox() As ArrayList
+        Return ListAllItemDefs()
+    End Function
+    Public Function doy(ByVal action As TextCatalog.ActionType) As ArrayList
+        Return ListItemActions(action)
+    End Function
+    Public Function doz() As Boolean
+        Return HasActiveSideEffectItem()
+    End Function
+    Public Function dpa() As Boolean
+        Return CanCraftAny()
+    End Function
+    Public Function dpd(ByVal itemId As Integer) As Integer
+        Return GetItemStock(itemId)
+    End Function
+    Public Sub dpe(ByVal selection As ArrayList)
+        ApplyItemUsage(selection)
+    End Sub
+    Public Function dpf(ByVal itemId As Integer, ByVal count As Integer) As Integer
+        Return GetCraftCost(itemId, count)
+    End Function
+    Public Function dpg() As ArrayList
+        Return ListCraftableItems()
+    End Function
+    Public Function dpk() As ArrayList
+        Return ListPantryItems()
+    End Function
+    Public Function dpl(ByVal itemId As Integer) As Integer
+        Return GetPantryStock(itemId)
+    End Function
+    Public Sub dpm(ByVal selection As ArrayList)
+        UsePantryItems(selection)
+    End Sub
+    Public Sub dpp(ByVal itemId As Integer)
+        ApplyItemEffect(itemId)
+    End Sub
+    Public Function dpq(ByVal itemId As Integer, ByVal count As Integer) As Collection
+        Return ActivateItem(itemId, count)
+    End Function
+    Public Function dps(ByVal itemId As Integer) As String
+        Return GetItemName(itemId)
+    End Function
+    Public Function dpt(ByVal plotId As Integer) As ArrayList
+        Return ListItemsForPlot(plotId)
+    End Function
+    Public Function dpv() As Boolean
+        Return HasAnyItemStock()
+    End Function
+    Public Function dpy() As Boolean
+        Return HasShownItem()
+    End Function
+    Public Function dqe(Optional ByVal part As TextCatalog.InnPart = 0, Optional ByVal tier As TextCatalog.ServiceTier = -1) As Integer
+        Return CalculateSecurityLevel(part, tier)
+    End Function
+    Public Function dqf() As ArrayList
+        Return ListAvailableStaff()
+    End Function
+    Public Function dqh(ByVal staffId As Integer) As Boolean
+        Return IsStaffAvailable(staffId)
+    End Function
+    Public Sub dqi(ByVal staffId As Integer)
+        AssignStaff(staffId)
+    End Sub
+    Public Function dqj(ByVal staffId As Integer) As Boolean
+        Return IsAssigned(staffId)
+    End Function
+    Public Function dqk() As ArrayList
+        Return ListStaffToReset()
+    End Function
+    Public Function dqm(ByVal duty As TextCatalog.DutyType) As Integer
+        Return GetStaffRoleLevel(duty)
+    End Function
+    Public Function dqo(ByVal staffId As Integer) As String
+        Return GetLeaderTitle(staffId)
+    End Function
+    Public Function dqp(ByVal duty As TextCatalog.DutyType) As Integer
+        Return SumStaffSkill(duty)
+    End Function
+    Public Function dqq(ByVal staffId As Integer, Optional ByVal doubleLeader As Boolean = True) As Integer
+        Return CalculateStaffOutput(staffId, doubleLeader)
+    End Function
+    Public Function dqr(ByVal staffId As Integer) As String
+        Return GetStaffName(staffId)
+    End Function
+    Public Function dqs() As Integer
+        Return CountAssignedStaff()
+    End Function
+    Public Function dqt() As Integer
+        Return GetMaxFoodSlots()
+    End Function
+    Public Function dqu(ByVal duty As TextCatalog.DutyType, ByVal sessions As Integer, ByRef totalGain As Integer) As String
+        Return ApplyStaffTraining(duty, sessions, totalGain)
+    End Function
+    ' Names the cooking screen and Town use
+    Public Sub AddFertilizer(ByVal amount As Integer)
+        AddReserve(amount)
+    End Sub
+    Public Function DevelopDish() As Integer
+        Return UnlockRandomRecipe()
+    End Function
+    Public Function DevelopedDishCount() As Integer
+        Return CountUnlockedRecipes()
+    End Function
+    Public Function GetReputation() As TextCatalog.InnReputation
+        Return GetHotelRank()
+    End Function
+    Public Function IngredientList() As ArrayList
+        Return ClearDecorationSelection()
+    End Function
+    Public Function IngredientPrice(ByVal ingredient As TextCatalog.Ingredient) As Integer
+        Return GetDecorationValue(ingredient)
+    End Function
+    Public ReadOnly Property gdm As Integer
+        Get
+            Return FloorCount
+        End Get
+    End Property
+    Public ReadOnly Property gdn As Integer
+        Get
+            Return Reserve
+        End Get
+    End Property
+    Public ReadOnly Property gdp As Integer
+        Get
+            Return Rating
+        End Get
+    End Property
+    Public Property gdq As Integer
+        Get
+            Return Difficulty
+        End Get
+        Set(value As Integer)
+            Difficulty = value
+        End Set
+    End Property
+    Public ReadOnly Property gdr As Integer
+        Get
+            Return Popularity
+        End Get
+    End Property
+    Public ReadOnly Property gds As Integer
+        Get
+            Return Reputation
+        End Get
+    End Property
 End Class

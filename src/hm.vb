@@ -1,0 +1,20 @@
+''' <summary>
+''' 画像データ読み込み: every PNG in the image folder beside the program goes into
+''' SceneRenderer.Images under its file name without the extension.
+''' </summary>
+Public Class hm
+    Public Const Folder As String = "image"
+
+    ''' <summary>False when the folder is missing or holds no image.</summary>
+    Public Function few() As Boolean
+        Dim dir = Path.Combine(Application.StartupPath, Folder)
+        If Not Directory.Exists(dir) Then Return False
+        Dim files = Directory.GetFiles(dir, "*.png")
+        For Each file In files
+            Using stream As New FileStream(file, FileMode.Open, FileAccess.Read)
+                SceneRenderer.Images.Add(Path.GetFileNameWithoutExtension(file), New Bitmap(stream))
+            End Using
+        Next
+        Return files.Length > 0
+    End Function
+End Class
