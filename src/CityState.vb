@@ -3339,4 +3339,309 @@ Public Class CityState
 
     End Sub
 
+    ' Names the callers use ------------------------------------------------------------
+    ' Short names follow declaration order (methods from ddd = AddGold, properties from
+    ' gcs = Gold); skipped letters are members the declarations no longer hold. The English
+    ' names are the callers' words for the same members (Mana and ActionPoints are Energy).
+
+    ''' <summary>Today's expense entries (room 0, staff 1, food 2) that SumDailyCounts adds up.</summary>
+    Public ReadOnly Property dcz As Integer()
+        Get
+            Return _dailyCounts
+        End Get
+    End Property
+
+    Public ReadOnly Property gcs As Integer
+        Get
+            Return Gold
+        End Get
+    End Property
+    Public ReadOnly Property gct As Integer
+        Get
+            Return Day
+        End Get
+    End Property
+    Public ReadOnly Property gcu As Integer
+        Get
+            Return Energy
+        End Get
+    End Property
+    Public Property gcv As Integer
+        Get
+            Return MaxEnergy
+        End Get
+        Set(value As Integer)
+            MaxEnergy = value
+        End Set
+    End Property
+    Public ReadOnly Property gcw As Integer
+        Get
+            Return Weather
+        End Get
+    End Property
+    Public ReadOnly Property gcx As Integer
+        Get
+            Return Economy
+        End Get
+    End Property
+    Public ReadOnly Property gcy As Integer
+        Get
+            Return Rank
+        End Get
+    End Property
+    Public Property gda As Boolean
+        Get
+            Return TournamentFlag
+        End Get
+        Set(value As Boolean)
+            TournamentFlag = value
+        End Set
+    End Property
+    Public Property gdd As Boolean
+        Get
+            Return DayPending
+        End Get
+        Set(value As Boolean)
+            DayPending = value
+        End Set
+    End Property
+    Public ReadOnly Property gdg As Integer
+        Get
+            Return Security
+        End Get
+    End Property
+    Public ReadOnly Property gdj As Integer
+        Get
+            Return Seed
+        End Get
+    End Property
+
+    Public Sub ddd(amount As Integer)
+        AddGold(amount)
+    End Sub
+    Public Sub dde(amount As Integer)
+        SpendGold(amount)
+    End Sub
+    Public Sub ddk(amount As Integer)
+        UseEnergy(amount)
+    End Sub
+    Public Sub ddn(amount As Integer)
+        AddMaxEnergy(amount)
+    End Sub
+    Public Sub ddx(index As Integer, amount As Integer)
+        AddCondition(index, amount)
+    End Sub
+    Public Sub ddy(index As Integer, amount As Integer)
+        ReduceCondition(index, amount)
+    End Sub
+    Public Function deb(id As Integer, Optional flag As Boolean = True) As ProgressRecord
+        Return FindFriend(id, flag)
+    End Function
+    Public Function dec(id As Integer, Optional flag As Boolean = True) As ExtendedCounters
+        Return FindProject(id, flag)
+    End Function
+    Public Function ded(id As Integer, Optional flag As Boolean = True) As ProposalEntry
+        Return FindQuest(id, flag)
+    End Function
+    Public Function dfv() As String
+        Return SaveState()
+    End Function
+    Public Sub dfw(s As String)
+        LoadState(s)
+    End Sub
+    Public Sub dfx()
+        ResetDailyCounts()
+    End Sub
+    Public Function dfy() As Integer
+        Return SumDailyCounts()
+    End Function
+    Public Sub dga(mhc As Microsoft.VisualBasic.Collection)
+        AdvanceQuestsAndMissions(mhc)
+    End Sub
+    Public Sub dgb(mhc As Microsoft.VisualBasic.Collection)
+        AdvanceDay(mhc)
+    End Sub
+    Public Sub dgj(id As Integer)
+        AddMilestone(id)
+    End Sub
+    Public Function dgk(id As Integer) As Boolean
+        Return HasMilestone(id)
+    End Function
+    Public Function dgl() As Microsoft.VisualBasic.Collection
+        Return GetAvailableHires()
+    End Function
+    Public Sub dgn(gef_k As TextCatalog.ReportItem, gem_count As Integer)
+        ApplyZoneEffect(gef_k, gem_count)
+    End Sub
+    Public Function dgo(gef_k As TextCatalog.RecordPeriod, Optional gem_lg As Integer = 0) As SlotRecord
+        Return FindZoneByType(gef_k, gem_lg)
+    End Function
+    Public Sub dgs()
+        StartNewGame()
+    End Sub
+    Public Function dgt() As String
+        Return BuildSaveKey()
+    End Function
+    Public Sub dgu()
+        TouchTimer()
+    End Sub
+    Public Function dgv(s2 As String) As String
+        Return FormatDate(s2)
+    End Function
+    Public Function dgx() As Integer
+        Return GetSeasonIndex()
+    End Function
+    Public Function dha(id As TextCatalog.ActionType, Optional me_lv As Integer = 0, Optional ju_lv As Integer = 0, Optional shu As Integer = 0, Optional sub_mokuhyo As Integer = 0) As Integer
+        Return ComputeActionCost(id, me_lv, ju_lv, shu, sub_mokuhyo)
+    End Function
+    Public Function dhb(id As TextCatalog.ActionType) As String
+        Return GetBlockReason(id)
+    End Function
+    Public Sub dhc(ty As TextCatalog.MenuCategory, ByRef mhc As Microsoft.VisualBasic.Collection)
+        BuildActions(ty, mhc)
+    End Sub
+    Public Sub dhe(amount As Integer)
+        AddEnergyCapped(amount)
+    End Sub
+    Public Sub dhf()
+        RestoreEnergy()
+    End Sub
+    Public Function dhg(q101 As TextCatalog.HelpTopic, id As Integer) As Boolean
+        Return AreRequirementsMet(q101, id)
+    End Function
+    Public Function dhn(id As Integer) As Integer
+        Return GetFriendship(id)
+    End Function
+    Public Function dhp(id As Integer) As Boolean
+        Return GetFriendFlag(id)
+    End Function
+    Public Function dht() As ArrayList
+        Return GetItemList()
+    End Function
+    Public Function dhz() As ArrayList
+        Return GetActiveQuestList()
+    End Function
+    Public Function dia(index As Integer) As String
+        Return GetQuestTitle(index)
+    End Function
+    Public Function dib(id As Integer) As Integer
+        Return GetQuestProgress(id)
+    End Function
+    Public Function dic() As ArrayList
+        Return GetQuestsReadyToShow()
+    End Function
+    Public Function dif(id As Integer) As Integer
+        Return ComputeTravelReward(id)
+    End Function
+    Public Function dig(id As Integer) As Integer()
+        Return GetRewardParts(id)
+    End Function
+    Public Sub dii(ByVal index As Integer)
+        StartMission(index)
+    End Sub
+    Public Function dij(index As Integer) As Integer
+        Return GetMissionDuration(index)
+    End Function
+    Public Function diq() As ArrayList
+        Return GetCommodityList()
+    End Function
+    Public Function dis(planId As Integer, minea As Integer) As Integer
+        Return GetTravelValue(planId, minea)
+    End Function
+
+    Public ReadOnly Property Mana As Integer
+        Get
+            Return Energy
+        End Get
+    End Property
+    Public ReadOnly Property ActionPoints As Integer
+        Get
+            Return Energy
+        End Get
+    End Property
+    Public Sub SpendActionPoints(amount As Integer)
+        UseEnergy(amount)
+    End Sub
+    Public Function ManaCost(id As TextCatalog.ActionType, Optional me_lv As Integer = 0, Optional ju_lv As Integer = 0, Optional shu As Integer = 0, Optional sub_mokuhyo As Integer = 0) As Integer
+        Return ComputeActionCost(id, me_lv, ju_lv, shu, sub_mokuhyo)
+    End Function
+    Public Function CalcManaCost(id As TextCatalog.ActionType, Optional me_lv As Integer = 0, Optional ju_lv As Integer = 0, Optional shu As Integer = 0, Optional sub_mokuhyo As Integer = 0) As Integer
+        Return ComputeActionCost(id, me_lv, ju_lv, shu, sub_mokuhyo)
+    End Function
+    Public Function CalculateActionCost(id As TextCatalog.ActionType, Optional me_lv As Integer = 0, Optional ju_lv As Integer = 0, Optional shu As Integer = 0, Optional sub_mokuhyo As Integer = 0) As Integer
+        Return ComputeActionCost(id, me_lv, ju_lv, shu, sub_mokuhyo)
+    End Function
+    ''' <summary>The four weekly gains: StockA and StockB feed UpdateEconomy, SecurityAccumA and B UpdateSecurity.</summary>
+    Public Sub AddFirstGain(amount As Integer)
+        AddStockC(amount)
+    End Sub
+    Public Sub AddSecondGain(amount As Integer)
+        AddStockD(amount)
+    End Sub
+    Public Sub AddThirdGain(amount As Integer)
+        AddStockE(amount)
+    End Sub
+    Public Sub AddFourthGain(amount As Integer)
+        AddStockF(amount)
+    End Sub
+    Public ReadOnly Property FirstRating As Integer
+        Get
+            Return Economy
+        End Get
+    End Property
+    Public ReadOnly Property SecondRating As Integer
+        Get
+            Return Security
+        End Get
+    End Property
+    Public ReadOnly Property CurrentWeather As Integer
+        Get
+            Return Weather
+        End Get
+    End Property
+    Public ReadOnly Property CurrentFestival As Integer
+        Get
+            Return FestivalKind
+        End Get
+    End Property
+    Public ReadOnly Property GameSeed As Integer
+        Get
+            Return Seed
+        End Get
+    End Property
+    Public ReadOnly Property TotalWeeks As Integer
+        Get
+            Return Day
+        End Get
+    End Property
+    ''' <summary>Town stage 0 to 2: AuxValueA, raised by one each time CompleteQuest finishes a 水花の伝承 plan.</summary>
+    Public ReadOnly Property Stage As Integer
+        Get
+            Return AuxValueA
+        End Get
+    End Property
+    Public Function GetDayOfMonth() As Integer
+        Return GetDayOfSeason()
+    End Function
+    ''' <summary>Town's name for HasMilestone (a scene already seen).</summary>
+    Public Function IsPeriodEnd(id As Integer) As Boolean
+        Return HasMilestone(id)
+    End Function
+    Public Sub RecordReport(gef_k As TextCatalog.ReportItem, gem_count As Integer)
+        ApplyZoneEffect(gef_k, gem_count)
+    End Sub
+    Public Function IsUnlocked(q101 As TextCatalog.HelpTopic, id As Integer) As Boolean
+        Return AreRequirementsMet(q101, id)
+    End Function
+    ''' <summary>Town's names for the city (friend) records: open = GetFriendFlag, level = GetFriendship.</summary>
+    Public Function IsMapOpen(id As Integer) As Boolean
+        Return GetFriendFlag(id)
+    End Function
+    Public Function GetMapLevel(id As Integer) As Integer
+        Return GetFriendship(id)
+    End Function
+    Public Sub VisitMap(id As Integer)
+        SetFriendFlag(id)
+    End Sub
+
 End Class
