@@ -51,9 +51,9 @@ Public Class SaveManager
         Dim filePath As String = Application.StartupPath & "\psbktrialgamedata.yrt"
         ' The function result is first set from the file check, so a missing file skips decryption
         ' entirely and the method returns False.
-        LoadSaveData = SceneRenderer.FileStore.Exists(filePath)
+        LoadSaveData = SceneRenderer.Players.FileExists(filePath)
         If LoadSaveData Then
-            Dim encrypted As Byte() = SceneRenderer.FileStore.ReadAllBytes(filePath)
+            Dim encrypted As Byte() = SceneRenderer.Players.ReadFileBytes(filePath)
             Dim decrypted As Byte() = GraphicsHelper.Decrypt(encrypted, password)
             ' Encoding.Unicode is UTF-16 little-endian, so every two decrypted bytes become one
             ' character. The plain text must have been written with the same encoding.
@@ -1278,5 +1278,140 @@ Public Class SaveManager
         Dim value As String = ""
         Try : value = DirectCast(ranks.Item("ID" & id), RankRecord).Name : Catch : End Try
         GetRankName = value
+    End Function
+    ' Names the callers use, in declaration order: LoadSaveData = dvv, GetProgress = dvw, the
+    ' loaders dvx..dww, ItemCollection = dwx .. RankCollection = dxw, FindItem = dxx .. FindRank =
+    ' dyw, GetItemName = dyx, GetItemValue1 = dyy.
+    Public Function dvv(password As String) As Boolean
+        Return LoadSaveData(password)
+    End Function
+    Public Function dvw() As Integer
+        Return GetProgress()
+    End Function
+    Public Function dwx() As Collection
+        Return ItemCollection()
+    End Function
+    Public Function dwy() As Collection
+        Return MonsterCollection()
+    End Function
+    Public Function dwz() As Collection
+        Return SkillCollection()
+    End Function
+    Public Function dxd() As Collection
+        Return NpcCollection()
+    End Function
+    Public Function dxe() As Collection
+        Return EventCollection()
+    End Function
+    Public Function dxk() As Collection
+        Return DialogCollection()
+    End Function
+    Public Function dxl() As Collection
+        Return TileCollection()
+    End Function
+    Public Function dxn() As Collection
+        Return SceneCollection()
+    End Function
+    Public Function dxo() As Collection
+        Return FlagCollection()
+    End Function
+    Public Function dxp() As Collection
+        Return AnimationCollection()
+    End Function
+    Public Function dxq() As Collection
+        Return SoundCollection()
+    End Function
+    Public Function dxs() As Collection
+        Return TrapCollection()
+    End Function
+    Public Function dxt() As Collection
+        Return DoorCollection()
+    End Function
+    Public Function dxu() As Collection
+        Return ChestCollection()
+    End Function
+    Public Function dxv() As Collection
+        Return CostCollection()
+    End Function
+    Public Function dxw() As Collection
+        Return RankCollection()
+    End Function
+    Public Function dxx(id As Integer) As SummaryRecord
+        Return FindItem(id)
+    End Function
+    Public Function dxy(id As Integer) As MapRecord
+        Return FindMonster(id)
+    End Function
+    Public Function dyb(id As Integer) As TaggedRecord
+        Return FindQuest(id)
+    End Function
+    Public Function dyd(id As Integer) As Assignment
+        Return FindNpc(id)
+    End Function
+    Public Function dyg(id As Integer) As LabelledCounter
+        Return FindArea(id)
+    End Function
+    Public Function dyi(id As Integer) As CharacterRecord
+        Return FindCharacter(id)
+    End Function
+    Public Function dyk(id As Integer) As CropInfo
+        Return FindDialog(id)
+    End Function
+    Public Function dyn(id As Integer) As DishData
+        Return FindScene(id)
+    End Function
+    Public Function dyr(id As Integer) As ProgressRecord2
+        Return FindBgm(id)
+    End Function
+    Public Function dyt(id As Integer) As FacilityInfo
+        Return FindDoor(id)
+    End Function
+    Public Function dyu(id As Integer) As ProposalRecord
+        Return FindChest(id)
+    End Function
+    Public Function dyy(id As Integer) As Integer
+        Return GetItemValue1(id)
+    End Function
+    ' The other callers' words: cities are the monster section, landmarks the shop section (Label),
+    ' town facilities the area section (Title), stores the characters, cookware and research the
+    ' quest section, dishes the scene section.
+    Public Function GetMaps() As Collection
+        Return MonsterCollection()
+    End Function
+    Public Function GetParties() As Collection
+        Return WeaponCollection()
+    End Function
+    Public Function GetBattleRecords() As Collection
+        Return EnemyCollection()
+    End Function
+    Public Function GetStatusRecords() As Collection
+        Return MapCollection()
+    End Function
+    Public Function GetCharacters() As Collection
+        Return CharacterCollection()
+    End Function
+    Public Function GetTripleCounters() As Collection
+        Return PartyCollection()
+    End Function
+    Public Function GetTool(id As Integer) As TaggedRecord
+        Return FindQuest(id)
+    End Function
+    Public Function GetTaggedRecord(id As Integer) As TaggedRecord
+        Return FindQuest(id)
+    End Function
+    Public Function GetLandmarkData(id As Integer) As TitledCounter
+        Return FindShop(id)
+    End Function
+    Public Function GetFacilityData(id As Integer) As LabelledCounter
+        Return FindArea(id)
+    End Function
+    Public Function GetCharacter(id As Integer) As CharacterRecord
+        Return FindCharacter(id)
+    End Function
+    Public Function GetStore(id As Integer) As CharacterRecord
+        Return FindCharacter(id)
+    End Function
+    Public Function GetDish(id As Integer) As DishData
+        Return FindScene(id)
     End Function
 End Class

@@ -1255,7 +1255,7 @@ Public Class Town
 
             For Each landmark As ItemStatSet In landmarks
 
-                Dim name As String = SceneRenderer.Cities.GetLandmarkData(landmark.SecondValue).Name
+                Dim name As String = SceneRenderer.Cities.GetLandmarkData(landmark.SecondValue).Label
 
                 Select Case name
                     Case "オベリスク", "舞踏場", "塔", "教会", "勝利の門", "迎賓館", "病院", "武道場", "城", "刑務所"
@@ -1265,7 +1265,7 @@ Public Class Town
 
             For Each facility As ItemStatSet In facilities
 
-                Dim name As String = SceneRenderer.Cities.GetFacilityData(facility.SecondValue).Name
+                Dim name As String = SceneRenderer.Cities.GetFacilityData(facility.SecondValue).Title
 
                 If name = "天文台" OrElse name = "円形劇場" Then
                     result += 1
@@ -2469,6 +2469,185 @@ Public Class Town
         End Try
 
     End Sub
+
+#End Region
+
+
+#Region "呼び出し側の名前"
+
+    ' Names the callers use: the short names follow declaration order (Get and Set of Fame and
+    ' Population count as methods, New does not), so FindLot = dro ... RemoveResearch = dut.
+    Public Function drp(ByVal id As Integer, Optional ByVal strict As Boolean = True) As SkillSet
+        Return FindGuild(id, strict)
+    End Function
+    Public Sub drw(ByVal amount As Integer)
+        AddFame(amount)
+    End Sub
+    Public Sub dsa(ByVal amount As Integer)
+        AddPopulation(amount)
+    End Sub
+    Public Function dse() As String
+        Return Serialize()
+    End Function
+    Public Sub dsf(ByVal data As String)
+        Deserialize(data)
+    End Sub
+    Public Sub dsg()
+        InitializeFactions()
+    End Sub
+    Public Sub dsj(ByVal reports As Collection)
+        ApplyShopTurn(reports)
+    End Sub
+    Public Sub dsk(ByVal reports As Collection)
+        ApplyGuildTurn(reports)
+    End Sub
+    Public Function dsm(ByVal kind As TextCatalog.TownStat, Optional ByVal flag As Boolean = False) As Integer
+        Return CountFacilitiesOfKind(kind, flag)
+    End Function
+    Public Function dsp(ByVal kind As TextCatalog.WorkerKind) As Integer
+        Return GetFactionMembers(kind)
+    End Function
+    Public Function dsq() As Integer
+        Return TotalMembers()
+    End Function
+    Public Function dsr(ByVal kind As TextCatalog.WorkerKind) As Integer
+        Return GetFactionInfluence(kind)
+    End Function
+    Public Function dst(ByVal kind As TextCatalog.WorkerKind) As Integer
+        Return GetFactionMaxInfluence(kind)
+    End Function
+    Public Sub dsw(ByVal kind As TextCatalog.WorkerKind, ByVal amount As Integer)
+        IncreaseFactionReserve(kind, amount)
+    End Sub
+    Public Function dsx() As ArrayList
+        Return GetAllFactions()
+    End Function
+    Public Function dsy() As Integer
+        Return CalculateMeetingGold()
+    End Function
+    Public Function dsz() As String
+        Return RunMeeting()
+    End Function
+    Public Sub dtb(ByVal id As Integer)
+        AddLandmark(id)
+    End Sub
+    Public Function dtc(ByVal id As Integer) As Boolean
+        Return HasLandmark(id)
+    End Function
+    Public Sub dte(ByVal id As Integer)
+        AddFacility(id)
+    End Sub
+    Public Function dtf(ByVal id As Integer) As Boolean
+        Return HasFacility(id)
+    End Function
+    Public Function dtj() As ArrayList
+        Return GetVacantLotsList()
+    End Function
+    Public Function dtk() As ArrayList
+        Return GetUnassignedLots()
+    End Function
+    Public Sub dtl(ByVal id As Integer)
+        MoveLot(id)
+    End Sub
+    Public Sub dtm(ByVal id As Integer)
+        DemolishLot(id)
+    End Sub
+    Public Function dtn(ByVal lot As ExtendedStatSet, Optional ByVal halve As Boolean = False) As Integer
+        Return CalculateLotCost(lot, halve)
+    End Function
+    Public Function dto(ByVal lot As ExtendedStatSet) As String
+        Return FormatLotAddress(lot)
+    End Function
+    Public Function dtw(ByVal required As Integer) As Boolean
+        Return HasEnoughGuilds(required)
+    End Function
+    Public Function dtx(ByVal level As Integer) As Boolean
+        Return HasGuildAtLevel(level)
+    End Function
+    Public Function dub() As ArrayList
+        Return GetShopEntries()
+    End Function
+    Public Function dud(ByVal level As Integer) As Integer
+        Return GetRentForLevel(level)
+    End Function
+    Public Function due() As Integer
+        Return CountOccupiedLots()
+    End Function
+    Public Function dui(ByVal effect As TextCatalog.TownEffect) As Integer
+        Return SumFacilityBonus(effect)
+    End Function
+    Public Sub duk(ByVal id As Integer)
+        AddResearch(id)
+    End Sub
+    Public Function dul(ByVal id As Integer) As Boolean
+        Return IsResearchUnlocked(id)
+    End Function
+    Public Function dum(ByVal id As Integer) As Boolean
+        Return IsResearchCompleted(id)
+    End Function
+    ' Properties: Fame = gdu (rounds of dungeon expansion, AddFame on each), Population = gdv
+    ' (rounds of the tournament, AddPopulation on each).
+    Public Property gdu() As Integer
+        Get
+            Return Fame
+        End Get
+        Set(value As Integer)
+            Fame = value
+        End Set
+    End Property
+    Public Property gdv() As Integer
+        Get
+            Return Population
+        End Get
+        Set(value As Integer)
+            Population = value
+        End Set
+    End Property
+    ' Store contracts (ContractPanel): applicants are free guilds, the lots offered are owned lots
+    ' without a tenant, and the stores shown for sale are the guilds renting a lot. Cookware
+    ' (CookingScreen) is the research list: a completed research is an owned tool.
+    Public Function GetApplicantStores() As ArrayList
+        Return GetFreeGuilds()
+    End Function
+    Public Function GetVacantLots() As ArrayList
+        Return GetUnoccupiedLots()
+    End Function
+    Public Function GetStoresForSale() As ArrayList
+        Return GetAssignedGuilds()
+    End Function
+    Public Function GetLotName(ByVal lot As ExtendedStatSet) As String
+        Return FormatLotAddress(lot)
+    End Function
+    Public Function GetContractPeriod(ByVal level As Integer) As Integer
+        Return GetRentForLevel(level)
+    End Function
+    Public Function GetSalePeriod(ByVal guildId As Integer) As Integer
+        Return GetLotContractTerm(guildId)
+    End Function
+    Public Function MarkChecked(ByVal id As Integer, Optional ByVal strict As Boolean = True) As SkillSet
+        Return FindGuild(id, strict)
+    End Function
+    Public Function CanLevelUp(ByVal guildId As Integer) As Boolean
+        Return IsLotContracted(guildId)
+    End Function
+    Public Sub ContractStore(ByVal lotId As Integer, ByVal guildId As Integer)
+        AssignGuildToLot(lotId, guildId)
+    End Sub
+    Public Function PurchasableTools() As ArrayList
+        Return GetAvailableResearches()
+    End Function
+    Public Function OwnedTools() As ArrayList
+        Return GetCompletedResearches()
+    End Function
+    Public Function ToolPrice(ByVal id As Integer) As Integer
+        Return GetResearchCost(id)
+    End Function
+    Public Sub BuyTool(ByVal id As Integer)
+        PurchaseResearch(id)
+    End Sub
+    Public Function OwnedToolCount() As Integer
+        Return CountCompletedResearch()
+    End Function
 
 #End Region
 
