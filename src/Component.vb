@@ -301,6 +301,35 @@ Public Class OverlayPictureBox
     End Sub
 #End Region
 
+    ' Names the callers use
+    Public Property fxo As Boolean
+        Get
+            Return Me.Active
+        End Get
+        Set(value As Boolean)
+            Me.Active = value
+        End Set
+    End Property
+    Public Property IsActive As Boolean
+        Get
+            Return Me.Active
+        End Get
+        Set(value As Boolean)
+            Me.Active = value
+        End Set
+    End Property
+    Public Property IsEnabled As Boolean
+        Get
+            Return Me.Active
+        End Get
+        Set(value As Boolean)
+            Me.Active = value
+        End Set
+    End Property
+    Public Sub aqg()
+        Redraw()
+    End Sub
+
 End Class
 Partial Public Class ValueSlider
     Inherits PictureBox
@@ -743,6 +772,19 @@ Partial Public Class ValueSlider
         bm.SetResolution(96.012F, 96.012F)
         Image = bm
         DrawBar()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the value toward target by at most LargeStep per call, without passing it, so a held
+    ''' press on the bar walks the thumb to the cursor. For example, value 20, target 50 and
+    ''' LargeStep 10 give 30, then 40, then 50.
+    ''' </summary>
+    Private Sub MoveToValue(ByVal target As Integer)
+        If target > _currentValue Then
+            Me.Value = Math.Min(_currentValue + _largeStep, target)
+        ElseIf target < _currentValue Then
+            Me.Value = Math.Max(_currentValue - _largeStep, target)
+        End If
     End Sub
 
 #End Region

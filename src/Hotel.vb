@@ -3918,7 +3918,7 @@ Public Class Hotel
         Wide = 0
         Deep = 1
     End Enum
-    ' Names the callers use (short names in declaration order; see /work/tools/NOTES-hotel.md)
+    ' Names the callers use (short names in declaration order)
     Public Function dju(ByVal id As Integer, Optional ByVal required As Boolean = True) As FlagRecord
         Return FindItem(id, required)
     End Function
@@ -4134,6 +4134,9 @@ Public Class Hotel
     End Function
     Public Function dpy() As Boolean
         Return HasShownItem()
+    End Function
+    Public Function dqd(ByVal part As TextCatalog.InnPart, ByVal tier As TextCatalog.ServiceTier, ByRef message As String) As Boolean
+        Return CanUpgradeZone(part, tier, message)
     End Function
     Public Function dqe(Optional ByVal part As TextCatalog.InnPart = 0, Optional ByVal tier As TextCatalog.ServiceTier = -1) As Integer
         Return CalculateSecurityLevel(part, tier)

@@ -254,4 +254,15 @@ Public Class MessageDialog
         End Get
     End Property
 
+    ' Names the callers use
+    Public Function cys(ByVal msgstr As String, Optional ByVal btn2disp As Boolean = False, Optional ByVal bcallback As PaintCallback = Nothing) As DialogResult
+        Return ShowDialog(msgstr, btn2disp, bcallback)
+    End Function
+
+    Public ReadOnly Property gce As Integer
+        Get
+            Return DialogWidth
+        End Get
+    End Property
+
 End Class

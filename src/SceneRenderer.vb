@@ -1,3 +1,6 @@
+' wx, ww and wl below are GraphicsHelper's drawing helpers, called without the class name.
+Imports App.GraphicsHelper
+
 Module SceneRenderer
     Public MainForm As Form
     Public Images As New BitmapCache
@@ -498,5 +501,47 @@ Module SceneRenderer
                 shown += 1
             End If
         Next
+    End Sub
+    ' Names the callers use
+    ''' <summary>
+    ''' The inn (Facilities), as ThumbnailPanel names it when it asks whether a part can be upgraded.
+    ''' </summary>
+    Public ReadOnly Property ImageResolver As Hotel
+        Get
+            Return Facilities
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Adds one line to a day report, the Collection of ListItem that ReportPanel draws. Columns:
+    ''' 0 section key ("guild", "influence", "hotel", "shop", "city"), 1 row number within the
+    ''' section counted from 1 (0 for the heading), 2 text, 3 True for a row and False for the
+    ''' section heading, 4 value (drawn at the row's right end), 5 colour as hex without "#",
+    ''' 6 note (drawn in the section's note column), 7 n. For example two "guild" rows get row
+    ''' numbers 1 and 2 whatever other sections lie between them.
+    ''' </summary>
+    Public Sub AddReport(ByVal reports As Collection, ByVal key As String, ByVal text As String, ByVal isRow As Boolean, ByVal color As String, ByVal n As Integer, ByVal value As String, ByVal note As String)
+        Dim row As Integer = 0
+        If isRow Then
+            row = 1
+            For Each item As ListItem In reports
+                If item.uo(0) = key AndAlso CBool(item.uo(3)) Then
+                    row += 1
+                End If
+            Next
+        End If
+        Dim entry As New ListItem(10, False)
+        entry.up(0, key)
+        entry.up(1, CStr(row))
+        entry.up(2, text)
+        entry.up(3, CStr(isRow))
+        entry.up(4, value)
+        entry.up(5, color)
+        entry.up(6, note)
+        entry.up(7, CStr(n))
+        reports.Add(entry)
+    End Sub
+    Public Sub pp(ByVal reports As Collection, ByVal key As String, ByVal text As String, ByVal isRow As Boolean, ByVal color As String, ByVal n As Integer, ByVal value As String, ByVal note As String)
+        AddReport(reports, key, text, isRow, color, n, value, note)
     End Sub
 End Module

@@ -129,4 +129,63 @@ Public Class SoundPlayer
         Me.m_bgmvol = 50
     End Sub
 
+    ' Names the callers use
+    ''' <summary>
+    ''' BGM volume (MainForm sets it from the "bgm" setting and the title's BGM slider).
+    ''' </summary>
+    Public Property fso() As Integer
+        Get
+            Return Me.MasterVolume
+        End Get
+        Set(ByVal value As Integer)
+            Me.MasterVolume = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sound effect volume (MainForm sets it from the "se" setting and the title's SE slider).
+    ''' </summary>
+    Public Property fsn() As Integer
+        Get
+            Return Me.PlayVolume
+        End Get
+        Set(ByVal value As Integer)
+            Me.PlayVolume = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sound effect volume, as VolumePanel's SE slider names it.
+    ''' </summary>
+    Public Property eob() As Integer
+        Get
+            Return Me.PlayVolume
+        End Get
+        Set(ByVal value As Integer)
+            Me.PlayVolume = value
+        End Set
+    End Property
+
+    Public Sub qa(ByVal fn As String)
+        Me.PlayByName(fn)
+    End Sub
+
+    Public Sub PlaySound(ByVal fn As String)
+        Me.PlayByName(fn)
+    End Sub
+
+    Public Sub Record(ByVal fn As String)
+        Me.PlayByName(fn)
+    End Sub
+
+    ''' <summary>
+    ''' Adds a loaded sound (hn.fex). The entry is keyed by its Name, the key IsPlaying looks up;
+    ''' a second entry with a name already present is ignored, so the first one stays playable.
+    ''' </summary>
+    Public Sub Add(ByVal snd As SoundEntry)
+        If Not Me.mlist.Contains(snd.Name) Then
+            Me.mlist.Add(snd, snd.Name)
+        End If
+    End Sub
+
 End Class

@@ -30,4 +30,18 @@ Namespace My
             End Get
         End Property
     End Class
+
+    ' My.Settings, which AutoSaveSettings above calls
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.App.My.MySettings
+            Get
+                Return Global.App.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
