@@ -2207,6 +2207,7 @@ Public Class CityState
                 AddAction(TextCatalog.ActionType.kate_do_kingdom_tasuke_system, mhc)
                 AddAction(TextCatalog.ActionType.kate_do_kingdom_kaihatsu, mhc)
                 AddAction(TextCatalog.ActionType.kate_do_kingdom_kaizen, mhc)
+                AddAction(TextCatalog.ActionType.kate_do_kume_group, mhc)
             Case TextCatalog.MenuCategory.教祖への目標
                 AddAction(TextCatalog.ActionType.kate_do_taikai, mhc)
                 AddAction(TextCatalog.ActionType.kate_do_sade_kuitome, mhc)
@@ -2222,7 +2223,7 @@ Public Class CityState
                 AddAction(TextCatalog.ActionType.kate_do_futsukayoi_watch, mhc)
                 AddAction(TextCatalog.ActionType.kate_do_yokasaicompany_watch, mhc)
             Case TextCatalog.MenuCategory.城
-
+                AddAction(TextCatalog.ActionType.kate_do_twit_reco, mhc)
             Case Else
         End Select
 

@@ -1523,7 +1523,7 @@ Public Class Hotel
                 factor = 1.5
             Case TextCatalog.PriceLevel.VeryHigh
                 factor = 2
-            Case TextCatalog.PriceLevel.Luxury
+            Case TextCatalog.PriceLevel.TopLuxury
                 factor = 3
         End Select
         result = factor
@@ -1544,7 +1544,7 @@ Public Class Hotel
                 factor = 1.5
             Case TextCatalog.PriceLevel.VeryHigh
                 factor = 2
-            Case TextCatalog.PriceLevel.Luxury
+            Case TextCatalog.PriceLevel.TopLuxury
                 factor = 3
         End Select
         result = factor

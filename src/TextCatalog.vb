@@ -2718,6 +2718,8 @@ Public Class TextCatalog
         Cheap = 1
         Standard = 2
         Premium = 3
+        ' Names the callers use
+        Fine = Standard
     End Enum
 
     ''' <summary>
@@ -2737,6 +2739,23 @@ Public Class TextCatalog
         Pop = 11
         Bath = 12
         DiningHall = 13
+        ' Names the callers use. Hotel's style names go to the nearest label.
+        Basic = Plain
+        Refined = Chic
+        Artisan = Sturdy
+        Cozy = Fancy
+        Noble = Stylish
+        Rustic = Wild
+        Exotic = Jungle
+        Tranquil = Resort
+        Oriental = Fantasy
+        Royal = Gorgeous
+        Scholarly = Pop
+        ' RoomRebuildPanel passes CanPlaceTheme(Kitchen) as GetFacilityOptions' allowBath.
+        Kitchen = Bath
+        Dining = DiningHall
+        fzj = Bath
+        fzk = DiningHall
     End Enum
 
     Public Enum Occupation
@@ -2749,6 +2768,14 @@ Public Class TextCatalog
         Farmer = 7
         Official = 8
         Priest = 9
+        ' Names the callers use. Hotel's names carry no label; these are the nearest.
+        Sailor = Traveler
+        Hunter = Noble
+        Soldier = Knight
+        Laborer = Official
+        Scholar = Priest
+        ' CheckGameStat's ending count: upper-tier noble guests.
+        幸福回復 = Noble
     End Enum
 
     ''' <summary>
@@ -2777,6 +2804,17 @@ Public Class TextCatalog
         Work = 6
         Rest = 7
         SystemMenu = 8
+        ' Names the callers use (CityState.BuildActions). 城 is the 休息 menu, which
+        ' TavernScreen opens without a submenu, so 観測所 (save, load...) is SystemMenu.
+        魔導研究所 = Rebuild
+        酒場 = Refurbish
+        スポンサー探し = Backyard
+        最重寮 = Guidance
+        国民投票 = Cooking
+        学校 = Items
+        教祖への目標 = Work
+        観測所 = SystemMenu
+        城 = Rest
     End Enum
 
     ''' <summary>
@@ -2790,6 +2828,14 @@ Public Class TextCatalog
         Good = 5
         QuiteGood = 6
         Best = 7
+        ' Names the callers use (Town's visit bonus rises in this order, Worst to Best)
+        Prosperous = Worst
+        Developing = QuiteBad
+        Undeveloped = Bad
+        Declining = Average
+        ShadowProsperous = Good
+        Fallen = QuiteGood
+        Capital = Best
     End Enum
 
     ''' <summary>
@@ -2799,6 +2845,10 @@ Public Class TextCatalog
         Lower = 1
         Middle = 2
         Upper = 3
+        ' Names the callers use
+        Gentry = Middle
+        Aristocrat = Upper
+        鉄のペン = Upper
     End Enum
 
     ''' <summary>
@@ -2821,6 +2871,12 @@ Public Class TextCatalog
         Expensive = 4
         Luxury = 5
         TopLuxury = 6
+        ' Names the callers use (Hotel.GetScaleFactor's six steps)
+        VeryLow = VeryCheap
+        Low = Cheap
+        Normal = Average
+        High = Expensive
+        VeryHigh = Luxury
     End Enum
 
     ''' <summary>
@@ -2841,6 +2897,33 @@ Public Class TextCatalog
         CapitalKnown = 10
         KingdomFamous = 11
         KingdomBest = 12
+        ' Names the callers use: Hotel.GetHotelRank's bands
+        Shabby = Unknown
+        Humble = Obscure
+        Modest = SlightlyKnown
+        Decent = CultKnown
+        Respectable = TownKnown
+        Good = TownFamous
+        Fine = TownBest
+        Excellent = TravelerFavorite
+        Superior = NeighborFamous
+        Famous = NeighborBest
+        Renowned = CapitalKnown
+        Legendary = KingdomFamous
+        Mythic = KingdomBest
+        ' Town.GetTargetByStage's influence ceilings; KingdomBest has none.
+        Fame50 = Unknown
+        Fame100 = Obscure
+        Fame200 = SlightlyKnown
+        Fame300 = CultKnown
+        Fame500 = TownKnown
+        Fame700 = TownFamous
+        Fame1000 = TownBest
+        Fame1500 = TravelerFavorite
+        Fame3000 = NeighborFamous
+        Fame5000 = NeighborBest
+        Fame10000 = CapitalKnown
+        Fame30000 = KingdomFamous
     End Enum
 
     Public Enum SettlementType
@@ -2870,6 +2953,20 @@ Public Class TextCatalog
         TurnLog = 3
         YearLog = 4
         SeasonLog = 5
+        ' Names the callers use (TownPanel's headings: 一日のベスト, 季節のベスト, 総合計, 日前, 年前, 季節前)
+        frs = TurnBest
+        frt = Season
+        frx = Total
+        fry = TurnLog
+        frz = YearLog
+        fsa = SeasonLog
+        最高消費額 = TurnBest
+        最高記録 = Season
+        宿泊記録 = Total
+        記録集計 = TurnLog
+        最終記録 = YearLog
+        ' 年記録 is rotated at each season start (CityState.RotateSeasonRecords).
+        年記録 = SeasonLog
     End Enum
 
     ''' <summary>
@@ -2884,6 +2981,19 @@ Public Class TextCatalog
         Rent = 5
         Profit = 6
         Satisfaction = 7
+        ' Names the callers use
+        RoomRevenue = LodgingFee
+        DishesServed = DishSalesCount
+        FoodRevenue = DishRevenue
+        Sales = ShopRevenue
+        Investment = Rent
+        RatingGain = Satisfaction
+        商品 = ShopRevenue
+        ' 宿, 食事 and 軽食 are the three incomes summed for 宿泊以外 (entry 6).
+        宿 = LodgingFee
+        食事 = DishRevenue
+        軽食 = Rent
+        宿泊以外 = Profit
     End Enum
 
     Public Enum TownStat
@@ -2897,6 +3007,15 @@ Public Class TextCatalog
         AdventurerMigration = 8
         CraftsmanMigration = 9
         KingdomContribution = 10
+        ' Names the callers use. Town's weekly gains: Technology feeds Economy, Trade Security.
+        Fame = Tourism
+        Vanity = Tourism
+        Trade = Security
+        Technology = Economy
+        ' Mission strength: あざみ gives gln (exploration), 爽やか glm (battle).
+        あざみ = Exploration
+        爽やか = Battle
+        獲得ポイント = KingdomContribution
     End Enum
 
     ''' <summary>
@@ -2908,6 +3027,9 @@ Public Class TextCatalog
         Average = 3
         Bad = 4
         Worst = 5
+        ' Names the callers use
+        Poor = Bad
+        Terrible = Worst
     End Enum
 
     Public Enum Festival
@@ -2923,6 +3045,33 @@ Public Class TextCatalog
         NewShop = 10
         EstablishedShop = 11
         OldShop = 12
+        ' Names the callers use (Town's festival effects)
+        InfluenceFestival = KingdomThanks
+        ExperienceFestival = GuildThanks
+        FirstGuildFestival = Merchant
+        SecondGuildFestival = Craftsman
+        ThirdGuildFestival = Adventurer
+        FourthGuildFestival = Producer
+        FirstClassFestival = SmallShop
+        SecondClassFestival = MediumShop
+        ThirdClassFestival = LargeShop
+        NoviceFestival = NewShop
+        VeteranFestival = EstablishedShop
+        MasterFestival = OldShop
+        ' CityState's names, by group: the two 30-day festivals are the kingdom-wide ones,
+        ' year 2 adds four (one per guild), year 3 three (shop sizes), year 4 three (shop ages).
+        武闘大会 = KingdomThanks
+        料理大会 = GuildThanks
+        市場祭 = Merchant
+        花祭り = Craftsman
+        音楽祭 = Adventurer
+        収穫祭 = Producer
+        競馬大会 = SmallShop
+        魔法大会 = MediumShop
+        狩猟大会 = LargeShop
+        舞踏会 = NewShop
+        仮装祭 = EstablishedShop
+        星祭り = OldShop
     End Enum
 
     ''' <summary>
@@ -2983,6 +3132,25 @@ Public Class TextCatalog
         Fame = 16
         CityPartnership = 17
         Staff = 18
+        ' Names the callers use (CityState.CheckRequirement)
+        sekkyoku_certain = City
+        sekkyoku_kaihatsu_heisoku = Tool
+        sekkyoku_kinyouhouku = Ingredient
+        sekkyoku_potion = Population
+        sekkyoku_bukky = TotalPopulation
+        sekkyoku_heisoku = Dish
+        sekkyoku_killing_bee = Building
+        sekkyoku_kouchi_shindo = Item
+        sekkyoku_rankai = Area
+        sekkyoku_fear = Quest
+        sekkyoku_offer = Facility
+        sekkyoku_date = SystemData
+        sekkyoku_pc = Room
+        sekkyoku_kitei = Backyard
+        sekkyoku_money = Fame
+        ' The friend flag (GetFriendFlag) of a city.
+        sekkyoku_certain_prospects = CityPartnership
+        sekkyoku_key = Staff
     End Enum
 
     Public Enum TownPlan
@@ -2997,6 +3165,23 @@ Public Class TextCatalog
         TownExpansion = 9
         CrossRoad = 10
         BuildingLimit = 11
+        ' Names the callers use
+        冒険者探索 = Explore
+        開発 = Develop
+        幸せのスキル = Cultivate
+        ダンジョン拡張 = Expand
+        建設 = Construct
+        冒険者登録 = Partner
+        ' 認可 raises Rank, and Rank * 3 is the floor limit.
+        認可 = BuildingLimit
+        ' No label fits these four; they take the free values in CompleteQuest's order.
+        工房許可 = Invest
+        大会祭種 = Install
+        水花の伝承 = TownExpansion
+        提案 = CrossRoad
+        ' meetingroom: guilds shows the project (FindProject), other the city's friendship.
+        guilds = Explore
+        other = Partner
     End Enum
 
     Public Enum Quantity
@@ -3023,6 +3208,23 @@ Public Class TextCatalog
         CarriageYard = 5
         StaffDorm = 6
         TrainingHall = 7
+        ' Names the callers use. The unlock milestones are 141 + value (Stable 145).
+        Cellar = ResearchHall
+        Research = ResearchHall
+        Workshop = AlchemyHall
+        Renkin = AlchemyHall
+        Farm = Field
+        Chapel = CarriageYard
+        Restroom = StaffDorm
+        宿_従業員寮 = StaffDorm
+        ' ComputeActionCost's wing costs, listed in this order.
+        西棟 = ResearchHall
+        別館 = AlchemyHall
+        南棟 = Field
+        本館 = Stable
+        東棟 = CarriageYard
+        北棟 = StaffDorm
+        離れ = TrainingHall
     End Enum
 
     Public Enum AgeGroup
@@ -3049,6 +3251,21 @@ Public Class TextCatalog
         Milk = 14
         Seafood = 15
         MountainVegetable = 16
+        ' Names the callers use
+        米 = Rice
+        豚肉 = Pork
+        魚 = Fish
+        Grain = Wheat
+        Bean = Rice
+        Meat = Pork
+        Wine = Water
+        Oil = Seasoning
+        Honey = Sugar
+        Herb = MountainVegetable
+        ' No label fits these three; placed by Hotel.GetDecorationBaseValue's prices.
+        Mushroom = Chicken
+        Nut = Seafood
+        Cheese = Beef
     End Enum
 
     Public Enum Scale
@@ -3066,6 +3283,15 @@ Public Class TextCatalog
         Maintenance = 2
         Cooking = 3
         Guard = 4
+        ' Names the callers use. StaffPanel's needed values: 生産 0, 給料 1, 雑務 2, 訓練 3, 戦力 4.
+        生産 = Cleaning
+        給料 = Service
+        Hospitality = Service
+        雑務 = Maintenance
+        訓練 = Cooking
+        従業員 = Cooking
+        戦力 = Guard
+        Security = Guard
     End Enum
 
     Public Enum GameStat
@@ -3100,6 +3326,38 @@ Public Class TextCatalog
         MaxAdventurerInfluence = 29
         MaxCraftsmanInfluence = 30
         MaxProducerInfluence = 31
+        ' Names the callers use (CityState.CheckGameStat, in this order)
+        sekkyoku_date_hini = Turn
+        sekkyoku_date_tsukihi = Money
+        sekkyoku_date_playmin = Fertilizer
+        sekkyoku_date_sa1 = Mana
+        sekkyoku_date_sa2 = MaxMana
+        sekkyoku_shoki = Economy
+        sekkyoku_get_point = KingdomPoints
+        sekkyoku_kaihuku_shokuji = DailyLodgingFee
+        sekkyoku_shoppingwork = DailyDishSales
+        sekkyoku_shopping = DailyProfit
+        sekkyoku_kaitaku = StaffCount
+        sekkyoku_project = AreaCount
+        sekkyoku_yuukou = PartnerCityCount
+        sekkyoku_mage = RecipeCount
+        sekkyoku_shisetsu = DishSalesCount
+        sekkyoku_zenmetu = GuestCount
+        sekkyoku_buki = ItemResearchCount
+        sekkyoku_pc = Floors
+        sekkyoku_kinyu = CultivableItemCount
+        sekkyoku_eat = ItemCount
+        sekkyoku_lv1 = AlchemyItemCount
+        sekkyoku_kiroku = EndingFlag
+        sekkyoku_pcmoney = BathCount
+        sekkyoku_toge_sentei = BackyardCount
+        sekkyoku_Rukred = ContractCount
+        sekkyoku_Rukred_seal_white2 = ShopLevel
+        sekkyoku_Rukred_seal_red = ShopIndependence
+        sekkyoku_murabushi = MaxMerchantInfluence
+        sekkyoku_cancel = MaxAdventurerInfluence
+        sekkyoku_bug = MaxCraftsmanInfluence
+        sekkyoku_vibration = MaxProducerInfluence
     End Enum
 
     ''' <summary>
@@ -3117,6 +3375,13 @@ Public Class TextCatalog
         Room = 3
         Staff = 4
         Scenario = 5
+        ' Names the callers use (AreRequirementsMet topics)
+        ピルエット取得 = Quest
+        GuildFounding = Shop
+        FacilityUnlock = Room
+        StaffUnlock = Staff
+        ' GetAvailableHires lists milestones that play as scenes.
+        雇用取得 = Scenario
     End Enum
 
     ''' <summary>
@@ -3161,6 +3426,90 @@ Public Class TextCatalog
         Demolish = 36
         ShopSale = 37
         PriceChange = 38
+        ' Names the callers use. kate_do_* are the names of ComputeActionCost, GetBlockReason
+        ' and BuildActions; the others name panel modes and the costs the panels ask for.
+        kate_do_kinu_taiatari = Extension
+        BuildFloor = Extension
+        kate_do_kinu_kihon = Expansion
+        ExpandGarden = Expansion
+        ' The floor entries (100 + n) open RoomRebuildPanel and are checked as kinu_koutai.
+        kate_do_kinu_koutai = Room
+        Rebuild = Room
+        kate_do_fine_kyushu = Exterior
+        UpgradeGate = Exterior
+        kate_do_fine_yasai = Entrance
+        UpgradeWall = Entrance
+        kate_do_fine_hikigane = Front
+        UpgradeLobby = Front
+        kate_do_fine_simin = Corridor
+        UpgradeCourtyard = Corridor
+        kate_do_fine_komugi = Amenity
+        UpgradeBackyard = Amenity
+        ' ContractPanel's mode for contracted stores, which opens GuildPanel (指南).
+        kate_do_iroha_kino = Guidance
+        eSTOREGET_BUY = Guidance
+        kate_do_iroha_kidoku = StaffAdjust
+        kate_do_iroha_hitei = ShopPurchase
+        店舗屋台購入 = ShopPurchase
+        BuyLot = ShopPurchase
+        kate_do_siz1_mage_shueki = Development
+        DishDevelopment = Development
+        ResearchRecipe = Development
+        kate_do_siz1_system = Menu
+        kate_do_siz1_kitei = Register
+        kate_do_siz1_shimin = Summon
+        kate_do_ale_group = ItemPurchase
+        CookwarePurchase = ItemPurchase
+        kate_do_kingdom_tasuke_system = Sell
+        SellItem = Sell
+        kate_do_kingdom_kaihatsu = Research
+        AgeItem = Research
+        kate_do_kingdom_kaizen = Alchemy
+        Renkin = Alchemy
+        CraftItem = Alchemy
+        ' ItemShopPanel's 購入 lists the pantry (Hotel.ListPantryItems).
+        kate_do_kume_group = Buy
+        UsePantry = Buy
+        kate_do_sade_drrn = Appoint
+        リーダー任命 = Appoint
+        kate_do_sade_kuitome = Training
+        仲間指導 = Training
+        TrainStaff = Training
+        kate_do_tyuukyou_sekkei = StaffHire
+        仲間雇用 = StaffHire
+        AssignStaff = StaffHire
+        kate_do_sade_kinniku = Meeting
+        会合 = Meeting
+        kate_do_twit_reco = Rest
+        kate_do_mana_ideal = Info
+        kate_do_mugen = Save
+        kate_do_futsukayoi_watch = Load
+        kate_do_yokasaicompany_watch = Settings
+        kate_do_mana_kaifuku = TakeMedicine
+        Drug = TakeMedicine
+        UseEffect = TakeMedicine
+        kate_do_iroha_kiroku = Contract
+        eSTOREGET_HIRE = Contract
+        AssignGuild = Contract
+        ' Proposals are priced like missions: reward total and GetMissionDuration.
+        kate_do_taikai = Proposal
+        other = Proposal
+        kate_do_ale_koukoku = Install
+        Build = Install
+        BuildRoom = Install
+        kate_do_ale_kakuchou = Upgrade
+        UpgradeRoom = Upgrade
+        kate_do_ale_miryou = Cultivate
+        PlantCrop = Cultivate
+        ' yobi (spare) is priced 0 and offered nowhere, like 解体.
+        kate_do_yobi = Demolish
+        kate_do_alps_system = ShopSale
+        店舗売却 = ShopSale
+        SellLot = ShopSale
+        ' sade_kaihou has no cost and no block, like 料金変更.
+        kate_do_sade_kaihou = PriceChange
+        ' Hotel.GetUpgradeFacilityKind for a part with no action.
+        None = 0
     End Enum
 
     Public Enum ProjectKind
@@ -3183,6 +3532,15 @@ Public Class TextCatalog
         Craftsman = 1
         Adventurer = 2
         Producer = 3
+        ' Names the callers use. GameStat 28 to 31 (merchant, adventurer, craftsman, producer)
+        ' read あたし, あざみ, バグ and 振動隊長 in that order.
+        あたし = Merchant
+        バグ = Craftsman
+        Artisan = Craftsman
+        あざみ = Adventurer
+        振動隊長 = Producer
+        Scholar = Producer
+        Forager = Producer
     End Enum
 
     Public Enum InnPart
@@ -3191,6 +3549,15 @@ Public Class TextCatalog
         Front = 3
         Corridor = 4
         Amenity = 5
+        ' Names the callers use. Hotel weights them Gate 5 down to Backyard 1, as part 1 is the
+        ' costliest.
+        Gate = Exterior
+        Wall = Entrance
+        Lobby = Front
+        Courtyard = Corridor
+        Backyard = Amenity
+        ' No part: CalculateSecurityLevel's default, for the guard needed as things stand.
+        易リーダー = 0
     End Enum
 
     ''' <summary>
@@ -3201,6 +3568,8 @@ Public Class TextCatalog
         Middle = 2
         Lower = 3
         Durability = 4
+        ' Names the callers use. No tier: CalculateSecurityLevel's default.
+        給料 = -1
     End Enum
 
     ''' <summary>
@@ -3224,6 +3593,18 @@ Public Class TextCatalog
         CraftsmanUp = 14
         MerchantUp = 15
         ProducerUp = 16
+        ' Names the callers use. Town's four weekly gains go to Economy up/down, Security up/down.
+        Strength = EconomyUp
+        Speed = EconomyDown
+        Skill = SecurityUp
+        Defense = SecurityDown
+        Meeting = MeetingUp
+        Attraction = MigrationUp
+        ' Mission strength: exploration (gln) and battle (glm).
+        献身死亡比率 = ExplorationUp
+        自暴自棄 = ExplorationDown
+        食事の友 = BattleUp
+        怠惰 = BattleDown
     End Enum
 
     ''' <summary>
@@ -3247,5 +3628,8 @@ Public Class TextCatalog
         Rain = 2
         Snow = 3
         Thunderstorm = 4
+        ' Names the callers use
+        Clear = Sunny
+        Storm = Thunderstorm
     End Enum
 End Class
