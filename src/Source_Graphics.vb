@@ -556,6 +556,13 @@ Module GraphicsHelpers
 
         Public Sub New()
         End Sub
+
+        ''' <summary>
+        ''' The font the label is drawn with: the shared default unless SetFont gave another.
+        ''' </summary>
+        Public Function GetFont() As Font
+            Return _font
+        End Function
     End Class
 End Module
 
@@ -610,4 +617,15 @@ Module Fonts
     Public Meiryo24Bold As Font = New Font("Meiryo", 24.0F, FontStyle.Bold)
     Public Meiryo26 As Font = New Font("Meiryo", 26.0F)
     Public Meiryo26Bold As Font = New Font("Meiryo", 26.0F, FontStyle.Bold)
+
+    ''' <summary>
+    ''' Releases every font above, for the end of the program: after this none of them may be
+    ''' drawn with. A second call does nothing more.
+    ''' </summary>
+    Public Sub tz()
+        For Each field As System.Reflection.FieldInfo In GetType(Fonts).GetFields(System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static)
+            Dim held As Font = TryCast(field.GetValue(Nothing), Font)
+            If held IsNot Nothing Then held.Dispose()
+        Next
+    End Sub
 End Module

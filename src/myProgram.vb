@@ -182,6 +182,39 @@ Public Class FileHelper
 
     End Function
 
+    ''' <summary>
+    ''' Writes the bytes as the whole file, replacing one that exists. The folder is created
+    ''' first when it is missing (the Save folder beside the program, for example).
+    ''' </summary>
+    Public Sub WriteFileBytes(ByVal xiPath As String, ByVal xiBytes As Byte())
+        Dim liCut As Integer = Math.Max(xiPath.LastIndexOf("\"c), xiPath.LastIndexOf("/"c))
+        If liCut > 0 AndAlso Not DirectoryExists(xiPath.Substring(0, liCut)) Then
+            System.IO.Directory.CreateDirectory(xiPath.Substring(0, liCut))
+        End If
+        System.IO.File.WriteAllBytes(xiPath, If(xiBytes, New Byte() {}))
+    End Sub
+
+    ' Names the callers use
+    Public Sub lc(ByVal xiPath As String, ByVal xiBytes As Byte())
+        WriteFileBytes(xiPath, xiBytes)
+    End Sub
+
+    Public Sub ld(ByVal xiPath As String)
+        DeleteFile(xiPath)
+    End Sub
+
+    Public Function le(ByVal xiPath As String) As Boolean
+        Return FileExists(xiPath)
+    End Function
+
+    Public Function li(ByVal xiPath As String, ByVal xiFileLength As Long) As Byte()
+        Return ReadFileBytesOfLength(xiPath, xiFileLength)
+    End Function
+
+    Public Function lj(ByVal xiPath As String) As Byte()
+        Return ReadFileBytes(xiPath)
+    End Function
+
 End Class
 
 ''' <summary>
@@ -625,6 +658,29 @@ Public Class BitmapCache
         Return lsResult
     End Function
 
+    ''' <summary>
+    ''' Stores a bitmap under xiName, replacing one already stored under that name (names are
+    ''' matched without regard to case, as Collection keys are). The cache keeps its own copy, so
+    ''' the caller may close the stream the bitmap was read from, or dispose it.
+    ''' </summary>
+    Public Sub Add(ByVal xiName As String, ByVal xiBitmap As Bitmap)
+        If _sl.Contains(xiName) Then _sl.Remove(xiName)
+        Dim lbmpCopy As New Bitmap(xiBitmap)
+        _sl.Add(New CachedBitmap(xiName, lbmpCopy), xiName)
+    End Sub
+
+    ' Names the callers use
+    Public Function mt(ByVal xiName As String) As Boolean
+        Return ContainsKey(xiName)
+    End Function
+
+    Public Function mv(ByVal xiName As String) As Bitmap
+        Return GetBitmap(xiName)
+    End Function
+
+    Public Function GetImage(ByVal xiName As String) As Bitmap
+        Return GetBitmap(xiName)
+    End Function
 
 End Class
 
