@@ -31,6 +31,12 @@ Public Class ActivityRecord
     Public Sub BoostMana(ByVal 数字 As Integer)
         _mana.yq(数字)
     End Sub
+    ''' <summary>
+    ''' The adding counterpart of BoostMana (which subtracts through yq).
+    ''' </summary>
+    Public Sub AddMana(ByVal 数字 As Integer)
+        _mana.yp(数字)
+    End Sub
     Public Property Stamina As Integer
         Get
             Return _stamina.yr

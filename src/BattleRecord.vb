@@ -61,4 +61,15 @@ Partial Public Class BattleRecord
             If fifthCounter.yr = 1 Then Return True Else Return False
         End Get
     End Property
+
+    ''' <summary>
+    ''' Creates the five counters; Load calls it before writing the fields.
+    ''' </summary>
+    Private Sub elb(ByRef dum As String)
+        firstCounter = New Counter(dum, 0, "")
+        secondCounter = New Counter(dum, 0, "")
+        thirdCounter = New Counter(dum, 0, "")
+        fourthCounter = New Counter(dum, 0, "")
+        fifthCounter = New Counter(dum, 0, "")
+    End Sub
 End Class

@@ -207,4 +207,32 @@ Public Class RecordStore
         objW.Tier = arg_LV
         _levels.Add(objW)
     End Sub
+
+    ' Names the callers use (TextLoader.LoadTexts and ScenePlayer)
+    ''' <summary>
+    ''' Registers a cast member: id, display name and portrait image name (GetNameById and
+    ''' GetNoteById read them back).
+    ''' </summary>
+    Public Sub AddCharacter(ByVal arg_ID As Integer, ByVal arg_Name As String, ByVal arg_Note As String)
+        Dim objK As New NameRecord
+        objK.Key = arg_ID
+        objK.Name = arg_Name
+        objK.Note = arg_Note
+        _names.Add(objK)
+    End Sub
+    Public Function fqf(ByVal arg_ID As Integer) As String
+        Return GetNameById(arg_ID)
+    End Function
+    Public Function fqg(ByVal arg_ID As Integer) As String
+        Return GetNoteById(arg_ID)
+    End Function
+    Public Function fqh(ByVal arg_ShipID As Integer, ByVal arg_LV As Integer) As LevelRecord
+        Return FindLevel(arg_ShipID, arg_LV)
+    End Function
+    Public Function fqi(ByVal arg_ShipID As Integer) As String
+        Return GetTextById(arg_ShipID)
+    End Function
+    Public Function fqj(ByVal arg_ShipID As Integer) As Integer
+        Return CountLevels(arg_ShipID)
+    End Function
 End Class

@@ -664,4 +664,16 @@ Partial Public Class ContractPanel
         HideAndConfirm()
     End Sub
 
+    ''' <summary>
+    ''' 希望店舗リスト表示: brings the grid of stores that want a lot to the front, enabled, so a
+    ''' store can be picked for the chosen lot. SortStores then fills it.
+    ''' </summary>
+    Private Sub ShowStoreList()
+        With plBase
+            .Enabled = True
+            .BringToFront()
+            .Visible = True
+        End With
+    End Sub
+
 End Class

@@ -157,6 +157,12 @@ Public Class CounterSet
             _fourthCounter.ys(value)
         End Set
     End Property
+    ''' <summary>
+    ''' Adds to FourthCounter, the counterpart of SubtractFromFourthCounter.
+    ''' </summary>
+    Public Sub auk(ByVal value As Integer)
+        _fourthCounter.yp(value)
+    End Sub
     Public Sub SubtractFromFourthCounter(ByVal value As Integer)
         _fourthCounter.yq(value)
     End Sub

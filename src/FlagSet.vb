@@ -54,4 +54,13 @@ Partial Public Class FlagSet
         If UBound(d) >= 1 Then isHeld.ys(CInt(d(1)))
         If UBound(d) >= 2 Then regripped.ys(CInt(d(2)))
     End Sub
+
+    ''' <summary>
+    ''' Creates the three counters at 0; both constructors call it first.
+    ''' </summary>
+    Private Sub eii(ByRef dum As String)
+        heldItem = New Counter(dum, 0, "")
+        isHeld = New Counter(dum, 0, "")
+        regripped = New Counter(dum, 0, "")
+    End Sub
 End Class

@@ -647,6 +647,9 @@ Public NotInheritable Class GraphicsHelper
     Public Shared Function vi(ByVal width As Integer, ByVal height As Integer) As Bitmap
         Return CreateBitmap(width, height)
     End Function
+    Public Shared Function vi(ByVal size As Size) As Bitmap
+        Return CreateBitmap(size.Width, size.Height)
+    End Function
 
     Public Shared Sub vj(ByVal list As IList, ByVal request As ActionRequest)
         SortItems(list, request)

@@ -4051,6 +4051,9 @@ Public Class Hotel
     Public Function dob() As Integer
         Return CountUnlockedRecipes()
     End Function
+    Public Sub doc(ByVal ingredient As TextCatalog.Ingredient)
+        IncrementDecoration(ingredient)
+    End Sub
     Public Function dod(ByVal ingredient As TextCatalog.Ingredient) As Integer
         Return GetDecorationCount(ingredient)
     End Function

@@ -28,6 +28,13 @@ Public Class InventoryRecord
         End Set
     End Property
 
+    ''' <summary>
+    ''' Adds to Second; SetSecond is its subtracting counterpart.
+    ''' </summary>
+    Public Sub axn(ByVal value As Integer)
+        secondCounter.yp(value)
+    End Sub
+
     Public Sub SetSecond(ByVal value As Integer)
         secondCounter.yq(value)
     End Sub

@@ -812,6 +812,121 @@ Partial Public Class ItemShopPanel
     End Sub
 
     ''-------------------------------------------------------------------------------
+    ''　ボトムダイアログに選択内容を表示して実行ボタンを更新
+    ''-------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Runs after every choice in the grid. The bottom window tells what the execute button will
+    ''' do (the chosen item and count, or the counts entered in the list for Buy and Sell), what it
+    ''' costs in money and mana with any shortage, and the button is active only when it can run:
+    ''' the same costs the Hotel charges when the action is carried out.
+    ''' </summary>
+    Private Sub DisplayBottom()
+
+        Dim canExecute As Boolean = False
+        Dim mText(3) As String
+
+        Select Case pType
+            Case TextCatalog.ActionType.Renkin
+
+                If pgSelectItemId > 0 AndAlso pgReNum > 0 Then
+                    Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(pgSelectItemId)
+                    Dim mana As Integer = SceneRenderer.Facilities.dpf(pgSelectItemId, pgReNum)
+                    Dim materials() As String = SceneRenderer.Facilities.GetMaterialConsumptionText(pgSelectItemId, pgReNum)
+                    mText(0) = itemCell.gjo & "を" & pgReNum & "個錬金します"
+                    mText(1) = "消費マナ" & mana
+                    If mana > SceneRenderer.Finance.gcu Then
+                        mText(1) &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
+                    Else
+                        canExecute = True
+                    End If
+                    For i As Integer = 0 To materials.Count - 1
+                        If materials(i) = "" Then Continue For
+                        If i = 0 Then
+                            mText(2) = materials(i)
+                        ElseIf mText(3) = "" Then
+                            mText(3) = materials(i)
+                        Else
+                            mText(3) &= "　" & materials(i)
+                        End If
+                    Next
+                Else
+                    mText(0) = "錬金するアイテムを選択してください"
+                End If
+
+            Case TextCatalog.ActionType.Buy, TextCatalog.ActionType.Sell
+
+                ''リストに入力された数を集計
+                Dim totalCount As Integer = 0
+                Dim totalMoney As Integer = 0
+                Dim countColumn As Integer = 4
+                If pType = TextCatalog.ActionType.Buy Then countColumn = 5
+                For Each mCell As ListItem In pItemList
+                    If IsNumeric(mCell.uo(countColumn)) AndAlso CInt(mCell.uo(countColumn)) > 0 Then
+                        Dim quantity As Integer = CInt(mCell.uo(countColumn))
+                        Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(CInt(mCell.uo(0)))
+                        totalCount += quantity
+                        If pType = TextCatalog.ActionType.Buy Then
+                            totalMoney += itemCell.gjr * 5 * quantity
+                        Else
+                            totalMoney += itemCell.gjr * quantity
+                        End If
+                    End If
+                Next
+
+                Dim mana As Integer = SceneRenderer.Finance.dha(pType, totalCount, 0, 0, 0)
+                canExecute = totalCount > 0 AndAlso mana <= SceneRenderer.Finance.gcu
+                mText(2) = "消費マナ" & mana
+                If mana > SceneRenderer.Finance.gcu Then mText(2) &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
+                If pType = TextCatalog.ActionType.Buy Then
+                    mText(0) = "購入数 " & totalCount
+                    mText(1) = "購入費用 金" & totalMoney
+                    If totalMoney > SceneRenderer.Finance.gcs Then
+                        canExecute = False
+                        mText(1) &= " (不足" & totalMoney - SceneRenderer.Finance.gcs & ")"
+                    End If
+                Else
+                    mText(0) = "売却数 " & totalCount
+                    mText(1) = "売却額 金" & totalMoney
+                End If
+
+            Case TextCatalog.ActionType.Drug
+
+                If pgSelectItemId > 0 Then
+                    mText(0) = SceneRenderer.Cities.dyk(pgSelectItemId).gjo & "を服用します"
+                    mText(1) = "一日に一度服用できます"
+                    mText(2) = "服用はマナを消費しません"
+                    canExecute = True
+                Else
+                    mText(0) = "服用する薬を選択してください"
+                End If
+
+            Case TextCatalog.ActionType.Research
+
+                If pgSelectItemId > 0 AndAlso pgReNum > 0 Then
+                    Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(pgSelectItemId)
+                    Dim mana As Integer = SceneRenderer.Finance.dha(pType, itemCell.gjs, pgReNum, 0, 0)
+                    mText(0) = itemCell.gjo & "を" & pgReNum & "個研究します"
+                    mText(1) = "消費マナ" & mana
+                    If mana > SceneRenderer.Finance.gcu Then
+                        mText(1) &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
+                    Else
+                        canExecute = True
+                    End If
+                Else
+                    mText(0) = "研究するアイテムを選択してください"
+                End If
+
+        End Select
+
+        Call WindowMessage(mText(0), mText(1), mText(2), mText(3))
+
+        ''実行ボタン
+        ExecuteButton.Active = canExecute
+        If canExecute Then CenterCursorOnExecute()
+
+    End Sub
+
+    ''-------------------------------------------------------------------------------
     ''　ソートされたアイテムリストの中から再表示
     ''-------------------------------------------------------------------------------
     Private Sub SortItemList(ByVal sort As Integer)

@@ -43,6 +43,12 @@ Public Class ProgressRecord
             levelCounter.ys(Value)
         End Set
     End Property
+    ''' <summary>
+    ''' Adds to Level; SetLevel is its subtracting counterpart.
+    ''' </summary>
+    Public Sub awl(ByVal value As Integer)
+        levelCounter.yp(value)
+    End Sub
     Public Sub SetLevel(ByVal value As Integer)
         levelCounter.yq(value)
     End Sub

@@ -404,4 +404,13 @@ Public Class SaveLoadMenu
     Public Delegate Sub ResetHandler()
     Public Delegate Sub SlotHandler(Index As Integer)
     Public Delegate Sub ChangedHandler()
+
+    ' Names the callers use
+    ''' <summary>
+    ''' Saves into the named slot without asking; TavernScreen.AdvanceAutoSave writes "auto1" to
+    ''' "auto5" with it.
+    ''' </summary>
+    Public Sub cqy(Index As String)
+        SaveOne(Index)
+    End Sub
 End Class

@@ -332,4 +332,24 @@ Partial Public Class ScreenPanel
         Next
     End Sub
 
+    ''' <summary>
+    ''' Runs first in ResetScreen. A previous visit may have left child controls locked (an open
+    ''' submenu, or DisableControlsExceptTag before a host's dialog), so every child is enabled
+    ''' again before the screen is shown anew.
+    ''' </summary>
+    Private Sub PrepareScreen()
+        EnableControls()
+    End Sub
+
+    ' Names the callers use
+    ''' <summary>
+    ''' The back button, which every screen shows (ThumbnailPanel and GuildPanel set and redraw it
+    ''' under this name, as the other screens do with BackButton).
+    ''' </summary>
+    Protected ReadOnly Property AppState As OverlayPictureBox
+        Get
+            Return BackButton
+        End Get
+    End Property
+
 End Class

@@ -216,4 +216,48 @@ Partial Public Class ShopPanel
         End Select
         HideAndConfirm()
     End Sub
+    ''' <summary>
+    ''' Runs after a click on the grid: shows what the chosen store costs or brings and the mana the
+    ''' action takes, with any shortage, and makes the execute button active only when the action
+    ''' can run (the same checks Town makes when it buys or sells).
+    ''' </summary>
+    Private Sub cmz()
+        Dim canExecute As Boolean = False
+        Dim store As ExtendedStatSet = Nothing
+        For Each candidate As ExtendedStatSet In storeList
+            If candidate.FirstStat = selectedStoreId Then
+                store = candidate
+                Exit For
+            End If
+        Next
+        If store IsNot Nothing Then
+            Dim isSale As Boolean = (currentMode = TextCatalog.ActionType.店舗売却)
+            Dim price As Integer = SceneRenderer.Progress.dtn(store, isSale)
+            Dim mana As Integer = SceneRenderer.Finance.dha(currentMode, SceneRenderer.Progress.LotCount(), 0, 0, 0)
+            Dim line1 As String = SceneRenderer.Progress.dto(store)
+            Dim line2 As String
+            Dim line3 As String = "消費マナ" & mana
+            Dim line4 As String = ""
+            canExecute = (SceneRenderer.Finance.gcu >= mana)
+            If mana > SceneRenderer.Finance.gcu Then line3 &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
+            If isSale Then
+                line1 &= "を売却します"
+                line2 = "売却額 金" & price
+            Else
+                line1 &= "を購入します"
+                line2 = "購入費用 金" & price
+                If price > SceneRenderer.Finance.gcs Then
+                    canExecute = False
+                    line2 &= " (不足" & price - SceneRenderer.Finance.gcs & ")"
+                End If
+                If SceneRenderer.Progress.LotCount() >= 12 Then
+                    canExecute = False
+                    line4 = "店舗は最大" & 12 & "です"
+                End If
+            End If
+            ShowMessage(line1, line2, line3, line4)
+        End If
+        ExecuteButton.Active = canExecute
+        If canExecute Then CenterCursorOnExecute()
+    End Sub
 End Class

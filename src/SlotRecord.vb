@@ -55,6 +55,14 @@ Public Class SlotRecord
         End Set
     End Property
     ''' <summary>
+    ''' その順位の値に加算する (the adding counterpart of SetSlot; 10 or above is ignored)
+    ''' </summary>
+    ''' <param name="活動順">活動順</param>
+    ''' <param name="変更">加算する値</param>
+    Public Sub bwq(ByVal 活動順 As Integer, ByVal 変更 As Integer)
+        If 活動順 < 10 Then _slots(活動順).yp(変更)
+    End Sub
+    ''' <summary>
     ''' その順位に行動した時刻を記録する
     ''' </summary>
     ''' <param name="活動順">活動順</param>

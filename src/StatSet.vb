@@ -95,4 +95,15 @@ Partial Public Class StatSet
         If UBound(d) >= 3 Then bestExperience.ys(CInt(d(3)))
         If UBound(d) >= 4 Then clearCount.ys(CInt(d(4)))
     End Sub
+
+    ''' <summary>
+    ''' Creates the five counters at 0; both constructors call it first.
+    ''' </summary>
+    Private Sub eeh(ByRef dum As String)
+        launchCount = New Counter(dum, 0, "")
+        sellCount = New Counter(dum, 0, "")
+        startState = New Counter(dum, 0, "")
+        bestExperience = New Counter(dum, 0, "")
+        clearCount = New Counter(dum, 0, "")
+    End Sub
 End Class

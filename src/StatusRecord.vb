@@ -57,6 +57,17 @@ Partial Public Class StatusRecord
             Return False
         End Get
     End Property
+
+    ''' <summary>
+    ''' Creates every counter afresh, so each Load starts from zero before the columns are written.
+    ''' </summary>
+    Private Sub InitializeCounters(ByRef key As String)
+        firstCounter = New Counter(key, 0, "")
+        secondCounter = New Counter(key, 0, "")
+        thirdCounter = New Counter(key, 0, "")
+        fourthCounter = New Counter(key, 0, "")
+        enabledCounter = New Counter(key, 0, "")
+    End Sub
 End Class
 
 ''' <summary>
@@ -154,6 +165,15 @@ Partial Public Class TripleCounter
             Return thirdCounter.GetValue()
         End Get
     End Property
+
+    ''' <summary>
+    ''' Creates every counter afresh, so each Load starts from zero before the columns are written.
+    ''' </summary>
+    Private Sub InitializeCounters(ByRef key As String)
+        firstCounter = New Counter(key, 0, "")
+        secondCounter = New Counter(key, 0, "")
+        thirdCounter = New Counter(key, 0, "")
+    End Sub
 End Class
 
 Partial Public Class TaggedRecord
@@ -191,6 +211,21 @@ Partial Public Class TaggedRecord
                 Return True
             End If
             Return False
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Creates every counter afresh, so each Load starts from zero before the columns are written.
+    ''' </summary>
+    Private Sub InitializeCounters(ByRef key As String)
+        firstCounter = New Counter(key, 0, "")
+        activeCounter = New Counter(key, 0, "")
+    End Sub
+
+    ' Names the callers use (declaration order, see NOTES.md)
+    Public ReadOnly Property ggx As Boolean
+        Get
+            Return IsActive
         End Get
     End Property
 End Class
@@ -475,6 +510,15 @@ Public Class InventorySlots
             End If
         End Set
     End Property
+
+    ''' <summary>
+    ''' Adds to a slot; ignored for an index of 5 or above, the same as Item.
+    ''' </summary>
+    Public Sub eok(index As Integer, value As Integer)
+        If index < 5 Then
+            slotCounters(index).Add(value)
+        End If
+    End Sub
 
     ''' <summary>
     ''' Ignored for an index of 5 or above, the same as Item.
@@ -893,6 +937,13 @@ Public Class CounterSet2
             fifthCounter.SetValue(value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' Adds to Fifth, the counterpart of SubtractFromFifth.
+    ''' </summary>
+    Public Sub eqj(value As Integer)
+        fifthCounter.Add(value)
+    End Sub
 
     Public Sub SubtractFromFifth(pt As Integer)
         fifthCounter.Subtract(pt)

@@ -142,6 +142,18 @@ Public Class SubMenuPanel : Inherits ScreenPanel
             _titlePanel.Visible = False
         End If
     End Sub
+    ''' <summary>
+    ''' Closes what Show opened: the grid and the title panel are hidden, the controls Show locked
+    ''' are enabled again, and the execute button gets back the state Show saved in _flagged.
+    ''' </summary>
+    Protected Sub CloseMenu()
+        Menu.Visible = False
+        _titlePanel.Visible = False
+        EnableControls()
+        ExecuteButton.Active = _flagged
+        _isOpen = False
+        IsDialogOpen = False
+    End Sub
 
 #Region "部品イベント"
     ''' <summary>
@@ -165,4 +177,9 @@ Public Class SubMenuPanel : Inherits ScreenPanel
         RaiseEvent ItemHover(Index)
     End Sub
 #End Region
+
+    ' Names the callers use
+    Protected Sub fgd()
+        CloseMenu()
+    End Sub
 End Class

@@ -60,6 +60,18 @@ Partial Public Class ProgressRecord2
             Return priceCounter.GetValue()
         End Get
     End Property
+
+    ''' <summary>
+    ''' Creates every counter afresh, so each Load starts from zero before the columns are written.
+    ''' </summary>
+    Private Sub InitializeCounters(ByRef key As String)
+        idCounter = New Counter(key, 0, "")
+        widthCounter = New Counter(key, 0, "")
+        heightCounter = New Counter(key, 0, "")
+        depthCounter = New Counter(key, 0, "")
+        weightCounter = New Counter(key, 0, "")
+        priceCounter = New Counter(key, 0, "")
+    End Sub
 End Class
 
 Partial Public Class SummaryRecord
@@ -150,4 +162,20 @@ Partial Public Class SummaryRecord
             Return durationCounter.GetValue()
         End Get
     End Property
+
+    ''' <summary>
+    ''' Creates every counter afresh, so each Load starts from zero before the columns are written.
+    ''' </summary>
+    Private Sub InitializeCounters(ByRef key As String)
+        codeCounter = New Counter(key, 0, "")
+        levelCounter = New Counter(key, 0, "")
+        powerCounter = New Counter(key, 0, "")
+        defenseCounter = New Counter(key, 0, "")
+        speedCounter = New Counter(key, 0, "")
+        luckCounter = New Counter(key, 0, "")
+        costCounter = New Counter(key, 0, "")
+        rangeCounter = New Counter(key, 0, "")
+        cooldownCounter = New Counter(key, 0, "")
+        durationCounter = New Counter(key, 0, "")
+    End Sub
 End Class

@@ -851,4 +851,39 @@ Partial Public Class TownPanel
     Private Sub OnItemHover(index As Integer) Handles MyBase.ItemHover
     End Sub
 
+    '================================================================================
+    ' 画面描画
+    '================================================================================
+
+    ''' <summary>
+    ''' Draws the screen after Reset: the background with the title and the status bar, then the
+    ''' ten page buttons over it (each copies the background under itself first).
+    ''' </summary>
+    Private Sub cvn()
+        Dim titleWidth As Integer = 400
+        Dim titleLeft As Integer = (1280 - titleWidth) \ 2
+        Dim titleTop As Integer = 10
+
+        Using g As Graphics = RenderBackground(True, 0)
+            SceneRenderer.DrawIconSized(g, "calcmsg", titleLeft, titleTop, titleWidth, 50)
+            GraphicsHelper.ww(g, SceneRenderer.Guilds.ActionTypeText(TextCatalog.ActionType.Info), Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+
+            SceneRenderer.DrawStatusBar(g)
+        End Using
+
+        RefreshButtons()
+
+        For i As Integer = 0 To Me._pageButtons.Count - 1
+            With Me._pageButtons(i)
+                Using g As Graphics = Graphics.FromImage(.Image)
+                    g.DrawImage(Me.Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
+                    g.DrawImage(SceneRenderer.Images.mv("button"), 0, 0, New Rectangle(0, 0, ButtonWidth, 50), GraphicsUnit.Pixel)
+                    GraphicsHelper.ww(g, Me._pageNames(i), Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
+                End Using
+                .Refresh()
+                .Visible = True
+            End With
+        Next
+    End Sub
+
 End Class

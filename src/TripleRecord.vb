@@ -55,4 +55,13 @@ Partial Public Class TripleRecord
         If UBound(配列) >= 1 Then bst.ys(CInt(配列(1)))
         If UBound(配列) >= 2 Then bsu.ys(CInt(配列(2)))
     End Sub
+
+    ''' <summary>
+    ''' Creates the three counters at 0; both constructors call it first.
+    ''' </summary>
+    Private Sub btb(ByRef 参照struct As String)
+        bss = New Counter(参照struct, 0)
+        bst = New Counter(参照struct, 0)
+        bsu = New Counter(参照struct, 0)
+    End Sub
 End Class

@@ -123,6 +123,15 @@ Partial Public Class VolumePanel
 		SceneRenderer.Staff("se") = value
 		SceneRenderer.Rooms.eob = value
 	End Sub
+	''' <summary>
+	''' Joined to cBGM.ValueChanged by AddHandler in New. Like the SE slider, each change is saved
+	''' to the settings and applied to the music volume at once (Rooms.fso, as MainForm sets it).
+	''' </summary>
+	Private Sub cBGM_ValueChanged(ByRef value As Integer)
+		lblBgm.Text = CStr(value)
+		SceneRenderer.Staff("bgm") = value
+		SceneRenderer.Rooms.fso = value
+	End Sub
 	Private Sub PlayTestSound() Handles cPlay.Click
 		SceneRenderer.Rooms.qa("お金")
 	End Sub

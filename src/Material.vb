@@ -1,0 +1,68 @@
+''' <summary>
+''' Two values; Hotel matches Value2 against the preferences in a guest's slots.
+''' Data file part 18 (SaveManager.LoadAnimations), one record a line, 3 columns separated by ',':
+''' Id,Value1,Value2
+''' </summary>
+Public Class Material
+
+    ''' <summary>
+    ''' Record id, the collection key.
+    ''' </summary>
+    Private idCounter As Counter
+    Private value1Counter As Counter
+    ''' <summary>
+    ''' Value compared with a guest slot (gji).
+    ''' </summary>
+    Private value2Counter As Counter
+
+    ''' <summary>
+    ''' Every field starts at 0, so the default record that SaveManager's Find
+    ''' methods return for an unknown id reads as zero.
+    ''' </summary>
+    Public Sub New()
+        Dim key As String = "体験版　王国裏街道の宿場街"
+        InitializeCounters(key)
+    End Sub
+
+    ''' <summary>
+    ''' Columns are positional, 0 to 2 in the order above. A line with fewer columns throws
+    ''' IndexOutOfRangeException, extra columns are ignored, and CInt throws on a number column
+    ''' that is not numeric.
+    ''' </summary>
+    Public Sub Load(ByVal line As String)
+        Dim key As String = "体験版　王国裏街道の宿場街"
+        InitializeCounters(key)
+        Dim parts() As String = line.Split(","c)
+        idCounter.SetValue(CInt(parts(0)))
+        value1Counter.SetValue(CInt(parts(1)))
+        value2Counter.SetValue(CInt(parts(2)))
+    End Sub
+    Public ReadOnly Property Id As Integer
+        Get
+            Return idCounter.GetValue()
+        End Get
+    End Property
+    Public ReadOnly Property Value1 As Integer
+        Get
+            Return value1Counter.GetValue()
+        End Get
+    End Property
+    Public ReadOnly Property Value2 As Integer
+        Get
+            Return value2Counter.GetValue()
+        End Get
+    End Property
+
+    Private Sub InitializeCounters(ByRef key As String)
+        idCounter = New Counter(key, 0, "")
+        value1Counter = New Counter(key, 0, "")
+        value2Counter = New Counter(key, 0, "")
+    End Sub
+
+    ' Names the callers use (declaration order, see NOTES.md)
+    Public ReadOnly Property gji As Integer
+        Get
+            Return Value2
+        End Get
+    End Property
+End Class

@@ -1,0 +1,93 @@
+''' <summary>
+''' A city speciality: which ingredient a city (friend) supplies once its workshop is allowed.
+''' Data file part 2 (SaveManager.LoadSkills), one record a line, 4 columns separated by ',':
+''' Id,Value1,Value2,Value3
+''' </summary>
+Public Class SkillRecord
+    Inherits he
+
+    ''' <summary>
+    ''' Record id, the collection key.
+    ''' </summary>
+    Private idCounter As Counter
+    ''' <summary>
+    ''' Id of the city (friend) the speciality belongs to (he.gmi).
+    ''' </summary>
+    Private value1Counter As Counter
+    ''' <summary>
+    ''' Slot of the speciality within its city, from 1 (he.gmj).
+    ''' </summary>
+    Private value2Counter As Counter
+    ''' <summary>
+    ''' The ingredient, a TextCatalog.Ingredient value (he.gmk).
+    ''' </summary>
+    Private value3Counter As Counter
+
+    ''' <summary>
+    ''' Every field starts at 0, so the default record that SaveManager's Find
+    ''' methods return for an unknown id reads as zero.
+    ''' </summary>
+    Public Sub New()
+        Dim key As String = "体験版　王国裏街道の宿場街"
+        InitializeCounters(key)
+    End Sub
+
+    ''' <summary>
+    ''' Columns are positional, 0 to 3 in the order above. A line with fewer columns throws
+    ''' IndexOutOfRangeException, extra columns are ignored, and CInt throws on a number column
+    ''' that is not numeric.
+    ''' </summary>
+    Public Sub Load(ByVal line As String)
+        Dim key As String = "体験版　王国裏街道の宿場街"
+        InitializeCounters(key)
+        Dim parts() As String = line.Split(","c)
+        idCounter.SetValue(CInt(parts(0)))
+        value1Counter.SetValue(CInt(parts(1)))
+        value2Counter.SetValue(CInt(parts(2)))
+        value3Counter.SetValue(CInt(parts(3)))
+    End Sub
+    Public ReadOnly Property Id As Integer
+        Get
+            Return idCounter.GetValue()
+        End Get
+    End Property
+    Public ReadOnly Property Value1 As Integer
+        Get
+            Return value1Counter.GetValue()
+        End Get
+    End Property
+    Public ReadOnly Property Value2 As Integer
+        Get
+            Return value2Counter.GetValue()
+        End Get
+    End Property
+    Public ReadOnly Property Value3 As Integer
+        Get
+            Return value3Counter.GetValue()
+        End Get
+    End Property
+
+    Private Sub InitializeCounters(ByRef key As String)
+        idCounter = New Counter(key, 0, "")
+        value1Counter = New Counter(key, 0, "")
+        value2Counter = New Counter(key, 0, "")
+        value3Counter = New Counter(key, 0, "")
+    End Sub
+
+    ' The names he declares (callers walk this section's collection as he)
+    Public Overrides ReadOnly Property gmi As Integer
+        Get
+            Return Value1
+        End Get
+    End Property
+    Public Overrides ReadOnly Property gmj As Integer
+        Get
+            Return Value2
+        End Get
+    End Property
+    Public Overrides ReadOnly Property gmk As Integer
+        Get
+            Return Value3
+        End Get
+    End Property
+End Class

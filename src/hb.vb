@@ -1,0 +1,14 @@
+''' <summary>
+''' A record of the data file's last section (SaveManager.LoadRanks, collection dxw) as CityState
+''' names it: a hire. SaveManager creates these as RankRecord, which inherits hb and supplies the
+''' value from its Id.
+''' </summary>
+Public MustInherit Class hb
+
+    ''' <summary>
+    ''' Id of the hire; CityState.GetAvailableHires also uses it as the milestone id and as the id
+    ''' of its 雇用取得 requirements.
+    ''' </summary>
+    Public MustOverride ReadOnly Property glr As Integer
+
+End Class
