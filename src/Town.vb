@@ -2376,7 +2376,7 @@ Public Class Town
         cost = GetResearchCost(id)
 
         Dim actionCost As Integer
-        actionCost = SceneRenderer.Finance.CalculateActionCost(TextCatalog.ActionType.Research, CountCompletedResearch(), 0, 0, 0)
+        actionCost = SceneRenderer.Finance.CalculateActionCost(TextCatalog.ActionType.CookwarePurchase, CountCompletedResearch(), 0, 0, 0)
 
         If SceneRenderer.Finance.Gold >= cost AndAlso SceneRenderer.Finance.ActionPoints >= actionCost Then
 
