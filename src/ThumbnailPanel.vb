@@ -40,7 +40,12 @@ Partial Public Class ThumbnailPanel
         Dim tier As Integer = CInt(DirectCast(sender, PictureBox).Tag)
         Dim tx = ""
         If SceneRenderer.ImageResolver.dqd(_currentPart, CType(tier, TextCatalog.ServiceTier), tx) Then
-            ShowDialog("", False, Nothing)
+            ' tx is CanUpgradeZone's question: on yes the tier is raised and paid, and the turn ends.
+            If ShowDialog(tx, True, Nothing) = DialogResult.OK Then
+                SceneRenderer.Rooms.qa("建設")
+                SceneRenderer.Facilities.UpgradeZone(_currentPart, CType(tier, TextCatalog.ServiceTier))
+                HideAndConfirm()
+            End If
         Else
             ShowDialog(tx, False, Nothing)
         End If

@@ -1,0 +1,191 @@
+' The 改築 and 改装 jobs (issue 11): rooms of a floor, a new floor, renovation tiers, backyard expansion and room prices.
+Imports System.Reflection
+
+Public Class BuildJobTests
+    Private Shared ReadOnly Property F As CityState
+        Get
+            Return SceneRenderer.Finance
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property H As Hotel
+        Get
+            Return SceneRenderer.Facilities
+        End Get
+    End Property
+
+    ''' <summary>The control the main screen (or owner) keeps in this field.</summary>
+    Private Shared Function Panel(ByVal name As String, Optional ByVal owner As Object = Nothing) As Control
+        Return CType(TestGame.Field(If(owner, TestGame.Main), name), Control)
+    End Function
+
+    Private Shared Function Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object()) As Object
+        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+        Dim type = owner.GetType()
+        While type.GetMethod(method, flags) Is Nothing
+            type = type.BaseType
+        End While
+        Return type.GetMethod(method, flags).Invoke(owner, args)
+    End Function
+
+    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
+    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        If Not target.Enabled Then Return
+        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Run(target, name, New MouseEventArgs(button, 1, x, y, 0))
+        Next
+    End Sub
+
+    ''' <summary>The main screen's menu, then the submenu entry of this action number.</summary>
+    Private Shared Sub Choose(ByVal menu As Integer, ByVal action As Integer)
+        Run(TestGame.Main, "mouseclickSub", menu)
+        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Microsoft.VisualBasic.Collection)
+        Dim index = offered.Cast(Of ListItem)().ToList().FindIndex(Function(i) CInt(i.uo(0)) = action) + 1
+        Assert.True(index > 0, "action " & action & " not offered")
+        Run(TestGame.Main, "plSubMenu_MouseClick", index, True)
+    End Sub
+
+    ''' <summary>Runs the action; gold and mana as the day's settlement opens, Nothing if it does not.</summary>
+    Private Shared Function Settled(ByVal act As Action) As Integer()
+        Dim report = Panel("fResult"), seen As Integer() = Nothing
+        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}
+        AddHandler report.VisibleChanged, look
+        act()
+        RemoveHandler report.VisibleChanged, look
+        Return seen
+    End Function
+
+    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen).</summary>
+    Private Shared Sub BackToMain()
+        For Each scene As Integer In F.dgl()
+            F.dgj(scene)
+        Next
+        Click(Panel("fResult"), 600, 300, MouseButtons.Right)
+        AssertMainScreen()
+    End Sub
+
+    Private Shared Sub AssertMainScreen()
+        Assert.False(Panel("fResult").Visible)
+        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
+    End Sub
+
+    ''' <summary>A new game with the 改築 (33) and 裏庭 (16) menus open.</summary>
+    Private Shared Sub NewGame()
+        If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
+        TestGame.NewGame()
+        F.dgj(33)
+        F.dgj(16)
+    End Sub
+
+    ''' <summary>改築→1F, a click on the room at (x, y), then this design (1000 = 解体) from the designs offered.</summary>
+    Private Shared Function Rebuild(ByVal x As Integer, ByVal y As Integer, ByVal design As Integer, ParamArray offered As Integer()) As Control
+        Choose(0, 101)
+        Dim screen = Panel("fRebuild"), grid = CType(Panel("Menu", screen), SelectableGrid)
+        Click(screen, x, y)
+        Assert.All(offered, Sub(d) Assert.True(grid.IndexOfItem(d) > 0, "design " & d & " not offered"))
+        Run(screen, "Menu_SelectionChanged", grid.IndexOfItem(design), True)
+        Return screen
+    End Function
+
+    <Fact>
+    Public Sub RebuildingARoomPaysItsPriceAndManaThenEndsTheDay()
+        NewGame()
+        Dim price = SceneRenderer.Cities.dxx(1).Power, mana = F.dha(TextCatalog.ActionType.Rebuild, 1), gold = F.gcs, energy = F.gcu
+        Dim screen = Rebuild(840, 200, 1, 1)   ' room 106, empty
+        Assert.Equal({gold - price, energy - mana}, Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10)))
+        Assert.Equal(1, H.FindCellAt(1, 6).Stamina)
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub ARebuildWithoutTheManaOrTheDiningHallCannotRun()
+        NewGame()
+        F.Energy = F.dha(TextCatalog.ActionType.Rebuild, 1) - 1
+        Dim screen = Rebuild(440, 290, 1000, 1000, 1)   ' room 102: 解体 or a plain room
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        F.Energy = 30
+        Rebuild(440, 200, 1000, 1000, 1)   ' room 101, the 1F dining hall
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Click(Panel("BackButton", screen), 10, 10)
+        Assert.Equal({37, 1, 30}, {H.FindCellAt(1, 1).Stamina, H.FindCellAt(1, 2).Stamina, F.gcu})
+        AssertMainScreen()
+    End Sub
+
+    <Fact>
+    Public Sub AddingAFloorAsksThenPaysAndEndsTheDayOrSaysWhyNot()
+        NewGame()
+        Dim mana = F.dha(TextCatalog.ActionType.BuildFloor, 1), gold = F.gcs, energy = F.gcu, why = ""
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal({gold - 1 * 1 * 5000, energy - mana}, Settled(Sub() Choose(0, 1)))
+        Assert.Equal({2, 10}, {H.gdm, H.dnn(2).Count})
+        BackToMain()
+        F.Energy = F.dha(TextCatalog.ActionType.BuildFloor, 2) - 1
+        gold = F.gcs
+        Assert.False(H.dnd(why))
+        Assert.Contains("マナが足りません", why)
+        Assert.Null(Settled(Sub() Choose(0, 1)))
+        Assert.Equal({2, gold}, {H.gdm, F.gcs})
+        AssertMainScreen()
+    End Sub
+
+    <Fact>
+    Public Sub RenovatingATierAsksThenPaysAndEndsTheDay()
+        NewGame()
+        Dim gold = F.gcs, energy = F.gcu, money = 0, mana = 0, durability = 0
+        H.GetUpgradeCost(TextCatalog.InnPart.Gate, TextCatalog.ServiceTier.Durability, money, mana, durability)
+        Choose(1, 4)
+        Dim tiers = CType(TestGame.Field(Panel("fRenovation"), "_pictureBoxes"), PictureBox())
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal({gold - money, energy - mana}, Settled(Sub() Click(tiers(3), 10, 10)))
+        Assert.Equal(1, H.GetZoneStat(TextCatalog.InnPart.Gate, TextCatalog.ServiceTier.Durability))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub ARenovationRefusedOrDeclinedChangesNothing()
+        NewGame()
+        Choose(1, 8)
+        Dim screen = Panel("fRenovation"), tiers = CType(TestGame.Field(screen, "_pictureBoxes"), PictureBox()), why = ""
+        Assert.False(H.dqd(TextCatalog.InnPart.Backyard, TextCatalog.ServiceTier.Lower, why))
+        Assert.Contains("耐久が足りません", why)
+        TestGame.Answer(DialogResult.OK, DialogResult.Cancel)
+        Assert.Null(Settled(Sub()
+                                Click(tiers(2), 10, 10)   ' 下流: needs durability 2
+                                Click(tiers(3), 10, 10)   ' 耐久: declined
+                            End Sub))
+        Assert.Equal({0, 0, 8000, 30}, {H.GetZoneStat(TextCatalog.InnPart.Backyard, TextCatalog.ServiceTier.Lower),
+                     H.GetZoneStat(TextCatalog.InnPart.Backyard, TextCatalog.ServiceTier.Durability), F.gcs, F.gcu})
+        Assert.True(screen.Visible)
+        Click(Panel("BackButton", screen), 10, 10)
+        AssertMainScreen()
+    End Sub
+
+    <Fact>
+    Public Sub ExpandingTheBackyardAsksThenPaysAndEndsTheDayOrSaysWhyNot()
+        NewGame()
+        Dim plots = H.dmj(), mana = F.dha(TextCatalog.ActionType.ExpandGarden, plots), gold = F.gcs, energy = F.gcu
+        Dim price = CInt((plots + 1) ^ 2 * 500 + SceneRenderer.GetCityLevel() ^ 2 * 1000)
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal({gold - price, energy - mana}, Settled(Sub() Choose(2, 2)))
+        Assert.Equal(plots + 1, H.dmj())
+        BackToMain()
+        F.Gold = 0
+        TestGame.Answer(DialogResult.OK)
+        Assert.Null(Settled(Sub() Choose(2, 2)))
+        Assert.Equal({plots + 1, 0}, {H.dmj(), F.gcs})
+        AssertMainScreen()
+    End Sub
+
+    <Fact>
+    Public Sub ChangingThePriceKeepsTheLevelWithoutEndingTheDay()
+        NewGame()
+        Dim day = F.gct
+        Choose(6, 38)
+        Dim screen = Panel("fChangePrice"), levels = CType(TestGame.Field(screen, "_priceButtons"), PictureBox())
+        Assert.Equal(6, levels.Length)
+        Assert.Null(Settled(Sub() Click(levels(3), 10, 10)))   ' 高い
+        Assert.Equal({4, day}, {H.gdq, F.gct})
+        Assert.False(screen.Visible)
+        AssertMainScreen()
+    End Sub
+End Class
