@@ -242,8 +242,8 @@ Module SceneRenderer
         Dim index As Integer = 0
         For Each plot As ItemStatSet In plots
             With plot
-                Dim x As Integer = BackyardLeft + index Mod 5 * (TileSize + TileGapX)
-                Dim y As Integer = 80 + index \ 5 * (TileSize + TileGapY)
+                Dim x As Integer = BackyardLeft + (index Mod 5) * (TileSize + TileGapX)
+                Dim y As Integer = 80 + (index \ 5) * (TileSize + TileGapY)
                 ' SecondValue picks the tile image with two digits, so 3 gives "by03".
                 canvas.DrawImage(Images.GetBitmap("by" + .SecondValue.ToString("00")), x, y, New Rectangle(0, 0, TileSize, TileSize), GraphicsUnit.Pixel)
                 If .FifthValue > 0 Then
@@ -336,8 +336,8 @@ Module SceneRenderer
         Dim building As ItemStatSet
         Cities.EnemyCollection()
         For Each building In buildingList
-            Dim x As Integer = 240 + index Mod 6 * 170
-            Dim y As Integer = 60 + index \ 6 * 165
+            Dim x As Integer = 240 + (index Mod 6) * 170
+            Dim y As Integer = 60 + (index \ 6) * 165
             Dim shop As TitledCounter = Cities.FindShop(building.SecondValue)
             ' The shop's Label serves both as image key and as caption.
             canvas.DrawImage(Images.GetBitmap(shop.Label), x, y, New Rectangle(0, 0, TileSize, TileSize), GraphicsUnit.Pixel)
@@ -381,8 +381,8 @@ Module SceneRenderer
         Dim index As Integer = 0
         For Each lot As ExtendedStatSet In lots
             With lot
-                Dim x As Integer = 240 + index Mod 3 * 330
-                Dim y As Integer = 50 + index \ 3 * 145
+                Dim x As Integer = 240 + (index Mod 3) * 330
+                Dim y As Integer = 50 + (index \ 3) * 145
                 wl(canvas, New Point(x, y), New Size(320, 135), Color.Black, 50)
                 ' Image keys combine two lot stats each, so SecondStat 2 and ThirdStat 1 give
                 ' "storetile2_1". The store image is drawn after the tile so it lies on top, and
@@ -423,12 +423,12 @@ Module SceneRenderer
                     Dim values() As Integer = {guild.SecondValue, guild.ThirdValue, lot.SeventhStat, guild.SpecialValue}
                     rowY = 45 + y
                     For i As Integer = 0 To labels.Count - 1
-                        DrawIconRegion(canvas, labels(i), x + i Mod 4 * (innerWidth \ 4), rowY, 20, 30)
-                        wx(canvas, values(i), Fonts.Meiryo12, New RectangleF(x + 20 + i Mod 4 * (innerWidth \ 4), rowY + 5, 200, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                        DrawIconRegion(canvas, labels(i), x + (i Mod 4) * (innerWidth \ 4), rowY, 20, 30)
+                        wx(canvas, values(i), Fonts.Meiryo12, New RectangleF(x + 20 + (i Mod 4) * (innerWidth \ 4), rowY + 5, 200, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     Next
                     ' guild(0) to guild(5) pair with icons ss0 to ss5.
                     For i As Integer = 0 To 5
-                        Dim statX As Integer = x + i Mod 6 * 42
+                        Dim statX As Integer = x + (i Mod 6) * 42
                         Dim statY As Integer = rowY + 25
                         DrawIconRegion(canvas, "ss" + CStr(i), statX, statY, 20, 30)
                         wx(canvas, guild(i), Fonts.Meiryo12, New RectangleF(statX + 18, statY + 5, 40, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -439,7 +439,7 @@ Module SceneRenderer
                     rowY = rowY + 45
 
                     For i As Integer = 0 To rewardLabels.Count - 1
-                        columnX = x + i Mod 3 * (innerWidth \ 3)
+                        columnX = x + (i Mod 3) * (innerWidth \ 3)
                         DrawIconRegion(canvas, rewardLabels(i), columnX, rowY, 20, 30)
                         wx(canvas, rewardValues(i), Fonts.Meiryo12, New Rectangle(columnX + 20, rowY + 5, innerWidth \ 2, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     Next
