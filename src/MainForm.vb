@@ -135,6 +135,17 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
+    ''' The main screen's Closed (タイトルへ in the save list, the bankrupt inn's タイトルへ戻る, the
+    ''' trial's last day in TavernScreen.updateMes): the game ends and the title comes back.
+    ''' </summary>
+    Private Sub cMain_Closed() Handles cMain.Closed
+        fTitle.SetVolumes(SceneRenderer.Staff("bgm"), SceneRenderer.Staff("se"))
+        fTitle.Visible = True
+        fTitle.BringToFront()
+        fTitle.feg()
+    End Sub
+
+    ''' <summary>
     ''' Both the stored setting, which is saved at exit, and the live volume are updated.
     ''' </summary>
     Private Sub fTitle_BgmVolumeChanged(ByVal xiValue As Integer) Handles fTitle.gne

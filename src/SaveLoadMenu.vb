@@ -31,10 +31,12 @@ Public Class SaveLoadMenu
     Private Const iconY As Integer = 70
 
     Private clCards As New Collection
-    Private Sub LoadOne(Index As String)
+    Private Function LoadOne(Index As String) As Boolean
         'データを読み込む
         Dim sPath As String = Application.StartupPath & "\Save\psbk_" & Index & ".sav"
         Dim bFile() As Byte = SceneRenderer.Players.lj(sPath)
+        ' A file cut short at or before the end of its header has no body: nothing is loaded.
+        If bFile.Length <= 480 Then Return False
         ' Each save file holds a 480-byte summary header followed by the encrypted body, so the
         ' body starts at offset 480.
         Dim bData(bFile.Length - 480 - 1) As Byte
@@ -50,8 +52,10 @@ Public Class SaveLoadMenu
             SceneRenderer.Facilities.dla(sParts(1))
             SceneRenderer.Progress.dsf(sParts(2))
             SceneRenderer.Finance.dgu()
+            Return True
         End If
-    End Sub
+        Return False
+    End Function
     Private Sub SaveOne(Index As String)
         'データを保存
         Dim sPath As String = Application.StartupPath & "\Save\psbk_" & Index & ".sav"
@@ -359,9 +363,13 @@ Public Class SaveLoadMenu
                     ' The panel is disabled before loading. Loaded is raised only after LoadOne
                     ' has returned.
                     Disp.Enabled = False
-                    LoadOne(nSelected)
-                    RaiseEvent Loaded()
-                    Disp.Visible = False
+                    If LoadOne(nSelected) Then
+                        RaiseEvent Loaded()
+                        Disp.Visible = False
+                    Else
+                        ' A damaged save loads nothing: the list stays, and the game is as it was.
+                        Disp.Enabled = True
+                    End If
                 End If
             End If
         End If

@@ -89,7 +89,7 @@ Partial Public Class VolumePanel
 		lblBgm = New Label
 		With lblBgm
 			.Location = New Point(300 + offsetX, 50 + offsetY)
-			.Size = New Size(50, 20)
+			.Size = New Size(50, 25)
 			.Font = Fonts.Meiryo14Regular
 			.TextAlign = ContentAlignment.TopCenter
 			.BackColor = Color.Transparent
@@ -102,7 +102,7 @@ Partial Public Class VolumePanel
 		lblSe = New Label
 		With lblSe
 			.Location = New Point(300 + offsetX, 100 + offsetY)
-			.Size = New Size(50, 20)
+			.Size = New Size(50, 25)
 			.Font = Fonts.Meiryo14Regular
 			.TextAlign = ContentAlignment.TopCenter
 			.BackColor = Color.Transparent

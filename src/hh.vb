@@ -70,6 +70,13 @@ Public Class hh
         If _skipFade Then ShowMenu() Else _fadeTimer.Start()
     End Sub
 
+    ''' <summary>The volumes the menu shows, when the title comes back after a game changed them.</summary>
+    Public Sub SetVolumes(ByVal bgm As Integer, ByVal se As Integer)
+        _bgm = bgm
+        _se = se
+        ShowVolumes()
+    End Sub
+
     Private Sub FadeTick(ByVal sender As Object, ByVal e As EventArgs) Handles _fadeTimer.Tick
         _fade = Math.Max(0, _fade - 15)
         Redraw()
