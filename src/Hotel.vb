@@ -1108,6 +1108,8 @@ Public Class Hotel
             End If
             member = Nothing
         Next
+        ' The day's new stock of アイテム→購入 (nothing else restocks the pantry).
+        RefreshPantry()
     End Sub
     Public Function ChooseMenuDish(ByVal menu As Collection) As Integer
         Dim chosen As Integer = 0

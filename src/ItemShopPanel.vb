@@ -675,7 +675,10 @@ Partial Public Class ItemShopPanel
         Select Case pType
             Case TextCatalog.ActionType.Renkin
 
+                ''選択されたアイテムを錬金
+                SceneRenderer.Facilities.CraftItem(pgSelectItemId, pgReNum)
                 MyBase.ShowDialog("", False, Nothing)
+                Call HideAndConfirm()
 
             Case TextCatalog.ActionType.Buy
 

@@ -36,7 +36,7 @@ Partial Public Class ShopPanel
                     For Each store As ExtendedStatSet In storeList
                         With store
                             x = 250 + 200 * (index Mod 4)
-                            y = 120 + index \ 4 * 140
+                            y = 120 + (index \ 4) * 140
                             GraphicsHelper.wl(g, New Point(x, y), New Size(180, 120), Color.Black, 50)
                             Dim Text As String = SceneRenderer.Progress.dto(store)
                             GraphicsHelper.wx(g, Text, Fonts.Meiryo12, New RectangleF(x, y, 120, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)

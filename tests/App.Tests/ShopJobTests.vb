@@ -1,0 +1,280 @@
+' The 店舗 and アイテム jobs (issue 13): lots, store contracts and guidance, item sale, research, alchemy, purchase and medicine.
+Imports System.Reflection
+
+Public Class ShopJobTests
+    Private Shared ReadOnly Property F As CityState
+        Get
+            Return SceneRenderer.Finance
+        End Get
+    End Property
+
+    Private Shared Function Panel(ByVal name As String) As Control
+        Return CType(TestGame.Field(TestGame.Main, name), Control)
+    End Function
+
+    Private Shared Sub Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object())
+        Dim type = owner.GetType(), flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+        While type.GetMethod(method, flags) Is Nothing
+            type = type.BaseType
+        End While
+        type.GetMethod(method, flags).Invoke(owner, args)
+    End Sub
+
+    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
+    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        If Not target.Enabled Then Return
+        Dim e As New MouseEventArgs(button, 1, x, y, 0)
+        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Run(target, name, e)
+        Next
+    End Sub
+
+    ''' <summary>The main screen's menu, then the submenu entry of this action number.</summary>
+    Private Shared Sub Choose(ByVal menu As Integer, ByVal action As Integer)
+        Run(TestGame.Main, "mouseclickSub", menu)
+        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Microsoft.VisualBasic.Collection)
+        Dim index = offered.Cast(Of ListItem)().ToList().FindIndex(Function(i) CInt(i.uo(0)) = action) + 1
+        Assert.True(index > 0, "action " & action & " not offered")
+        Run(TestGame.Main, "plSubMenu_MouseClick", index, True)
+    End Sub
+
+    ''' <summary>Clicks the screen's execute button; returns gold, mana and what read gives as the day's settlement opens (Nothing if it does not).</summary>
+    Private Shared Function Settled(ByVal screen As Control, Optional ByVal read As Func(Of Integer()) = Nothing) As Integer()
+        Dim report = Panel("fResult"), seen As Integer() = Nothing
+        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}.Concat(If(read Is Nothing, {}, read())).ToArray()
+        AddHandler report.VisibleChanged, look
+        Click(CType(TestGame.Field(screen, "ExecuteButton"), Control), 10, 10)
+        RemoveHandler report.VisibleChanged, look
+        Return seen
+    End Function
+
+    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen) and checks the main screen.</summary>
+    Private Shared Sub BackToMain()
+        CloseReport()
+        Assert.False(Panel("fResult").Visible)
+        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
+    End Sub
+
+    Private Shared Sub CloseReport()
+        For Each scene As Integer In F.dgl()
+            F.dgj(scene)
+        Next
+        Click(Panel("fResult"), 600, 300, MouseButtons.Right)
+    End Sub
+
+    ''' <summary>The quantity keypad of this screen answers the next question with n.</summary>
+    Private Shared Function Keyed(ByVal screen As Control, ByVal n As Integer) As Timer
+        Dim keypad = TestGame.Field(screen, "Panel")
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   If Not CBool(TestGame.Field(keypad, "isOpen")) Then Return
+                                   TestGame.SetField(keypad, "currentValue", n)
+                                   TestGame.SetField(keypad, "confirmed", True)
+                                   TestGame.SetField(keypad, "isOpen", False)
+                                   timer.Stop()
+                               End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    Private Shared Sub NewGame()
+        If Panel("fResult").Visible Then CloseReport()
+        TestGame.NewGame()
+        F.dgj(10)
+        F.Gold = 100000
+        F.Energy = 500
+        F.MaxEnergy = 500
+    End Sub
+
+    ''' <summary>Backyard plots with these halls built (1 research hall, 2 alchemy hall), as 裏庭→拡張 and 設置 do.</summary>
+    Private Shared Sub Build(ParamArray halls As Integer())
+        For Each hall In halls
+            SceneRenderer.Facilities.dmh()
+            SceneRenderer.Facilities.BuildRoom(SceneRenderer.Facilities.dmj(), hall)
+        Next
+    End Sub
+
+    ''' <summary>The item screen's choice of this item, with n typed into the keypad where it asks.</summary>
+    Private Shared Function Pick(ByVal item As Integer, Optional ByVal n As Integer = 0) As Control
+        Dim shop = Panel("fItem"), grid = CType(TestGame.Field(shop, "Menu"), SelectableGrid)
+        Assert.True(grid.IndexOfItem(item) > 0, "item " & item & " not offered")
+        Dim keypad = If(n > 0, Keyed(shop, n), New Timer)
+        Run(shop, "jpHomeMainButtonFunc", grid.IndexOfItem(item), True)
+        keypad.Stop()
+        Return shop
+    End Function
+
+    <Fact>
+    Public Sub BuyingALotPaysItsPriceAndManaThenEndsTheDay()
+        NewGame()
+        Dim town = SceneRenderer.Progress, lot = CType(town.dtj()(1), ExtendedStatSet)
+        Dim address = town.dto(lot), price = town.dtn(lot), mana = F.dha(TextCatalog.ActionType.ShopPurchase, 0)
+        Dim gold = F.gcs, energy = F.gcu, offered = town.dtj().Count
+        Choose(3, 11)
+        Dim shop = Panel("fStore")
+        Click(shop, 460, 130)
+        Assert.Equal({gold - price, energy - mana}, Settled(shop))
+        Assert.Equal(address, town.dto(CType(town.GetLots()(1), ExtendedStatSet)))
+        Assert.Equal(offered - 1, town.dtj().Count)
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub SellingALotBringsHalfItsPrice()
+        NewGame()
+        Dim town = SceneRenderer.Progress
+        town.dtl(1)
+        town.dtl(2)
+        Dim lot = CType(town.GetLots()(2), ExtendedStatSet)
+        Dim gold = F.gcs + town.dtn(lot, True), energy = F.gcu - F.dha(TextCatalog.ActionType.ShopSale, 2)
+        Choose(3, 37)
+        Dim shop = Panel("fStore")
+        Click(shop, 460, 130)
+        Assert.Equal({gold, energy}, Settled(shop))
+        Assert.Equal(1, town.LotCount())
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub ContractingAStorePutsItOnTheOwnedLotForItsPeriod()
+        NewGame()
+        Dim town = SceneRenderer.Progress
+        town.dtl(1)
+        town.AddGuild(1)
+        town.AddGuild(2)
+        Dim store = SceneRenderer.Cities.GetStore(2), lot = CType(town.GetLots()(1), ExtendedStatSet)
+        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Contract, store.EighthAttribute, store.SeventhAttribute)
+        Choose(3, 31)
+        Dim contract = Panel("fContract"), grid = CType(TestGame.Field(contract, "plBase"), SelectableGrid)
+        Run(contract, "plBase_ItemClicked", grid.IndexOfItem(2), True)
+        Assert.Equal({gold, energy, 2, town.dud(0)}, Settled(contract, Function() {lot.SixthStat, lot.SeventhStat}))
+        Assert.Equal({1}, town.GetApplicantStores().Cast(Of SkillSet)().Select(Function(g) g.FirstValue))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub GuidanceSpendsTheStoresExperienceOnItsAbilities()
+        NewGame()
+        Dim town = SceneRenderer.Progress
+        town.dtl(1)
+        town.AddGuild(3)
+        town.ContractStore(1, 3)
+        Dim guild = town.drp(3), store = SceneRenderer.Cities.GetStore(3)
+        guild.ThirdValue = 7
+        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute)
+        Choose(3, 9)
+        Dim contract = Panel("fContract"), grid = CType(TestGame.Field(contract, "plBase"), SelectableGrid)
+        Run(contract, "plBase_ItemClicked", grid.IndexOfItem(3), True)
+        Dim guidance = CType(TestGame.Field(contract, "fInstruction"), Control)
+        Dim buttons = CType(TestGame.Field(guidance, "_buttons"), PictureBox())
+        Click(buttons(4), 10, 10)
+        Click(buttons(4), 10, 10)
+        Click(buttons(4), 10, 10)
+        Assert.Equal({gold, energy, 2, 1}, Settled(guidance, Function() {guild(4), guild.ThirdValue}))
+        Assert.False(contract.Visible)
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub SellingItemsBringsTheirPrice()
+        NewGame()
+        Dim hotel = SceneRenderer.Facilities
+        hotel.dos(1, 5)
+        hotel.dos(4, 3)
+        Dim gold = F.gcs + 3 * SceneRenderer.Cities.dyk(1).gjr, energy = F.gcu - F.dha(TextCatalog.ActionType.Sell, 3)
+        Choose(5, 17)
+        Dim shop = Pick(1, 3)
+        Assert.Equal({gold, energy, 2, 3}, Settled(shop, Function() {hotel.dpd(1), hotel.dpd(4)}))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub ResearchUsesUpItemsTowardsKnowingThem()
+        NewGame()
+        Dim hotel = SceneRenderer.Facilities
+        Build(1)
+        hotel.dos(1, 5)
+        hotel.dos(4, 3)
+        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Research, 1, 2)
+        Choose(5, 18)
+        Dim shop = Pick(1, 2)
+        Assert.Equal({gold, energy, 3, 2}, Settled(shop, Function() {hotel.dpd(1), hotel.dju(1).Intellect}))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub AlchemyMakesAnItemFromItsMaterials()
+        NewGame()
+        Dim hotel = SceneRenderer.Facilities
+        Build(1, 2)
+        hotel.dos(1, 11)
+        hotel.dos(6, 5)
+        hotel.dpq(1, 5)
+        hotel.dpq(6, 3)
+        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Alchemy, 1, 2)
+        Choose(5, 19)
+        Dim shop = Pick(21, 2)
+        Assert.Equal({gold, energy, 2, 0, 0}, Settled(shop, Function() {hotel.dpd(21), hotel.dpd(1), hotel.dpd(6)}))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub BuyingFromTheDaysPantryStocksTheItem()
+        NewGame()
+        Dim hotel = SceneRenderer.Facilities
+        F.dgj(142)
+        Run(TestGame.Main, "musicMenuAct")
+        BackToMain()
+        Dim pantry = hotel.dpl(1), gold = F.gcs - 5 * SceneRenderer.Cities.dyk(1).gjr, energy = F.gcu - F.dha(TextCatalog.ActionType.Buy, 1)
+        Choose(5, 20)
+        Dim shop = Pick(1, 1)
+        Assert.Equal({gold, energy, 1, pantry - 1}, Settled(shop, Function() {hotel.dpd(1), hotel.dpl(1)}))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub AMedicineRestoresManaOnceADayWithoutEndingIt()
+        NewGame()
+        Dim hotel = SceneRenderer.Facilities
+        Build(1)
+        hotel.dos(1, 7)
+        hotel.dpq(1, 5)
+        F.Energy = 100
+        Choose(5, 30)
+        Dim shop = Pick(1)
+        Assert.Null(Settled(shop))
+        Assert.Equal({100 + SceneRenderer.Cities.dyk(1).gju, 1}, {F.gcu, hotel.dpd(1)})
+        Assert.True(F.gda)
+        Assert.False(shop.Visible)
+        Choose(5, 30)
+        Assert.False(shop.Visible)
+        Assert.Equal(1, hotel.dpd(1))
+    End Sub
+
+    <Fact>
+    Public Sub NothingToSellLeavesTheScreenWithoutAChoice()
+        NewGame()
+        Dim gold = F.gcs
+        Choose(5, 17)
+        Dim shop = Panel("fItem")
+        Assert.True(shop.Visible)
+        Assert.Null(Settled(shop))
+        Assert.Equal(gold, F.gcs)
+    End Sub
+
+    <Fact>
+    Public Sub ALotBeyondTheGoldIsRefusedAndNothingChanges()
+        NewGame()
+        Dim town = SceneRenderer.Progress
+        F.dde(F.gcs - town.dtn(CType(town.dtj()(0), ExtendedStatSet)) + 1)
+        Dim gold = F.gcs
+        Choose(3, 11)
+        Dim shop = Panel("fStore")
+        Click(shop, 260, 130)
+        Assert.False(CType(TestGame.Field(shop, "ExecuteButton"), OverlayPictureBox).Active)
+        Assert.Null(Settled(shop))
+        Assert.Equal(gold, F.gcs)
+        Assert.Equal(0, town.LotCount())
+        Assert.True(shop.Visible)
+    End Sub
+End Class
