@@ -1,0 +1,197 @@
+' The 仕事 jobs (任命, 指導, 従業員雇用, 会合, 提案) and 休息, with their refusals (issue 14).
+Imports System.Reflection
+Imports App.TextCatalog
+
+Public Class StaffJobTests
+    Private Shared ReadOnly Property F As CityState
+        Get
+            Return SceneRenderer.Finance
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property H As Hotel
+        Get
+            Return SceneRenderer.Facilities
+        End Get
+    End Property
+
+    Private Shared Function Panel(ByVal name As String, Optional ByVal owner As Object = Nothing) As Control
+        Return CType(TestGame.Field(If(owner, TestGame.Main), name), Control)
+    End Function
+
+    Private Shared Function Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object()) As Object
+        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+        Dim type = owner.GetType()
+        While type.GetMethod(method, flags) Is Nothing
+            type = type.BaseType
+        End While
+        Return type.GetMethod(method, flags).Invoke(owner, args)
+    End Function
+
+    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
+    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        If Not target.Enabled Then Return
+        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Run(target, name, New MouseEventArgs(button, 1, x, y, 0))
+        Next
+    End Sub
+
+    ''' <summary>仕事 (6) or 休息 (7) in the main menu, then the submenu entry of this action; the panel it opened.</summary>
+    Private Shared Function Choose(ByVal menu As Integer, ByVal action As ActionType) As Control
+        Run(TestGame.Main, "mouseclickSub", menu)
+        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Collection).Cast(Of ListItem)().Select(Function(i) CInt(i.uo(0))).ToList()
+        Assert.Contains(CInt(action), offered)
+        Run(TestGame.Main, "plSubMenu_MouseClick", offered.IndexOf(action) + 1, True)
+        Return Panel(If(action = ActionType.Meeting OrElse action = ActionType.Proposal, "fGuild", "fStaff"))
+    End Function
+
+    Private Shared Sub Pick(ByVal screen As Control, ByVal id As Integer)
+        Dim grid = CType(Panel("Menu", screen), SelectableGrid)
+        Assert.True(grid.IndexOfItem(id) > 0, id & " not offered")
+        Run(screen, "Menu_SelectionChanged", grid.IndexOfItem(id), True)
+    End Sub
+
+    ''' <summary>Runs the action; gold, mana (and the probe) as the day's settlement opens, Nothing if it does not.</summary>
+    Private Shared Function Settled(ByVal act As Action, Optional ByVal probe As Func(Of Integer) = Nothing) As Integer()
+        Dim report = Panel("fResult"), seen As Integer() = Nothing
+        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu, If(probe Is Nothing, 0, probe())}
+        AddHandler report.VisibleChanged, look
+        act()
+        RemoveHandler report.VisibleChanged, look
+        Return seen
+    End Function
+
+    Private Shared Function Execute(ByVal screen As Control, Optional ByVal probe As Func(Of Integer) = Nothing) As Integer()
+        Return Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10), probe)
+    End Function
+
+    ''' <summary>Closes the day's report (the day's scenes marked seen) and checks the main screen is back.</summary>
+    Private Shared Sub BackToMain()
+        For Each scene As Integer In F.dgl()
+            F.dgj(scene)
+        Next
+        If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
+        Assert.False(Panel("fResult").Visible)
+        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
+    End Sub
+
+    Private Shared Sub NewGame()
+        If Panel("fResult").Visible Then BackToMain()
+        TestGame.NewGame()
+    End Sub
+
+    <Fact>
+    Public Sub AppointingALeaderPaysManaAndEndsTheDay()
+        NewGame()
+        Dim screen = Choose(6, ActionType.Appoint), mana = F.dha(ActionType.Appoint, H.dqs())
+        Click(CType(TestGame.Field(screen, "_leaderButtons"), PictureBox())(1), 10, 10)   ' 接客リーダー
+        Assert.True(CType(Panel("Menu", screen), SelectableGrid).IndexOfItem(1) > 0)
+        Pick(screen, 2)
+        Assert.Equal({8000, 30 - mana, 2}, Execute(screen, Function() H(1)))
+        Assert.Equal(0, H(0))
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub TrainingAMemberPaysManaGainsExperienceAndEndsTheDay()
+        NewGame()
+        Dim screen = Choose(6, ActionType.Training), member = H.djy(2)
+        Click(Panel("cTeaching", screen), 10, 10)
+        Pick(screen, 1)   ' 接客
+        Click(screen, 400, 180)   ' ティア
+        Dim mana = F.dha(ActionType.Training, 1, member(1))
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal({8000, 30 - mana, 60 + 3 * 4}, Execute(screen, Function() member.ReadSlot(1)))   ' aptitude 3
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub HiringAnApplicantPaysManaAndEndsTheDay()
+        NewGame()
+        F.Gold = 20000
+        H.dmh()
+        F.Energy = 30
+        H.BuildRoom(1, CInt(BuildingWing.StaffDorm))
+        Assert.True(H.dmk(BuildingWing.StaffDorm))
+        H.HireStaff(3)
+        H.HireStaff(4)
+        F.Energy = 30
+        Dim screen = Choose(6, ActionType.StaffHire), gold = F.gcs, mana = F.dha(ActionType.StaffHire, 2)
+        Click(screen, 400, 180)   ' the second applicant
+        Assert.Equal({gold, 30 - mana, 3}, Execute(screen, Function() H.dqs()))
+        Assert.Equal({True, False}, {H.dqj(4), H.dqj(3)})
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub StaffJobsRefusedForManaRoomOrSilenceChangeNothing()
+        NewGame()
+        F.Energy = 10
+        Dim screen = Choose(6, ActionType.Training)
+        Click(Panel("cAllChecked", screen), 10, 10)   ' 2 members: 16 mana
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Click(Panel("BackButton", screen), 10, 10)
+        H.HireStaff(3)
+        screen = Choose(6, ActionType.StaffHire)
+        Click(screen, 180, 180)   ' no free room in the staff dorm
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Click(Panel("BackButton", screen), 10, 10)
+        F(6) = 1
+        Assert.Equal("沈黙のため、この行動はできません", F.dhb(ActionType.Appoint))
+        TestGame.Answer(DialogResult.OK)
+        Run(TestGame.Main, "mouseclickSub", 6)
+        Run(TestGame.Main, "plSubMenu_MouseClick", 3, True)   ' 任命
+        Assert.False(screen.Visible)
+        Assert.Equal({2, 10, 0}, {H.dqs(), F.gcu, F.gct})
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub AMeetingPaysGoldAndManaRaisesInfluenceAndEndsTheDay()
+        NewGame()
+        F.dgj(35)
+        Dim screen = Choose(6, ActionType.Meeting)
+        F.Energy = 11
+        Click(screen, 530, 240)   ' 商人: 12 mana
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        F.Energy = 30
+        Click(screen, 750, 240)   ' 冒険者
+        Dim fee = SceneRenderer.Progress.dsy(), mana = F.dha(ActionType.Meeting, 100, 0, 100, 0)
+        TestGame.Answer(DialogResult.OK)
+        Dim influence As Func(Of Integer) = Function() {0, 1, 2, 3}.Sum(Function(k) SceneRenderer.Progress.dsr(k) * 10 ^ k)
+        Assert.Equal({8000 - fee, 30 - mana, 20 + 20 * 100}, Execute(screen, influence))   ' 商人 and 冒険者 0 -> 20
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub AProposalSpendsManaAndInfluenceStartsThePlanAndEndsTheDay()
+        NewGame()
+        F.AddQuest(21)
+        F.AddQuest(1)
+        Dim screen = Choose(6, ActionType.Proposal), mana = F.dif(21)
+        Pick(screen, 1)   ' 商人 10, 冒険者 5 influence: none yet
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Pick(screen, 21)
+        Assert.Equal({8000, 30 - mana, F.dij(21)}, Execute(screen, Function() F.FindQuest(21).gky))
+        Assert.Equal(0, F.FindQuest(1).gky)
+        BackToMain()
+    End Sub
+
+    <Fact>
+    Public Sub RestRestoresManaOrNoneWhilePoisonedAndEndsTheDay()
+        NewGame()
+        Dim button = CType(TestGame.Field(TestGame.Main, "arEvent"), PictureBox())(7)
+        F.Energy = 10
+        TestGame.Answer(DialogResult.Cancel)
+        Assert.Null(Settled(Sub() Click(button, 10, 10)))
+        Assert.Equal({10, 0}, {F.gcu, F.gct})
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal({8000, 19, 0}, Settled(Sub() Click(button, 10, 10)))
+        BackToMain()
+        F.Energy = 10
+        F(2) = 1
+        TestGame.Answer(DialogResult.OK)
+        Assert.Equal(10, Settled(Sub() Choose(7, ActionType.Rest))(1))
+        BackToMain()
+    End Sub
+End Class
