@@ -41,6 +41,8 @@ Public Module TestGame
 
     ''' <summary>A new game, as the title's はじめから starts it (the opening scene declined).</summary>
     Public Sub NewGame()
+        ' A day's report that an earlier test left open would hide this test's settlement.
+        CType(Field(Main, "fResult"), Control).Visible = False
         Answer(DialogResult.Cancel)
         Main.ShowDisplay()
     End Sub
