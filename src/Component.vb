@@ -598,14 +598,14 @@ Partial Public Class ValueSlider
                 Dim PP1(2) As Point
                 brush = New SolidBrush(_arrowColor)
                 PP1(0) = New Point(_arrowWidth \ 5, Me.Height \ 2)
-                PP1(1) = New Point(_arrowWidth \ 5 * 4, Me.Height \ 5)
-                PP1(2) = New Point(_arrowWidth \ 5 * 4, Me.Height \ 5 * 4)
+                PP1(1) = New Point((_arrowWidth \ 5) * 4, Me.Height \ 5)
+                PP1(2) = New Point((_arrowWidth \ 5) * 4, (Me.Height \ 5) * 4)
                 gr.FillPolygon(brush, PP1, Drawing2D.FillMode.Winding)
                 ' x where the right arrow strip begins.
                 Dim mr As Integer = Me.Width - _arrowWidth
                 PP1(0) = New Point(mr + +_arrowWidth \ 5, Me.Height \ 5)
-                PP1(1) = New Point(mr + +_arrowWidth \ 5, Me.Height \ 5 * 4)
-                PP1(2) = New Point(mr + +_arrowWidth \ 5 * 4, Me.Height \ 2)
+                PP1(1) = New Point(mr + +_arrowWidth \ 5, (Me.Height \ 5) * 4)
+                PP1(2) = New Point(mr + +(_arrowWidth \ 5) * 4, Me.Height \ 2)
                 gr.FillPolygon(brush, PP1, Drawing2D.FillMode.Winding)
                 brush.Dispose()
 

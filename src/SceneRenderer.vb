@@ -482,10 +482,10 @@ Module SceneRenderer
         Dim columnWidth As Integer = labelWidth + valueWidth + padding + gap
         ' Each of the four worker kinds shows its member count, then influence as current/max.
         For kind As Integer = 0 To 3
-            wx(canvas, Progress.GetFactionMembers(CType(kind, TextCatalog.WorkerKind)), textFont, New RectangleF(areaLeft + padding + kind \ rows * columnWidth, kind Mod rows * 20 + top, labelWidth, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+            wx(canvas, Progress.GetFactionMembers(CType(kind, TextCatalog.WorkerKind)), textFont, New RectangleF(areaLeft + padding + (kind \ rows) * columnWidth, (kind Mod rows) * 20 + top, labelWidth, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
             ' The value box ends at the right edge of its column, so for kinds 0 and 1 it spans
             ' 650 to 790.
-            wx(canvas, CStr(Progress.GetFactionInfluence(CType(kind, TextCatalog.WorkerKind))) & "/" & CStr(Progress.GetFactionMaxInfluence(CType(kind, TextCatalog.WorkerKind))), textFont, New RectangleF(areaLeft + columnWidth * (kind \ rows + 1) - valueWidth, kind Mod rows * 20 + top, valueWidth, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+            wx(canvas, CStr(Progress.GetFactionInfluence(CType(kind, TextCatalog.WorkerKind))) & "/" & CStr(Progress.GetFactionMaxInfluence(CType(kind, TextCatalog.WorkerKind))), textFont, New RectangleF(areaLeft + columnWidth * (kind \ rows + 1) - valueWidth, (kind Mod rows) * 20 + top, valueWidth, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
         Next
         Dim iconLeft As Integer = 1040
         Dim shown As Integer = 0
@@ -496,8 +496,8 @@ Module SceneRenderer
         For ailment As Integer = Guilds.AilmentMin() To Guilds.AilmentMax()
             Dim count As Integer = Finance(ailment)
             If count > 0 Then
-                canvas.DrawImage(Images.GetBitmap("sick" & CStr(ailment)), New Rectangle(iconLeft + shown Mod perRow * iconSpacing, shown \ perRow * 20, 20, 20), New Rectangle(0, 0, 30, 30), GraphicsUnit.Pixel)
-                wx(canvas, count, textFont, New RectangleF(iconLeft + 20 + shown Mod perRow * iconSpacing, shown \ perRow * 20 + top, 60, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                canvas.DrawImage(Images.GetBitmap("sick" & CStr(ailment)), New Rectangle(iconLeft + (shown Mod perRow) * iconSpacing, (shown \ perRow) * 20, 20, 20), New Rectangle(0, 0, 30, 30), GraphicsUnit.Pixel)
+                wx(canvas, count, textFont, New RectangleF(iconLeft + 20 + (shown Mod perRow) * iconSpacing, (shown \ perRow) * 20 + top, 60, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                 shown += 1
             End If
         Next

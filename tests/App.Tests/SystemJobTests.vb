@@ -206,6 +206,20 @@ Public Class SystemJobTests
         Assert.NotEqual(drawn(0), drawn(5))
         Assert.True(MainShown)
     End Sub
+
+    <Fact>
+    Public Sub TheStatusBarShowsEachGuildInItsOwnColumnAndRow()
+        TestGame.NewGame()
+        Using bar As New Bitmap(1280, 40), canvas = Graphics.FromImage(bar)
+            canvas.Clear(Color.Black)
+            SceneRenderer.DrawStatusBar(canvas)
+            ' The second and fourth guilds' members (560, 810) and influence (650, 900) go in the lower row.
+            For Each column In {560, 650, 810, 900}
+                Dim lit = Enumerable.Range(column, 50).Sum(Function(x) Enumerable.Range(27, 10).Count(Function(y) bar.GetPixel(x, y).GetBrightness() > 0.6))
+                Assert.True(lit > 0, "nothing drawn at " & column)
+            Next
+        End Using
+    End Sub
 End Class
 
 ''' <summary>
