@@ -1,6 +1,5 @@
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
-Imports System.Reflection.Emit
 Imports System.Security.Cryptography
 
 ''' <summary>
@@ -509,41 +508,13 @@ Public NotInheritable Class GraphicsHelper
 
 #Region "Memory and cipher"
 
-    Private Delegate Sub BlockCopy(ByRef destination As Byte, ByRef source As Byte, ByVal count As UInteger)
-
-    Private Shared _blockCopy As BlockCopy
-
     ''' <summary>
-    ''' Copies length bytes from source onwards to destination onwards, as RtlMoveMemory does, but
-    ''' in managed code (it runs under Mono, where kernel32 is absent). Pass array elements, for
-    ''' example MoveMemory(target(0), data(480), data.Length - 480); both ranges must lie inside
-    ''' their arrays. Overlapping ranges are copied correctly. A length of 0 or less copies nothing.
+    ''' Copies length bytes from source onwards to destination onwards (kernel32's RtlMoveMemory;
+    ''' under Mono the stand-in stubs/kernel32.c). Pass array elements, for example
+    ''' MoveMemory(target(0), data(480), data.Length - 480); both ranges must lie inside their
+    ''' arrays. Overlapping ranges are copied correctly. A length of 0 or less copies nothing.
     ''' </summary>
-    Public Shared Sub MoveMemory(ByRef destination As Byte, ByRef source As Byte, ByVal length As Integer)
-        If length <= 0 Then Return
-        If _blockCopy Is Nothing Then _blockCopy = CreateBlockCopy()
-        ' Through a buffer, so a source range overlapping the destination is read before it is
-        ' overwritten.
-        Dim staging(length - 1) As Byte
-        _blockCopy(staging(0), source, CUInt(length))
-        _blockCopy(destination, staging(0), CUInt(length))
-    End Sub
-
-    ''' <summary>
-    ''' The IL cpblk instruction over two managed references (what Unsafe.CopyBlock does), built
-    ''' once as a dynamic method.
-    ''' </summary>
-    Private Shared Function CreateBlockCopy() As BlockCopy
-        Dim byteRef As Type = GetType(Byte).MakeByRefType()
-        Dim method As New DynamicMethod("CopyBlock", Nothing, New Type() {byteRef, byteRef, GetType(UInteger)}, GetType(GraphicsHelper).Module, True)
-        Dim il As ILGenerator = method.GetILGenerator()
-        il.Emit(OpCodes.Ldarg_0)
-        il.Emit(OpCodes.Ldarg_1)
-        il.Emit(OpCodes.Ldarg_2)
-        il.Emit(OpCodes.Cpblk)
-        il.Emit(OpCodes.Ret)
-        Return CType(method.CreateDelegate(GetType(BlockCopy)), BlockCopy)
-    End Function
+    Public Declare Sub MoveMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef destination As Byte, ByRef source As Byte, ByVal length As Integer)
 
     Private Const SaltSize As Integer = 16
     Private Const IvSize As Integer = 16
