@@ -1,69 +1,6 @@
 ' The 改築 and 改装 jobs (issue 11): rooms of a floor, a new floor, renovation tiers, backyard expansion and room prices.
-Imports System.Reflection
 
 Public Class BuildJobTests
-    Private Shared ReadOnly Property F As CityState
-        Get
-            Return SceneRenderer.Finance
-        End Get
-    End Property
-
-    Private Shared ReadOnly Property H As Hotel
-        Get
-            Return SceneRenderer.Facilities
-        End Get
-    End Property
-
-    ''' <summary>The control the main screen (or owner) keeps in this field.</summary>
-    Private Shared Function Panel(ByVal name As String, Optional ByVal owner As Object = Nothing) As Control
-        Return CType(TestGame.Field(If(owner, TestGame.Main), name), Control)
-    End Function
-
-    Private Shared Function Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object()) As Object
-        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-        Dim type = owner.GetType()
-        While type.GetMethod(method, flags) Is Nothing
-            type = type.BaseType
-        End While
-        Return type.GetMethod(method, flags).Invoke(owner, args)
-    End Function
-
-    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
-    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        If Not target.Enabled Then Return
-        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            Run(target, name, New MouseEventArgs(button, 1, x, y, 0))
-        Next
-    End Sub
-
-    ''' <summary>The main screen's menu, then the submenu entry of this action number.</summary>
-    Private Shared Sub Choose(ByVal menu As Integer, ByVal action As Integer)
-        Run(TestGame.Main, "mouseclickSub", menu)
-        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Microsoft.VisualBasic.Collection)
-        Dim index = offered.Cast(Of ListItem)().ToList().FindIndex(Function(i) CInt(i.uo(0)) = action) + 1
-        Assert.True(index > 0, "action " & action & " not offered")
-        Run(TestGame.Main, "plSubMenu_MouseClick", index, True)
-    End Sub
-
-    ''' <summary>Runs the action; gold and mana as the day's settlement opens, Nothing if it does not.</summary>
-    Private Shared Function Settled(ByVal act As Action) As Integer()
-        Dim report = Panel("fResult"), seen As Integer() = Nothing
-        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}
-        AddHandler report.VisibleChanged, look
-        act()
-        RemoveHandler report.VisibleChanged, look
-        Return seen
-    End Function
-
-    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen).</summary>
-    Private Shared Sub BackToMain()
-        For Each scene As Integer In F.dgl()
-            F.dgj(scene)
-        Next
-        Click(Panel("fResult"), 600, 300, MouseButtons.Right)
-        AssertMainScreen()
-    End Sub
-
     Private Shared Sub AssertMainScreen()
         Assert.False(Panel("fResult").Visible)
         Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)

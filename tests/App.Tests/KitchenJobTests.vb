@@ -1,48 +1,9 @@
 ' The 裏庭 and 料理 jobs (issue 12): install, upgrade and plant in the backyard, develop a dish, buy cookware, set the season's menu, and their refusals.
-Imports System.Reflection
 
 Public Class KitchenJobTests
-    Private Shared ReadOnly Property F As CityState
-        Get
-            Return SceneRenderer.Finance
-        End Get
-    End Property
-
-    Private Shared ReadOnly Property H As Hotel
-        Get
-            Return SceneRenderer.Facilities
-        End Get
-    End Property
-
-    Private Shared Function Panel(ByVal name As String) As Control
-        Return CType(TestGame.Field(TestGame.Main, name), Control)
-    End Function
-
-    Private Shared Function Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object()) As Object
-        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-        Dim type = owner.GetType()
-        While type.GetMethod(method, flags) Is Nothing
-            type = type.BaseType
-        End While
-        Return type.GetMethod(method, flags).Invoke(owner, args)
-    End Function
-
-    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
-    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        If Not target.Enabled Then Return
-        Dim e As New MouseEventArgs(button, 1, x, y, 0)
-        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            Run(target, name, e)
-        Next
-    End Sub
-
     ''' <summary>The main screen's menu, then the submenu entry of this action number; the screen it opens.</summary>
     Private Shared Function Choose(ByVal menu As Integer, ByVal action As Integer, ByVal screen As String) As Control
-        Run(TestGame.Main, "mouseclickSub", menu)
-        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Microsoft.VisualBasic.Collection)
-        Dim index = offered.Cast(Of ListItem)().ToList().FindIndex(Function(i) CInt(i.uo(0)) = action) + 1
-        Assert.True(index > 0, "action " & action & " not offered")
-        Run(TestGame.Main, "plSubMenu_MouseClick", index, True)
+        TestGame.Choose(menu, action)
         Assert.True(Panel(screen).Visible)
         Return Panel(screen)
     End Function
@@ -55,35 +16,10 @@ Public Class KitchenJobTests
         Run(screen, handler, grid.IndexOfItem(id), True)
     End Sub
 
-    Private Shared Function Execute(ByVal screen As Control, Optional ByVal button As String = "ExecuteButton") As Control
-        Return CType(TestGame.Field(screen, button), Control)
-    End Function
-
-    ''' <summary>Clicks 実行する; gold and mana as the day's settlement opens, Nothing if it does not.</summary>
-    Private Shared Function Settled(ByVal screen As Control) As Integer()
-        Dim report = Panel("fResult"), seen As Integer() = Nothing
-        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}
-        AddHandler report.VisibleChanged, look
-        Click(Execute(screen), 10, 10)
-        RemoveHandler report.VisibleChanged, look
-        Return seen
-    End Function
-
-    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen), back on the main screen.</summary>
-    Private Shared Sub BackToMain()
-        For Each scene As Integer In F.dgl()
-            F.dgj(scene)
-        Next
-        Click(Panel("fResult"), 600, 300, MouseButtons.Right)
-        Assert.False(Panel("fResult").Visible)
-        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
-    End Sub
-
     ''' <summary>A new game with the backyard (scene 16), research hall (142) and field (144) open and this many plots.</summary>
     Private Shared Sub NewGame(Optional ByVal plots As Integer = 0)
         ' A day's report another test left open would hide this test's settlement.
         If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
-        Panel("fResult").Visible = False
         TestGame.NewGame()
         For Each scene In {16, 142, 144}
             F.dgj(scene)
@@ -197,7 +133,7 @@ Public Class KitchenJobTests
         Click(saves(1), 10, 10)
         Assert.Equal(0, H.FindLodging(1, 2).FourthValue)
         Assert.True(screen.Visible)
-        Click(Execute(screen, "BackButton"), 10, 10)
+        Click(Panel("BackButton", screen), 10, 10)
         Assert.Equal(day, F.gct)
         Assert.False(Panel("fResult").Visible)
         Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
@@ -215,21 +151,21 @@ Public Class KitchenJobTests
         Dim screen = Choose(2, 35, "fBackyard")
         Click(screen, 280, 180)
         Pick(screen, "HandleSelectionChanged", 1, 1)
-        Assert.False(Execute(screen).Enabled)
-        Click(Execute(screen, "BackButton"), 10, 10)
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Click(Panel("BackButton", screen), 10, 10)
         ' Installing the research hall needs 3000 gold and 20 mana.
         screen = Choose(2, 33, "fBackyard")
         Click(screen, 460, 180)
         Pick(screen, "HandleSelectionChanged", 1, 1, 3)
-        Assert.False(Execute(screen).Enabled)
-        Click(Execute(screen, "BackButton"), 10, 10)
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
+        Click(Panel("BackButton", screen), 10, 10)
         ' Developing with wheat needs 10 mana.
         screen = Choose(4, 12, "fCook")
         Click(screen, 320, 130)
-        Assert.False(Execute(screen).Enabled)
+        Assert.False(Panel("ExecuteButton", screen).Enabled)
         Assert.Null(Settled(screen))
         Assert.Equal({0, 0, 1, 1000, 4}, {Plot(1).ThirdValue, Plot(2).SecondValue, H.dob(), F.gcs, F.gcu})
-        Click(Execute(screen, "BackButton"), 10, 10)
+        Click(Panel("BackButton", screen), 10, 10)
         Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
     End Sub
 End Class

@@ -1,67 +1,6 @@
 ' The 店舗 and アイテム jobs (issue 13): lots, store contracts and guidance, item sale, research, alchemy, purchase and medicine.
-Imports System.Reflection
 
 Public Class ShopJobTests
-    Private Shared ReadOnly Property F As CityState
-        Get
-            Return SceneRenderer.Finance
-        End Get
-    End Property
-
-    Private Shared Function Panel(ByVal name As String) As Control
-        Return CType(TestGame.Field(TestGame.Main, name), Control)
-    End Function
-
-    Private Shared Sub Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object())
-        Dim type = owner.GetType(), flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-        While type.GetMethod(method, flags) Is Nothing
-            type = type.BaseType
-        End While
-        type.GetMethod(method, flags).Invoke(owner, args)
-    End Sub
-
-    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
-    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        If Not target.Enabled Then Return
-        Dim e As New MouseEventArgs(button, 1, x, y, 0)
-        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            Run(target, name, e)
-        Next
-    End Sub
-
-    ''' <summary>The main screen's menu, then the submenu entry of this action number.</summary>
-    Private Shared Sub Choose(ByVal menu As Integer, ByVal action As Integer)
-        Run(TestGame.Main, "mouseclickSub", menu)
-        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Microsoft.VisualBasic.Collection)
-        Dim index = offered.Cast(Of ListItem)().ToList().FindIndex(Function(i) CInt(i.uo(0)) = action) + 1
-        Assert.True(index > 0, "action " & action & " not offered")
-        Run(TestGame.Main, "plSubMenu_MouseClick", index, True)
-    End Sub
-
-    ''' <summary>Clicks the screen's execute button; returns gold, mana and what read gives as the day's settlement opens (Nothing if it does not).</summary>
-    Private Shared Function Settled(ByVal screen As Control, Optional ByVal read As Func(Of Integer()) = Nothing) As Integer()
-        Dim report = Panel("fResult"), seen As Integer() = Nothing
-        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}.Concat(If(read Is Nothing, {}, read())).ToArray()
-        AddHandler report.VisibleChanged, look
-        Click(CType(TestGame.Field(screen, "ExecuteButton"), Control), 10, 10)
-        RemoveHandler report.VisibleChanged, look
-        Return seen
-    End Function
-
-    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen) and checks the main screen.</summary>
-    Private Shared Sub BackToMain()
-        CloseReport()
-        Assert.False(Panel("fResult").Visible)
-        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
-    End Sub
-
-    Private Shared Sub CloseReport()
-        For Each scene As Integer In F.dgl()
-            F.dgj(scene)
-        Next
-        Click(Panel("fResult"), 600, 300, MouseButtons.Right)
-    End Sub
-
     ''' <summary>The quantity keypad of this screen answers the next question with n.</summary>
     Private Shared Function Keyed(ByVal screen As Control, ByVal n As Integer) As Timer
         Dim keypad = TestGame.Field(screen, "Panel")

@@ -1,47 +1,10 @@
 ' The 仕事 jobs (任命, 指導, 従業員雇用, 会合, 提案) and 休息, with their refusals (issue 14).
-Imports System.Reflection
 Imports App.TextCatalog
 
 Public Class StaffJobTests
-    Private Shared ReadOnly Property F As CityState
-        Get
-            Return SceneRenderer.Finance
-        End Get
-    End Property
-
-    Private Shared ReadOnly Property H As Hotel
-        Get
-            Return SceneRenderer.Facilities
-        End Get
-    End Property
-
-    Private Shared Function Panel(ByVal name As String, Optional ByVal owner As Object = Nothing) As Control
-        Return CType(TestGame.Field(If(owner, TestGame.Main), name), Control)
-    End Function
-
-    Private Shared Function Run(ByVal owner As Object, ByVal method As String, ParamArray args As Object()) As Object
-        Dim flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-        Dim type = owner.GetType()
-        While type.GetMethod(method, flags) Is Nothing
-            type = type.BaseType
-        End While
-        Return type.GetMethod(method, flags).Invoke(owner, args)
-    End Function
-
-    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
-    Private Shared Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        If Not target.Enabled Then Return
-        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            Run(target, name, New MouseEventArgs(button, 1, x, y, 0))
-        Next
-    End Sub
-
     ''' <summary>仕事 (6) or 休息 (7) in the main menu, then the submenu entry of this action; the panel it opened.</summary>
     Private Shared Function Choose(ByVal menu As Integer, ByVal action As ActionType) As Control
-        Run(TestGame.Main, "mouseclickSub", menu)
-        Dim offered = CType(TestGame.Field(TestGame.Main, "contmoon"), Collection).Cast(Of ListItem)().Select(Function(i) CInt(i.uo(0))).ToList()
-        Assert.Contains(CInt(action), offered)
-        Run(TestGame.Main, "plSubMenu_MouseClick", offered.IndexOf(action) + 1, True)
+        TestGame.Choose(menu, action)
         Return Panel(If(action = ActionType.Meeting OrElse action = ActionType.Proposal, "fGuild", "fStaff"))
     End Function
 
@@ -53,27 +16,12 @@ Public Class StaffJobTests
 
     ''' <summary>Runs the action; gold, mana (and the probe) as the day's settlement opens, Nothing if it does not.</summary>
     Private Shared Function Settled(ByVal act As Action, Optional ByVal probe As Func(Of Integer) = Nothing) As Integer()
-        Dim report = Panel("fResult"), seen As Integer() = Nothing
-        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu, If(probe Is Nothing, 0, probe())}
-        AddHandler report.VisibleChanged, look
-        act()
-        RemoveHandler report.VisibleChanged, look
-        Return seen
+        Return TestGame.Settled(act, Function() {If(probe Is Nothing, 0, probe())})
     End Function
 
     Private Shared Function Execute(ByVal screen As Control, Optional ByVal probe As Func(Of Integer) = Nothing) As Integer()
         Return Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10), probe)
     End Function
-
-    ''' <summary>Closes the day's report (the day's scenes marked seen) and checks the main screen is back.</summary>
-    Private Shared Sub BackToMain()
-        For Each scene As Integer In F.dgl()
-            F.dgj(scene)
-        Next
-        If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
-        Assert.False(Panel("fResult").Visible)
-        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
-    End Sub
 
     Private Shared Sub NewGame()
         If Panel("fResult").Visible Then BackToMain()

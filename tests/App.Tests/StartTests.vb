@@ -31,13 +31,13 @@ Public Class StartTests
 
     <Fact>
     Public Sub ContinueOpensTheLoadListAndItsTitleLinkGoesBack()
-        Scenes.Run(TestGame.Form, "fTitle_ShowTitle")
+        TestGame.Run(TestGame.Form, "fTitle_ShowTitle")
         Dim list = TestGame.Field(TestGame.Main, "fSaveLoad")
         Assert.True(CType(TestGame.Field(list, "Disp"), Control).Visible)
         Assert.False(CType(TestGame.Field(list, "cBack"), Control).Enabled)
         Assert.Equal(25, CType(TestGame.Field(list, "clCards"), Collection).Count)
         TestGame.Answer(DialogResult.OK)
-        Scenes.Run(list, "BacktoTitle")
+        TestGame.Run(list, "BacktoTitle")
         Assert.Equal(0, TestGame.Form.Controls.GetChildIndex(CType(TestGame.Field(TestGame.Form, "fTitle"), Control)))
     End Sub
 
@@ -49,15 +49,15 @@ Public Class StartTests
     Public Sub ExitWritesTheWindowPlaceAndVolumesToSettings()
         Dim form = TestGame.Form
         form.Location = New Point(123, 45)
-        Scenes.Run(form, "fTitle_BgmVolumeChanged", 40)
+        TestGame.Run(form, "fTitle_BgmVolumeChanged", 40)
         Dim fontFields = GetType(Fonts).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).Where(Function(f) f.FieldType Is GetType(Font)).ToArray()
         Dim kept = fontFields.Select(Function(f) f.GetValue(Nothing)).ToArray()
-        For Each f In fontFields
-            f.SetValue(Nothing, CType(f.GetValue(Nothing), Font).Clone())
+        For Each member In fontFields
+            member.SetValue(Nothing, CType(member.GetValue(Nothing), Font).Clone())
         Next
         Try
-            Scenes.Run(form, "cSub_FormClosing", form, New FormClosingEventArgs(CloseReason.UserClosing, False))
-            Scenes.Run(form, "cSub_FormClosed", form, New FormClosedEventArgs(CloseReason.UserClosing))
+            TestGame.Run(form, "cSub_FormClosing", form, New FormClosingEventArgs(CloseReason.UserClosing, False))
+            TestGame.Run(form, "cSub_FormClosed", form, New FormClosedEventArgs(CloseReason.UserClosing))
         Finally
             For i = 0 To fontFields.Length - 1
                 fontFields(i).SetValue(Nothing, kept(i))

@@ -1,25 +1,19 @@
 ' The day's end and its scenes, システム (セーブ, ロード, 情報, 設定), the six views and the exit (issue 15).
 Imports System.IO
-Imports System.Reflection
 
 Public Class SystemJobTests
     Private ReadOnly Main As TavernScreen = TestGame.Main
 
     ''' <summary>An action that ends the turn, then the report's 戻る (TavernScreen.updateMes).</summary>
     Private Sub EndDay()
-        Call Scenes.Run(Main, "musicMenuAct")
+        Call TestGame.Run(Main, "musicMenuAct")
         Assert.True(CType(TestGame.Field(Main, "fResult"), Control).Visible)
-        Scenes.Run(TestGame.Field(Main, "fResult"), "CancelAndHide")
+        TestGame.Run(TestGame.Field(Main, "fResult"), "CancelAndHide")
     End Sub
 
     ''' <summary>システム's submenu, then the entry for this action, as the clicks reach them.</summary>
     Private Sub Choose(ByVal action As Integer)
-        Scenes.Run(Main, "mouseclickSub", 8)
-        Dim items = CType(TestGame.Field(Main, "contmoon"), Collection)
-        For i = 1 To items.Count
-            If CInt(CType(items(i), ListItem).uo(0)) = action Then Scenes.Run(Main, "plSubMenu_MouseClick", i, True) : Return
-        Next
-        Throw New InvalidOperationException("システム offers no action " & action)
+        TestGame.Choose(8, action)
     End Sub
 
     Private Function SlotFile(ByVal slot As String) As String
@@ -27,7 +21,7 @@ Public Class SystemJobTests
     End Function
 
     Private Sub ClickSlot(ByVal slot As Integer)
-        Scenes.Run(TestGame.Field(Main, "fSaveLoad"), "Loading", slot, False)
+        TestGame.Run(TestGame.Field(Main, "fSaveLoad"), "Loading", slot, False)
     End Sub
 
     Private ReadOnly Property MainShown As Boolean
@@ -46,7 +40,7 @@ Public Class SystemJobTests
             Dim counter = CInt(SceneRenderer.Staff("autosaveswitch"))
             Dim auto = SlotFile("auto" & (counter + 1))
             If File.Exists(auto) Then File.Delete(auto)
-            Call Scenes.Run(Main, "musicMenuAct")
+            Call TestGame.Run(Main, "musicMenuAct")
             Dim report = TestGame.Field(Main, "fResult")
             Assert.True(CType(report, Control).Visible)
             Assert.NotEmpty(CType(TestGame.Field(report, "_items"), Collection))
@@ -57,7 +51,7 @@ Public Class SystemJobTests
                 steps += SceneRenderer.Calendar.fqj(id)
             Next
             Dim pressed = Scenes.Presses
-            Scenes.Run(report, "CancelAndHide")
+            TestGame.Run(report, "CancelAndHide")
             For Each id As Integer In due
                 Assert.True(SceneRenderer.Finance.dgk(id))
             Next
@@ -89,11 +83,11 @@ Public Class SystemJobTests
     Public Sub ABankruptInnGoesBackToTheTitle()
         TestGame.NewGame()
         SceneRenderer.Finance.Gold = -100000
-        Call Scenes.Run(Main, "musicMenuAct")
+        Call TestGame.Run(Main, "musicMenuAct")
         Assert.True(SceneRenderer.Finance.dfy() > SceneRenderer.Finance.gcs)
         Dim report = TestGame.Field(Main, "fResult")
         Assert.False(CType(TestGame.Field(report, "BackButton"), Control).Visible)
-        Scenes.Run(report, "OnExecuteButtonClick", Nothing, Nothing)
+        TestGame.Run(report, "OnExecuteButtonClick", Nothing, Nothing)
         Assert.False(CType(report, Control).Visible)
         Assert.Equal(0, TestGame.Form.Controls.GetChildIndex(CType(TestGame.Field(TestGame.Form, "fTitle"), Control)))
     End Sub
@@ -107,7 +101,7 @@ Public Class SystemJobTests
         Choose(27)
         ClickSlot(1)
         Dim gold = SceneRenderer.Finance.gcs
-        Scenes.Run(TestGame.Field(Main, "fSaveLoad"), "cBack_Click")
+        TestGame.Run(TestGame.Field(Main, "fSaveLoad"), "cBack_Click")
         Scenes.Start()
         EndDay()
         Choose(27)
@@ -115,10 +109,10 @@ Public Class SystemJobTests
         Choose(28)
         Dim list = TestGame.Field(Main, "fSaveLoad")
         Dim pages = CType(TestGame.Field(list, "lblNos"), Label())
-        Scenes.Run(list, "plPage_Click", pages(1), Nothing)
+        TestGame.Run(list, "plPage_Click", pages(1), Nothing)
         Assert.Equal("1", SceneRenderer.Staff("savelist"))
         Assert.Equal("21", CType(CType(TestGame.Field(list, "clCards"), Collection)(1), ListItem).uo(1))
-        Scenes.Run(list, "plPage_Click", pages(0), Nothing)
+        TestGame.Run(list, "plPage_Click", pages(0), Nothing)
         Dim card = CType(TestGame.Field(list, "clCards"), Collection)(2)
         Assert.Equal("1", CType(card, ListItem).uo(6))
         TestGame.Answer(DialogResult.OK)
@@ -152,7 +146,7 @@ Public Class SystemJobTests
             Assert.Equal(state, SceneRenderer.Finance.dfv())
             Assert.True(list.Visible AndAlso list.Enabled)
         Next
-        Scenes.Run(TestGame.Field(Main, "fSaveLoad"), "cBack_Click")
+        TestGame.Run(TestGame.Field(Main, "fSaveLoad"), "cBack_Click")
         Assert.True(MainShown)
     End Sub
 
@@ -163,11 +157,11 @@ Public Class SystemJobTests
         Dim panel = TestGame.Field(Main, "fInfomation")
         Assert.True(CType(panel, Control).Visible)
         Dim pages = CType(TestGame.Field(panel, "_pageButtons"), PictureBox())
-        Scenes.Run(panel, "OnPageButtonClick", pages(6), Nothing)
+        TestGame.Run(panel, "OnPageButtonClick", pages(6), Nothing)
         Assert.Equal(SceneRenderer.Progress.dub().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
-        Scenes.Run(panel, "OnPageButtonClick", pages(1), Nothing)
+        TestGame.Run(panel, "OnPageButtonClick", pages(1), Nothing)
         Assert.Equal(SceneRenderer.Facilities.dno().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
-        Scenes.Run(panel, "CancelAndHide")
+        TestGame.Run(panel, "CancelAndHide")
         Assert.True(MainShown)
     End Sub
 
@@ -184,8 +178,8 @@ Public Class SystemJobTests
         Assert.Equal("70", SceneRenderer.Staff("se"))
         Assert.Equal(30, SceneRenderer.Rooms.fso)
         Assert.Equal("70", CType(TestGame.Field(panel, "lblSe"), Label).Text)
-        Scenes.Run(panel, "PlayTestSound")
-        Scenes.Run(panel, "CancelAndHide")
+        TestGame.Run(panel, "PlayTestSound")
+        TestGame.Run(panel, "CancelAndHide")
         Assert.True(MainShown)
     End Sub
 
@@ -196,7 +190,7 @@ Public Class SystemJobTests
         Dim disp = CType(TestGame.Field(Main, "Disp"), PictureBox)
         Dim drawn As New List(Of String)
         For i = 0 To 5
-            Scenes.Run(Main, "MouseClickSystemBtn", buttons(i), New MouseEventArgs(MouseButtons.Left, 1, 25, 25, 0))
+            TestGame.Run(Main, "MouseClickSystemBtn", buttons(i), New MouseEventArgs(MouseButtons.Left, 1, 25, 25, 0))
             Assert.Equal(i + 1, CInt(TestGame.Field(Main, "view")))
             Using data As New MemoryStream
                 disp.Image.Save(data, Imaging.ImageFormat.Png)
@@ -223,8 +217,8 @@ Public Class SystemJobTests
 End Class
 
 ''' <summary>
-''' Runs the program's private methods as its events reach them, and presses Enter through the story
-''' scenes the way MainForm hands its keys on (TavernScreen.HandleKeyDown), counting the presses.
+''' Presses Enter through the story scenes the way MainForm hands its keys on
+''' (TavernScreen.HandleKeyDown), counting the presses.
 ''' </summary>
 Friend Module Scenes
     Private WithEvents _presser As New Timer With {.Interval = 20}
@@ -245,20 +239,4 @@ Friend Module Scenes
             End If
         End If
     End Sub
-
-    Public Function Run(ByVal owner As Object, ByVal name As String, ParamArray args As Object()) As Object
-        Dim type = owner.GetType()
-        While type IsNot Nothing
-            Dim m = type.GetMethod(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-            If m IsNot Nothing Then
-                Try
-                    Return m.Invoke(owner, args)
-                Catch ex As TargetInvocationException
-                    Throw ex.InnerException
-                End Try
-            End If
-            type = type.BaseType
-        End While
-        Throw New MissingMethodException(owner.GetType().Name, name)
-    End Function
 End Module

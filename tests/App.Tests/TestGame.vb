@@ -78,8 +78,8 @@ Public Module TestGame
             Yield current
             Dim type = current.GetType()
             While type IsNot Nothing AndAlso type.Assembly Is GetType(MainForm).Assembly
-                For Each f In type.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-                    If Not f.FieldType.IsValueType Then pending.Push(f.GetValue(current))
+                For Each member In type.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+                    If Not member.FieldType.IsValueType Then pending.Push(member.GetValue(current))
                 Next
                 type = type.BaseType
             End While
@@ -106,6 +106,87 @@ Public Module TestGame
             type = type.BaseType
         End While
         Throw New MissingFieldException(owner.GetType().Name, name)
+    End Sub
+
+    ''' <summary>The town's and the inn's state, as the screens reach them.</summary>
+    Public ReadOnly Property F As CityState
+        Get
+            Return SceneRenderer.Finance
+        End Get
+    End Property
+
+    Public ReadOnly Property H As Hotel
+        Get
+            Return SceneRenderer.Facilities
+        End Get
+    End Property
+
+    ''' <summary>The control the main screen (or owner) keeps in this field.</summary>
+    Public Function Panel(ByVal name As String, Optional ByVal owner As Object = Nothing) As Control
+        Return CType(Field(If(owner, Main), name), Control)
+    End Function
+
+    ''' <summary>Runs the program's (private or inherited) method as its event reaches it; a failure throws its own exception.</summary>
+    Public Function Run(ByVal owner As Object, ByVal name As String, ParamArray args As Object()) As Object
+        Dim type = owner.GetType()
+        While type IsNot Nothing
+            Dim m = type.GetMethod(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If m IsNot Nothing Then
+                Try
+                    Return m.Invoke(owner, args)
+                Catch ex As TargetInvocationException
+                    Throw ex.InnerException
+                End Try
+            End If
+            type = type.BaseType
+        End While
+        Throw New MissingMethodException(owner.GetType().Name, name)
+    End Function
+
+    ''' <summary>A mouse click on a control as Windows Forms delivers it (none on a disabled control).</summary>
+    Public Sub Click(ByVal target As Control, ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        If Not target.Enabled Then Return
+        For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Run(target, name, New MouseEventArgs(button, 1, x, y, 0))
+        Next
+    End Sub
+
+    ''' <summary>The main screen's menu, then the submenu entry of this action number.</summary>
+    Public Sub Choose(ByVal menu As Integer, ByVal action As Integer)
+        Run(Main, "mouseclickSub", menu)
+        Dim offered = CType(Field(Main, "contmoon"), Collection).Cast(Of ListItem)().Select(Function(i) CInt(i.uo(0))).ToList()
+        Assert.True(offered.Contains(action), "action " & action & " not offered")
+        Run(Main, "plSubMenu_MouseClick", offered.IndexOf(action) + 1, True)
+    End Sub
+
+    ''' <summary>Runs the action; gold and mana (then what read gives) as the day's settlement opens, Nothing if it does not.</summary>
+    Public Function Settled(ByVal act As Action, Optional ByVal read As Func(Of Integer()) = Nothing) As Integer()
+        Dim report = Panel("fResult"), seen As Integer() = Nothing
+        Dim look As EventHandler = Sub(s, e) If report.Visible AndAlso seen Is Nothing Then seen = {F.gcs, F.gcu}.Concat(If(read Is Nothing, {}, read())).ToArray()
+        AddHandler report.VisibleChanged, look
+        act()
+        RemoveHandler report.VisibleChanged, look
+        Return seen
+    End Function
+
+    ''' <summary>Clicks the screen's 実行する; see Settled.</summary>
+    Public Function Settled(ByVal screen As Control, Optional ByVal read As Func(Of Integer()) = Nothing) As Integer()
+        Return Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10), read)
+    End Function
+
+    ''' <summary>Closes the day's report as a right click does (the day's scenes marked seen first), back on the main screen.</summary>
+    Public Sub BackToMain()
+        CloseReport()
+        Assert.False(Panel("fResult").Visible)
+        Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
+    End Sub
+
+    ''' <summary>Marks the day's scenes seen, so that none waits for a click, then closes the report if it is open.</summary>
+    Public Sub CloseReport()
+        For Each scene As Integer In F.dgl()
+            F.dgj(scene)
+        Next
+        If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
     End Sub
 
     ''' <summary>
