@@ -12,8 +12,7 @@ Option Explicit On
 ''' encoded as UTF-16LE without a BOM and encrypted with App.GraphicsHelper.Encrypt under the
 ''' password MainForm passes to LoadSaveData.
 ''' Before writing, every record line is loaded with its class's own Load and its collection key
-''' is checked for duplicates, the way LoadSaveData does it; any error stops the build (a class
-''' that App's build does not hold yet is skipped with a warning).
+''' is checked for duplicates, the way LoadSaveData does it; any error stops the build.
 ''' </summary>
 Module Program
 
@@ -100,12 +99,7 @@ Module Program
     ''' is unique, as LoadSaveData's Collection.Add requires.
     ''' </summary>
     Private Sub CheckRecords(ByVal part As Integer, ByVal lines As List(Of String))
-        Dim recordType As Type = GetType(App.GraphicsHelper).Assembly.GetType("App." & RecordTypes(part, 0))
-        If recordType Is Nothing Then
-            ' While App's build does not hold every file yet, the part goes in unchecked.
-            Console.WriteLine("GameData: warning: App." & RecordTypes(part, 0) & " is not in App's build; part " & part & " not checked")
-            Return
-        End If
+        Dim recordType As Type = GetType(App.GraphicsHelper).Assembly.GetType("App." & RecordTypes(part, 0), True)
         Dim keys As New HashSet(Of String)
         For index = 0 To lines.Count - 1
             Dim record As Object = Activator.CreateInstance(recordType)
