@@ -11,8 +11,9 @@ Public Class hm
         If Not Directory.Exists(dir) Then Return False
         Dim files = Directory.GetFiles(dir, "*.png")
         For Each file In files
-            Using stream As New FileStream(file, FileMode.Open, FileAccess.Read)
-                SceneRenderer.Images.Add(Path.GetFileNameWithoutExtension(file), New Bitmap(stream))
+            ' The cache keeps its own copy, so the bitmap read from the file is let go at once.
+            Using stream As New FileStream(file, FileMode.Open, FileAccess.Read), picture As New Bitmap(stream)
+                SceneRenderer.Images.Add(Path.GetFileNameWithoutExtension(file), picture)
             End Using
         Next
         Return files.Length > 0
