@@ -11,6 +11,7 @@ Partial Public Class MainForm
         Me.ClientSize = New System.Drawing.Size(1280, 720)
 
         SceneRenderer.MainForm = Me
+        Application.AddMessageFilter(New ClickFilter)
 
         'STパラメータ初期化
 

@@ -29,6 +29,53 @@ Public Class StartTests
         Assert.Equal(6, CType(TestGame.Field(main, "arSystem"), ICollection).Count)
     End Sub
 
+    ''' <summary>
+    ''' はじめから pressed and released through the X server (the mouse_event stand-in, at the cursor),
+    ''' as a player clicks it. The opening's dialog sends its own press and release to end the hidden
+    ''' title's hold on the mouse; they must not click the title again and start a second game
+    ''' inside the first (issue 19: a duplicate milestone, and a black screen).
+    ''' </summary>
+    <Fact>
+    Public Sub ARealClickOnNewGameStartsOneGame()
+        Dim form = TestGame.Form, title = CType(TestGame.Field(form, "fTitle"), Control)
+        TestGame.CloseReport()
+        TestGame.Run(form, "cMain_Closed")
+        Dim newGame = title.Controls(0)
+        Pump(Function() newGame.Visible)
+        Dim failures As New List(Of Exception)
+        Dim record As Threading.ThreadExceptionEventHandler = Sub(s, e) failures.Add(e.Exception)
+        Dim later As New Timer With {.Interval = 1000}
+        AddHandler later.Tick, Sub(s, e)
+                                   later.Stop()
+                                   TestGame.Answer(DialogResult.Cancel)
+                               End Sub
+        AddHandler Application.ThreadException, record
+        Try
+            Cursor.Position = newGame.PointToScreen(New Point(newGame.Width \ 2, newGame.Height \ 2))
+            later.Start()
+            Dim pressAndRelease = GetType(MessageDialog).GetMethod("mouse_event", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            pressAndRelease.Invoke(Nothing, {2, 0, 0, 0, 0})
+            pressAndRelease.Invoke(Nothing, {4, 0, 0, 0, 0})
+            Pump(Function() SceneRenderer.Finance.dgk(1))
+            Pump(Function() False, 1000)
+        Finally
+            RemoveHandler Application.ThreadException, record
+        End Try
+        Assert.Empty(failures)
+        Assert.False(title.Visible)
+        Assert.True(SceneRenderer.Finance.dgk(1))
+        Assert.True(TestGame.Panel("Disp").Visible AndAlso TestGame.Panel("Disp").Enabled)
+    End Sub
+
+    ''' <summary>Handles the window's messages until done holds, or for the time given.</summary>
+    Private Shared Sub Pump(ByVal done As Func(Of Boolean), Optional ByVal milliseconds As Integer = 5000)
+        Dim clock = Diagnostics.Stopwatch.StartNew()
+        While Not done() AndAlso clock.ElapsedMilliseconds < milliseconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
     <Fact>
     Public Sub ContinueOpensTheLoadListAndItsTitleLinkGoesBack()
         TestGame.Run(TestGame.Form, "fTitle_ShowTitle")
