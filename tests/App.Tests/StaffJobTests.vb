@@ -53,21 +53,37 @@ Public Class StaffJobTests
         BackToMain()
     End Sub
 
+    ''' <summary>
+    ''' A new game by its own actions only (issue 20): rest until the backyard (scene 16) and the staff
+    ''' dorm (scene 147, once someone is hireable) open, expand the backyard, install the dorm, then hire
+    ''' the first applicant: the staff and their wages grow, the mana is paid and the day ends.
+    ''' </summary>
     <Fact>
-    Public Sub HiringAnApplicantPaysManaAndEndsTheDay()
+    Public Sub HiringAnApplicantOnceTheDormIsBuiltInPlayPaysManaAndEndsTheDay()
         NewGame()
-        F.Gold = 20000
-        H.dmh()
-        F.Energy = 30
-        H.BuildRoom(1, CInt(BuildingWing.StaffDorm))
+        While Not (F.dgk(16) AndAlso F.dgk(147))
+            Assert.True(F.gct < SceneRenderer.Cities.dvw(), "the dorm is not offered within the trial")
+            TestGame.Answer(DialogResult.OK)
+            Assert.NotNull(Settled(Sub() TestGame.Choose(7, ActionType.Rest)))
+            BackToMain()
+        End While
+        TestGame.Answer(DialogResult.OK)
+        Assert.NotNull(Settled(Sub() TestGame.Choose(2, ActionType.ExpandGarden)))
+        BackToMain()
+        TestGame.Choose(2, ActionType.Install)
+        Dim backyard = Panel("fBackyard"), grid = CType(Panel("Menu", backyard), SelectableGrid)
+        Click(backyard, 280, 180)   ' the new plot
+        Assert.True(grid.IndexOfItem(BuildingWing.StaffDorm) > 0, "the dorm is not offered")
+        Run(backyard, "HandleSelectionChanged", grid.IndexOfItem(BuildingWing.StaffDorm), True)
+        Assert.NotNull(Settled(Sub() Click(Panel("ExecuteButton", backyard), 10, 10)))
+        BackToMain()
         Assert.True(H.dmk(BuildingWing.StaffDorm))
-        H.HireStaff(3)
-        H.HireStaff(4)
-        F.Energy = 30
-        Dim screen = Choose(6, ActionType.StaffHire), gold = F.gcs, mana = F.dha(ActionType.StaffHire, 2)
-        Click(screen, 400, 180)   ' the second applicant
-        Assert.Equal({gold, 30 - mana, 3}, Execute(screen, Function() H.dqs()))
-        Assert.Equal({True, False}, {H.dqj(4), H.dqj(3)})
+        Dim screen = Choose(6, ActionType.StaffHire), mana = F.dha(ActionType.StaffHire, 2), wages = H.CalculateRevenue(), day = F.gct
+        Click(screen, 180, 180)   ' the first applicant, メル
+        Assert.Equal({F.gcs, F.gcu - mana, 3}, Execute(screen, Function() H.dqs()))
+        Assert.True(H.dqj(3))
+        Assert.True(H.CalculateRevenue() > wages)
+        Assert.Equal(day + 1, F.gct)
         BackToMain()
     End Sub
 
