@@ -239,6 +239,7 @@ Public Class GuildPanel
             _levels(n).ys(_skills(n))
         Next
         _experience.ys(_skills.ThirdValue)
+        _changed = False
         Me.DrawScreen()
         Me.ReDrawMsgCheck()
 
