@@ -146,19 +146,44 @@ Public Class ShopJobTests
         BackToMain()
     End Sub
 
+    ''' <summary>
+    ''' Alchemy from the game data's own materials (issue 24): with the halls built, 錬金 first offers
+    ''' nothing; once the research hall has opened the pantry (scene 142), the day's pantry sells 薬草
+    ''' and 清水; bought and researched, they open the alchemy hall (scene 143) and make 回復薬
+    ''' makeable, and 錬金 uses up the materials, charges the mana and ends the day.
+    ''' </summary>
     <Fact>
-    Public Sub AlchemyMakesAnItemFromItsMaterials()
+    Public Sub AlchemyMakesAnItemFromMaterialsBoughtAndResearchedInPlay()
         NewGame()
         Dim hotel = SceneRenderer.Facilities
         Build(1, 2)
-        hotel.dos(1, 11)
-        hotel.dos(6, 5)
-        hotel.dpq(1, 5)
-        hotel.dpq(6, 3)
-        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Alchemy, 1, 2)
         Choose(5, 19)
-        Dim shop = Pick(21, 2)
-        Assert.Equal({gold, energy, 2, 0, 0}, Settled(shop, Function() {hotel.dpd(21), hotel.dpd(1), hotel.dpd(6)}))
+        Assert.Null(Settled(Panel("fItem")))
+        Click(Panel("BackButton", Panel("fItem")), 10, 10)
+        While hotel.dpd(1) < 8 OrElse hotel.dpd(6) < 4
+            Assert.True(F.gct < SceneRenderer.Cities.dvw(), "薬草 and 清水 are not both on sale within the trial")
+            If hotel.dpl(1) + hotel.dpl(6) = 0 Then
+                TestGame.Answer(DialogResult.OK)
+                Assert.NotNull(Settled(Sub() Choose(7, TextCatalog.ActionType.Rest)))
+            Else
+                Choose(5, 20)
+                For Each item In {1, 6}
+                    If hotel.dpl(item) > 0 Then Pick(item, hotel.dpl(item))
+                Next
+                Assert.NotNull(Settled(Panel("fItem")))
+            End If
+            BackToMain()
+        End While
+        For Each research In {({1, 5}), ({6, 3})}
+            Choose(5, 18)
+            Assert.NotNull(Settled(Pick(research(0), research(1))))
+            BackToMain()
+        Next
+        Assert.True(F.dgk(143))
+        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Alchemy, 1, 1), herbs = hotel.dpd(1), water = hotel.dpd(6)
+        Choose(5, 19)
+        Dim shop = Pick(21, 1)
+        Assert.Equal({gold, energy, 1, herbs - 3, water - 1}, Settled(shop, Function() {hotel.dpd(21), hotel.dpd(1), hotel.dpd(6)}))
         BackToMain()
     End Sub
 
