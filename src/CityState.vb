@@ -1997,11 +1997,11 @@ Public Class CityState
             Case TextCatalog.ActionType.kate_do_sade_drrn
                 retInt = CInt(me_lv ^ 2)
             Case TextCatalog.ActionType.kate_do_sade_kuitome
-                ' Both inputs at 0 give 0, and ju_lv 1 makes the log 0 and the cost 4. Example
-                ' me_lv 2, ju_lv 10: Log(10) is about 2.30 and 2^1.6 about 3.03, a product
-                ' near 6.98, so 4 + 7 = 11.
+                ' Both inputs at 0 give 0, and ju_lv 0 or 1 makes the log 0 and the cost 4.
+                ' Example me_lv 2, ju_lv 10: Log(10) is about 2.30 and 2^1.6 about 3.03, a
+                ' product near 6.98, so 4 + 7 = 11.
                 If ju_lv > 0 OrElse me_lv > 0 Then
-                    retInt = CInt(4 + Math.Ceiling(Math.Log(ju_lv) * me_lv ^ 1.6))
+                    retInt = CInt(4 + Math.Ceiling(Math.Log(Math.Max(ju_lv, 1)) * me_lv ^ 1.6))
                 End If
             Case TextCatalog.ActionType.kate_do_tyuukyou_sekkei
                 retInt = CInt(me_lv ^ 2)
