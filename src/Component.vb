@@ -584,7 +584,7 @@ Partial Public Class ValueSlider
                              GraphicsUnit.Pixel)
             End If
             ' メイン枠
-            GraphicsHelper.wl(gr, New Point(Me.Left, Me.Top), Me.Size, _glowColor, _glowSize)
+            GraphicsHelper.wl(gr, New Point(0, 0), Me.Size, _glowColor, _glowSize)
 
             If _showArrows = False Then
                 ' フル配置
@@ -630,7 +630,7 @@ Partial Public Class ValueSlider
                 ' Drawn last, so the highlight covers the arrow under it.
                 GraphicsHelper.ws(gr, New Rectangle(0, 0, _arrowWidth, Me.Height), 1, _arrowHighlightColor)
             ElseIf _hoverArea = HitArea.RightArrow Then
-                GraphicsHelper.ws(gr, New Rectangle(BarStart + BarLength + _arrowWidth + 1, 0, _arrowWidth, Me.Height), 1, _arrowHighlightColor)
+                GraphicsHelper.ws(gr, New Rectangle(Me.Width - _arrowWidth, 0, _arrowWidth, Me.Height), 1, _arrowHighlightColor)
             End If
         End Using
         ' Drawing into the bitmap does not repaint on its own.
@@ -766,7 +766,9 @@ Partial Public Class ValueSlider
     ''' </summary>
     Private Sub ValueSlider_SizeChanged(sender As System.Object, e As System.EventArgs) Handles Me.SizeChanged
         If Image Is Nothing = False Then
+            Dim oldImage As Drawing.Image = Image
             Image = Nothing
+            oldImage.Dispose()
         End If
         Dim bm As Bitmap = New Bitmap(Me.Width, Me.Height)
         bm.SetResolution(96.012F, 96.012F)
