@@ -107,7 +107,9 @@ Partial Public Class MainForm
 
     '閉じる時
     Private Sub cSub_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        cMain.ReloadPanels()
+        If cMain IsNot Nothing Then
+            cMain.ReloadPanels()
+        End If
     End Sub
 
     'フォームクローズ後

@@ -103,6 +103,10 @@ Public Class StartTests
             member.SetValue(Nothing, CType(member.GetValue(Nothing), Font).Clone())
         Next
         Try
+            ' A start that fails closes the form before the main screen exists.
+            Using failedStart As New MainForm
+                TestGame.Run(failedStart, "cSub_FormClosing", failedStart, New FormClosingEventArgs(CloseReason.UserClosing, False))
+            End Using
             TestGame.Run(form, "cSub_FormClosing", form, New FormClosingEventArgs(CloseReason.UserClosing, False))
             TestGame.Run(form, "cSub_FormClosed", form, New FormClosedEventArgs(CloseReason.UserClosing))
         Finally
