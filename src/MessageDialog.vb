@@ -98,8 +98,9 @@ Public Class MessageDialog
     Public Sub Resize(ByVal P_Width As Integer, ByVal P_Height As Integer)
 
         If pbox.Image IsNot Nothing Then
-
+            Dim oldImage As Image = pbox.Image
             pbox.Image = Nothing
+            oldImage.Dispose()
         End If
 
         pWidth = P_Width
