@@ -151,6 +151,7 @@ Public Class ScenePlayer
 
         ' Cleared so a Skip from an earlier scene does not end this one at once.
         kz_MouseDown = False
+        pkz_MouseDown = False
         KekkaSS_SceneID = cmd2
 
         Using g As Graphics = Graphics.FromImage(Me.Disp.Image)
