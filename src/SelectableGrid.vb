@@ -721,7 +721,9 @@ Public Class SelectableGrid
   ''' </summary>
   Private Sub CreateImages()
 
+    Dim OldImage As System.Drawing.Image = Image
     If IsNothing(Image) = False Then Image = Nothing
+    If IsNothing(OldImage) = False Then OldImage.Dispose()
 
     Dim CT As New Bitmap(ImageMX(), ImageMY())
 
@@ -730,7 +732,9 @@ Public Class SelectableGrid
 
     Me.Size = New Size((CT.Width), CT.Height)
 
+    Dim OldThumb As System.Drawing.Image = ScrollThumb.Image
     If IsNothing(ScrollThumb.Image) = False Then ScrollThumb.Image = Nothing
+    If IsNothing(OldThumb) = False Then OldThumb.Dispose()
 
     Dim CT2 As New Bitmap(mScrollBarWidth - 2, CT.Height - 2)
 
@@ -806,7 +810,7 @@ Public Class SelectableGrid
 
           .Size = (New Size((mScrollBarWidth - 2), 10))
 
-          mScrollRatio = (((Me.Height - 2 - .Height) / (CT - 2)))
+          mScrollRatio = (((Me.Height - 2 - .Height) / (CT - mColumns)))
 
         Else
           .Size = (New Size(((mScrollBarWidth - 2)), CInt(((Me.Height - 2) * ST))))
@@ -833,7 +837,7 @@ Public Class SelectableGrid
       mItems(Index) = TO_NAME
 
       ' Only a tile on the current screen is redrawn.
-      If mPageOffset * mRows + 1 <= Index AndAlso Index <= mPageOffset * mRows + mColumns * mRows + 1 Then
+      If mPageOffset * mRows + 1 <= Index AndAlso Index <= mPageOffset * mRows + mColumns * mRows Then
 
         RedrawItem(Index - mPageOffset * mRows, mItems(Index), mSelected(Index))
 
@@ -976,7 +980,8 @@ Public Class SelectableGrid
         ' mSelectionOrder holds item indexes in the order they were selected; 0 marks an empty
         ' slot. Without compaction a deselect leaves a hole and the next selection fills the first
         ' hole. Example: [3,7,9], deselect 7 gives [3,0,9], and selecting 5 then gives [3,5,9].
-        If mCompactSelection = False Then
+        If mLockSelection Then
+        ElseIf mCompactSelection = False Then
 
           If mSelected(mHoverIndex) Then
 
@@ -1136,7 +1141,28 @@ Public Class SelectableGrid
 
   End Function
 
+  Private Sub UpdateSelectionOrder(Index As Integer, Selected As Boolean)
+
+    Dim CT As Integer = Array.IndexOf(mSelectionOrder, If(Selected, 0, Index), 1)
+
+    If CT < 1 Then Exit Sub
+
+    If Selected OrElse mCompactSelection = False Then
+      mSelectionOrder(CT) = If(Selected, Index, 0)
+      Exit Sub
+    End If
+
+    For i As Integer = CT To mSelectionOrder.Count - 2
+      mSelectionOrder(i) = mSelectionOrder(i + 1)
+    Next
+
+    mSelectionOrder(mSelectionOrder.Count - 1) = 0
+
+  End Sub
+
   Public Sub SetSelected(Index As Integer, Selected As Boolean)
+
+    If mSelected(Index) <> Selected Then UpdateSelectionOrder(Index, Selected)
 
     mSelected(Index) = Selected
 
@@ -1171,7 +1197,7 @@ Public Class SelectableGrid
 
       If mBorderWidth > 0 Then GraphicsHelper.FillTranslucent(G, New Point(ImageX, ImageY), New Size(mItemWidth, mItemHeight), mBorderColor, mBorderWidth)
 
-      RaiseEvent ItemPaint(G, GI, TI, Selected, ImageX, ImageY, mItemWidth, mItemHeight)
+      RaiseEvent ItemPaint(G, GI + mPageOffset * mRows, TI, Selected, ImageX, ImageY, mItemWidth, mItemHeight)
 
       If mShowFrames Then DrawItemFrame(G, ImageX, ImageY, Selected)
 
@@ -1231,7 +1257,7 @@ Public Class SelectableGrid
 
       If MOUSE = 0 AndAlso mHoverIndex > 0 Then
 
-        RaiseEvent ItemUnhovered(MOUSE)
+        RaiseEvent ItemUnhovered(mHoverIndex)
 
       Else
 
@@ -1298,6 +1324,10 @@ Public Class SelectableGrid
         ScrollThumb.Location = New Point(ScrollThumb.Left, CT)
 
         DrawPage(mPageOffset)
+
+        ' The item under the cursor changes with the offset, so the hover index is taken again.
+        Dim MP As Point = PointToClient(Cursor.Position)
+        Me_MOUSEHOVER(Me, New MouseEventArgs(MouseButtons.None, 0, MP.X, MP.Y, 0))
 
         Dim CT2 As Integer = OffsetToPage(mPageOffset)
 
