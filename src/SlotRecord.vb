@@ -69,7 +69,7 @@ Public Class SlotRecord
     ''' <param name="変更">変更先の時刻</param>
     Public Sub SetSlot(ByVal 活動順 As Integer, ByVal 変更 As Integer)
         ' Orders of 10 or above are ignored here as well, without any error.
-        If 活動順 < 10 Then _slots(活動順).yq(変更)
+        If 活動順 < 10 Then _slots(活動順).ys(変更)
     End Sub
     ''' <summary>
     ''' 活動順毎の時刻が入ったInteger型配列を取得する
