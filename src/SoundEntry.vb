@@ -39,9 +39,9 @@ Public Class SoundEntry
         Me.hnd = id
         Me.tp = chn_tp
         If Me.tp = SoundKind.Ogg Then
-            SoundToolsNative.STReadOggBytes(Me.hnd, dt(0), pos, 0)
+            SoundToolsNative.STReadOggBytes(Me.hnd, dt(0), dt.Length, pos)
         Else
-            SoundToolsNative.STReadBytes(Me.hnd, dt(0), 2)
+            SoundToolsNative.STReadBytes(Me.hnd, dt(0), dt.Length)
         End If
         Return
     End Sub
@@ -53,7 +53,7 @@ Public Class SoundEntry
             SoundToolsNative.STLoop(Me.hnd)
             Return
         End If
-        SoundToolsNative.STPlayEx(Me.hnd, 0, v, 2)
+        SoundToolsNative.STPlayEx(Me.hnd, v, 0, 2)
         Return
     End Sub
 End Class
