@@ -125,9 +125,10 @@ Module GraphicsHelpers
             ' The container image is copied unscaled from its top-left and cropped to the
             ' container size. SizeMode is not applied.
             g.DrawImage(container.Image, 0, 0, New Rectangle(0, 0, container.Width, container.Height), GraphicsUnit.Pixel)
-            ' Each child is painted over the ones before it, in Controls order. WinForms keeps
-            ' the front-most control at index 0.
-            For Each ctrl As Control In container.Controls
+            ' Each child is painted over the ones before it, in reverse Controls order. WinForms
+            ' keeps the front-most control at index 0, so it is painted last.
+            For ctrlIndex As Integer = container.Controls.Count - 1 To 0 Step -1
+                Dim ctrl As Control = container.Controls(ctrlIndex)
                 If ctrl.Visible Then
                     Dim drawIt As Boolean = True
                     If excludeName <> "" AndAlso ctrl.Name = excludeName Then
@@ -136,17 +137,18 @@ Module GraphicsHelpers
                     If (ctrl.GetType() Is GetType(PictureBox) OrElse ctrl.Name = "PictureBox") AndAlso drawIt Then
                         Dim picture As PictureBox = CType(ctrl, PictureBox)
                         If IsNothing(picture.Region) Then
-                            g.DrawImage(picture.Image, picture.Left, picture.Top, New Rectangle(0, 0, picture.Width, picture.Height), GraphicsUnit.Pixel)
+                            If picture.Image IsNot Nothing Then g.DrawImage(picture.Image, picture.Left, picture.Top, New Rectangle(0, 0, picture.Width, picture.Height), GraphicsUnit.Pixel)
                             If picture.HasChildren Then
                                 ' Only one level of nested PictureBoxes is drawn, offset by
                                 ' the parent's position. Labels and deeper children inside a
                                 ' picture are left out, and excludeName is not checked at this
                                 ' level.
-                                For Each child As Control In picture.Controls
+                                For childIndex As Integer = picture.Controls.Count - 1 To 0 Step -1
+                                    Dim child As Control = picture.Controls(childIndex)
                                     If child.Visible Then
                                         If child.GetType() Is GetType(PictureBox) Then
                                             Dim childPicture As PictureBox = CType(child, PictureBox)
-                                            g.DrawImage(childPicture.Image, childPicture.Left + picture.Left, childPicture.Top + picture.Top, New Rectangle(0, 0, childPicture.Width, childPicture.Height), GraphicsUnit.Pixel)
+                                            If childPicture.Image IsNot Nothing Then g.DrawImage(childPicture.Image, childPicture.Left + picture.Left, childPicture.Top + picture.Top, New Rectangle(0, 0, childPicture.Width, childPicture.Height), GraphicsUnit.Pixel)
                                         End If
                                     End If
                                 Next
@@ -166,7 +168,7 @@ Module GraphicsHelpers
                                 ' share the mask's origin. Everything outside it stays
                                 ' transparent when the mask is laid onto the capture.
                                 clipGraphics.Clip = picture.Region
-                                clipGraphics.DrawImage(picture.Image, New Rectangle(0, 0, picture.Width, picture.Height), New Rectangle(0, 0, picture.Width, picture.Height), GraphicsUnit.Pixel)
+                                If picture.Image IsNot Nothing Then clipGraphics.DrawImage(picture.Image, New Rectangle(0, 0, picture.Width, picture.Height), New Rectangle(0, 0, picture.Width, picture.Height), GraphicsUnit.Pixel)
                             End Using
                             g.DrawImage(CType(masked, Image), picture.Left, picture.Top, New Rectangle(0, 0, picture.Width, picture.Height), GraphicsUnit.Pixel)
                             masked.Dispose()
