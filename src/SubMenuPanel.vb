@@ -171,7 +171,7 @@ Public Class SubMenuPanel : Inherits ScreenPanel
         RaiseEvent ItemDraw(g, Index, ID, Selected, Left, Top, Width, Height)
     End Sub
     Private Sub pl_event_Left(ByVal Index As Integer) Handles Menu.ItemHovered
-        RaiseEvent ItemClick(Index)
+        RaiseEvent ItemHover(Index)
     End Sub
     Private Sub pl_event_Right(ByVal Index As Integer) Handles Menu.ItemUnhovered
         RaiseEvent ItemHover(Index)
