@@ -147,7 +147,10 @@ Public Class FileHelper
         Dim lsBuf As Byte() = ReadFileBytes(xiPath)
         'バイト配列をデータ容量とするメモリストリームの生成
         Dim lcMStream As System.IO.MemoryStream = New System.IO.MemoryStream(lsBuf)
-        Dim lcbmpResult As Bitmap = New Bitmap(lcMStream)
+        Dim lcbmpResult As Bitmap
+        Using lcbmpTemp As Bitmap = New Bitmap(lcMStream)
+            lcbmpResult = New Bitmap(lcbmpTemp)
+        End Using
         lcMStream.Close()
         lcMStream.Dispose()
 
@@ -319,7 +322,7 @@ Public Class ListViewItemComparer
                     intResult = String.Compare(lx.SubItems(lColumn).Text, ly.SubItems(lColumn).Text)
 
                 Case SortValueKind.Numeric
-                    intResult = Integer.Parse(lx.SubItems(lColumn).Text) - Integer.Parse(ly.SubItems(lColumn).Text)
+                    intResult = CDbl(lx.SubItems(lColumn).Text).CompareTo(CDbl(ly.SubItems(lColumn).Text))
 
 
                 Case SortValueKind.Date
@@ -360,9 +363,9 @@ Public Class ListViewItemComparer
 
         Dim lCompare As SortValueKind = SortValueKind.Text
 
-        ' When x has no subitem for this column, the rank counts as a tie and the next rank is
+        ' When x or y has no subitem for this column, the rank counts as a tie and the next rank is
         ' tried.
-        If xix.SubItems.Count > lColumn Then
+        If xix.SubItems.Count > lColumn AndAlso xiy.SubItems.Count > lColumn Then
 
             If IsNumeric(xix.SubItems(lColumn).Text) AndAlso IsNumeric(xiy.SubItems(lColumn).Text) Then
                 lCompare = SortValueKind.Numeric
@@ -375,7 +378,7 @@ Public Class ListViewItemComparer
                     lResult = String.Compare(xix.SubItems(lColumn).Text, xiy.SubItems(lColumn).Text)
 
                 Case SortValueKind.Numeric
-                    lResult = Integer.Parse(xix.SubItems(lColumn).Text) - Integer.Parse(xiy.SubItems(lColumn).Text)
+                    lResult = CDbl(xix.SubItems(lColumn).Text).CompareTo(CDbl(xiy.SubItems(lColumn).Text))
 
 
                 Case SortValueKind.Date
