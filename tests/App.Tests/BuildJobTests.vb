@@ -1,4 +1,4 @@
-' The 改築 and 改装 jobs (issue 11): rooms of a floor, a new floor, renovation tiers, backyard expansion and room prices.
+' The 改築 and 改装 jobs: rooms of a floor, a new floor, renovation tiers, backyard expansion and room prices.
 
 Public Class BuildJobTests
     Private Shared Sub AssertMainScreen()

@@ -1,4 +1,4 @@
-' CityState (SceneRenderer.Finance): action costs and block reasons, spending, the day's end, save and load (issue 6).
+' CityState (SceneRenderer.Finance): action costs and block reasons, spending, the day's end, save and load.
 Public Class CityStateTests
     Private Shared ReadOnly Property Finance As CityState
         Get

@@ -1,4 +1,4 @@
-' The inn (Hotel, issue 7): building a floor and its refusals, a day's guests and income, the inn's state saved and loaded back.
+' The inn (Hotel): building a floor and its refusals, a day's guests and income, the inn's state saved and loaded back.
 Public Class HotelTests
     <Fact>
     Public Sub BuildingAFloorPaysManaAndMoneyAndAddsItsRooms()

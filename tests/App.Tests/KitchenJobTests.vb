@@ -1,4 +1,4 @@
-' The 裏庭 and 料理 jobs (issue 12): install, upgrade and plant in the backyard, develop a dish, buy cookware, set the season's menu, and their refusals.
+' The 裏庭 and 料理 jobs: install, upgrade and plant in the backyard, develop a dish, buy cookware, set the season's menu, and their refusals.
 
 Public Class KitchenJobTests
     ''' <summary>The main screen's menu, then the submenu entry of this action number; the screen it opens.</summary>

@@ -1,4 +1,4 @@
-' The main screen's menus: what CityState.BuildActions offers under each TavernScreen menu (issue 5).
+' The main screen's menus: what CityState.BuildActions offers under each TavernScreen menu.
 Public Class MenuTests
     ' TavernScreen's menus in order (index = MenuCategory) and the action numbers its submenu dispatches
     ' from each, in BuildActions' order. The 改築 menu also lists the floors as 100 + n.

@@ -1,4 +1,4 @@
-' The game data file's record classes (issue 4): one line in each record's format, read back through the names the callers use.
+' The game data file's record classes: one line in each record's format, read back through the names the callers use.
 Public Class RecordTests
     <Theory>
     <InlineData("Assignment", "7,森の奥,4,2", "gkp=7 gkq=森の奥 gkr=4 gks=2")>

@@ -1,4 +1,4 @@
-' The 店舗 and アイテム jobs (issue 13): lots, store contracts and guidance, item sale, research, alchemy, purchase and medicine.
+' The 店舗 and アイテム jobs: lots, store contracts and guidance, item sale, research, alchemy, purchase and medicine.
 
 Public Class ShopJobTests
     ''' <summary>The quantity keypad of this screen answers the next question with n.</summary>
@@ -107,7 +107,7 @@ Public Class ShopJobTests
         Dim guidance = CType(TestGame.Field(contract, "fInstruction"), Control)
         Dim buttons = CType(TestGame.Field(guidance, "_buttons"), PictureBox())
         Click(buttons(4), 10, 10)
-        Click(Panel("cInit", guidance), 10, 10)   ' 元に戻す: nothing left to carry out (issue 21)
+        Click(Panel("cInit", guidance), 10, 10)   ' 元に戻す: nothing left to carry out
         Assert.False(Panel("ExecuteButton", guidance).Enabled)
         Assert.Null(Settled(guidance))
         Assert.Equal(energy + F.dha(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute), F.gcu)
@@ -147,7 +147,7 @@ Public Class ShopJobTests
     End Sub
 
     ''' <summary>
-    ''' Alchemy from the game data's own materials (issue 24): with the halls built, 錬金 first offers
+    ''' Alchemy from the game data's own materials: with the halls built, 錬金 first offers
     ''' nothing; once the research hall has opened the pantry (scene 142), the day's pantry sells 薬草
     ''' and 清水; bought and researched, they open the alchemy hall (scene 143) and make 回復薬
     ''' makeable, and 錬金 uses up the materials, charges the mana and ends the day.

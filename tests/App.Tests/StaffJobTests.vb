@@ -1,4 +1,4 @@
-' The 仕事 jobs (任命, 指導, 従業員雇用, 会合, 提案) and 休息, with their refusals (issue 14).
+' The 仕事 jobs (任命, 指導, 従業員雇用, 会合, 提案) and 休息, with their refusals.
 Imports App.TextCatalog
 
 Public Class StaffJobTests
@@ -54,7 +54,7 @@ Public Class StaffJobTests
     End Sub
 
     ''' <summary>
-    ''' A new game by its own actions only (issue 20): rest until the backyard (scene 16) and the staff
+    ''' A new game by its own actions only: rest until the backyard (scene 16) and the staff
     ''' dorm (scene 147, once someone is hireable) open, expand the backyard, install the dorm, then hire
     ''' the first applicant: the staff and their wages grow, the mana is paid and the day ends.
     ''' </summary>

@@ -1,4 +1,4 @@
-''' <summary>The program's start: MainForm's load path to the main screen (issue: the program's start).</summary>
+''' <summary>The program's start: MainForm's load path to the main screen.</summary>
 Public Class StartTests
     <Fact>
     Public Sub LoadReachesTheMainScreenWithItsMenus()
@@ -33,7 +33,7 @@ Public Class StartTests
     ''' はじめから pressed and released through the X server (the mouse_event stand-in, at the cursor),
     ''' as a player clicks it. The opening's dialog sends its own press and release to end the hidden
     ''' title's hold on the mouse; they must not click the title again and start a second game
-    ''' inside the first (issue 19: a duplicate milestone, and a black screen).
+    ''' inside the first (a duplicate milestone, and a black screen).
     ''' </summary>
     <Fact>
     Public Sub ARealClickOnNewGameStartsOneGame()

@@ -1,4 +1,4 @@
-' The day's end and its scenes, システム (セーブ, ロード, 情報, 設定), the six views and the exit (issue 15).
+' The day's end and its scenes, システム (セーブ, ロード, 情報, 設定), the six views and the exit.
 Imports System.IO
 
 Public Class SystemJobTests

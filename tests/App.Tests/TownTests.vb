@@ -1,4 +1,4 @@
-' The town (Town, issue 8): buying and selling a lot, buying a tool, and the game data's lookups (SaveManager).
+' The town (Town): buying and selling a lot, buying a tool, and the game data's lookups (SaveManager).
 Public Class TownTests
     <Fact>
     Public Sub BuyingALotPaysItsPriceAndSellingItRefundsHalf()
