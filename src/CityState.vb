@@ -1809,7 +1809,7 @@ Public Class CityState
         Dim parts(13) As String
 
         parts(0) = "psbktrial"
-        parts(1) = ai.xh(False, False)
+        parts(1) = ProgramVersion.VersionText(False, False)
         ' In a custom .NET format, '/' and ':' become the current culture's date and time
         ' separators, so this text depends on the machine's culture.
         parts(2) = Now.ToString("yyyy/MM/dd HH:mm:ss")

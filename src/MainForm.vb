@@ -2,7 +2,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     '画面設定
-    Private WithEvents fTitle As hh
+    Private WithEvents fTitle As TitleScreen
     Private WithEvents cMain As TavernScreen
 
     'メインフォームロード
@@ -18,7 +18,7 @@ Partial Public Class MainForm
         SoundToolsNative.STInit(Me.Handle, 0)
 
         'タイトル
-        Me.Text = "体験版　王国裏街道の宿場街 " & ai.xh(False, True)
+        Me.Text = "体験版　王国裏街道の宿場街 " & ProgramVersion.VersionText(False, True)
 
         Me.ImeMode = System.Windows.Forms.ImeMode.Off
 
@@ -47,24 +47,24 @@ Partial Public Class MainForm
         ' changes this flag.
         Dim lbOK As Boolean = True
 
-        fTitle = New hh(Me, False, True, SceneRenderer.Staff("bgm"), SceneRenderer.Staff("se"), Color.White, Color.Gold)
+        fTitle = New TitleScreen(Me, False, True, SceneRenderer.Staff("bgm"), SceneRenderer.Staff("se"), Color.White, Color.Gold)
 
         'ゲームデータ読み込み
         If lbOK = True Then
-            fTitle.feh("ゲームデータ読み込み")
+            fTitle.AddLoadingStep("ゲームデータ読み込み")
             SceneRenderer.Cities.dvv("体験版　王国裏街道の宿場街")
         End If
 
         '画像データ取得
         If lbOK = True Then
-            fTitle.feh("画像データ読み込み")
-            lbOK = New hm().few()
+            fTitle.AddLoadingStep("画像データ読み込み")
+            lbOK = New ImageLoader().LoadImages()
         End If
 
         'サウンド初期化
         If lbOK = True Then
-            fTitle.feh("サウンドデータ読み込み")
-            lbOK = New hn().fex()
+            fTitle.AddLoadingStep("サウンドデータ読み込み")
+            lbOK = New SoundLoader().LoadSounds()
             ' Volumes are applied only after the sound data step has succeeded.
             SceneRenderer.Rooms.fso = SceneRenderer.Staff("bgm")
             SceneRenderer.Rooms.fsn = SceneRenderer.Staff("se")
@@ -72,11 +72,11 @@ Partial Public Class MainForm
 
         '各画面作成
         If lbOK = True Then
-            fTitle.feh("画面構築")
+            fTitle.AddLoadingStep("画面構築")
             SceneRenderer.Buildings.fey()
             TextLoader.LoadTexts()
 
-            fTitle.fei("メイン画面")
+            fTitle.AppendToLoadingStep("メイン画面")
             cMain = New TavernScreen(Me)
 
         End If
@@ -88,7 +88,7 @@ Partial Public Class MainForm
             SceneRenderer.Rooms.qa("city")
 
             'フェード開始
-            fTitle.feg()
+            fTitle.FadeIn()
 
         Else
             If System.Windows.Forms.Screen.PrimaryScreen.BitsPerPixel <> 32 Then
@@ -129,11 +129,11 @@ Partial Public Class MainForm
 
     'フェード開始フラグ
 
-    Private Sub fTitle_ShowDisplay() Handles fTitle.gna
+    Private Sub fTitle_ShowDisplay() Handles fTitle.NewGameChosen
         cMain.ShowDisplay()
     End Sub
 
-    Private Sub fTitle_ShowTitle() Handles fTitle.gnb
+    Private Sub fTitle_ShowTitle() Handles fTitle.ContinueChosen
         cMain.ShowTitle()
     End Sub
 
@@ -145,18 +145,18 @@ Partial Public Class MainForm
         fTitle.SetVolumes(SceneRenderer.Staff("bgm"), SceneRenderer.Staff("se"))
         fTitle.Visible = True
         fTitle.BringToFront()
-        fTitle.feg()
+        fTitle.FadeIn()
     End Sub
 
     ''' <summary>
     ''' Both the stored setting, which is saved at exit, and the live volume are updated.
     ''' </summary>
-    Private Sub fTitle_BgmVolumeChanged(ByVal xiValue As Integer) Handles fTitle.gne
+    Private Sub fTitle_BgmVolumeChanged(ByVal xiValue As Integer) Handles fTitle.BgmVolumeChanged
         SceneRenderer.Staff("bgm") = xiValue
         SceneRenderer.Rooms.fso = xiValue
     End Sub
 
-    Private Sub fTitle_SeVolumeChanged(ByVal xiValue As Integer) Handles fTitle.gnf
+    Private Sub fTitle_SeVolumeChanged(ByVal xiValue As Integer) Handles fTitle.SeVolumeChanged
         SceneRenderer.Staff("se") = xiValue
         SceneRenderer.Rooms.fsn = xiValue
     End Sub

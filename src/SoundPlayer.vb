@@ -179,8 +179,9 @@ Public Class SoundPlayer
     End Sub
 
     ''' <summary>
-    ''' Adds a loaded sound (hn.fex). The entry is keyed by its Name, the key IsPlaying looks up;
-    ''' a second entry with a name already present is ignored, so the first one stays playable.
+    ''' Adds a loaded sound (SoundLoader.LoadSounds). The entry is keyed by its Name, the key
+    ''' IsPlaying looks up; a second entry with a name already present is ignored, so the first one
+    ''' stays playable.
     ''' </summary>
     Public Sub Add(ByVal snd As SoundEntry)
         If Not Me.mlist.Contains(snd.Name) Then

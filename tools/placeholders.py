@@ -2,7 +2,7 @@
 """Writes the blank placeholder assets listed in tools/placeholders.txt.
 
 The real art and sounds are not part of the project; the program only needs a file per name
-(src/hm.vb loads every image/*.png, src/hn.vb every sound/*.ogg and *.wav, both beside the exe).
+(src/ImageLoader.vb loads every image/*.png, src/SoundLoader.vb every sound/*.ogg and *.wav, both beside the exe).
 
 Lines of placeholders.txt ('#' starts a comment):
     image <name> <width> <height> [RRGGBBAA]   blank PNG, one colour (default 00000000, transparent)

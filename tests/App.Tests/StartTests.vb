@@ -114,7 +114,7 @@ Public Class StartTests
                 fontFields(i).SetValue(Nothing, kept(i))
             Next
             SoundToolsNative.STInit(0, 0)
-            Call New hn().fex()
+            Call New SoundLoader().LoadSounds()
         End Try
         Dim saved As New SettingsStore
         Assert.True(saved.Load(IO.Path.Combine(Application.StartupPath, "setting.xml")))

@@ -74,7 +74,7 @@ Public Class SystemJobTests
         EndDay()
         Assert.Equal(limit, SceneRenderer.Finance.gct)
         Assert.Equal(counter, SceneRenderer.Staff("autosaveswitch"))
-        Dim title = CType(TestGame.Field(TestGame.Form, "fTitle"), hh)
+        Dim title = CType(TestGame.Field(TestGame.Form, "fTitle"), TitleScreen)
         Assert.True(title.Visible)
         Assert.Equal(0, TestGame.Form.Controls.GetChildIndex(title))
     End Sub

@@ -2,11 +2,11 @@
 ''' 画像データ読み込み: every PNG in the image folder beside the program goes into
 ''' SceneRenderer.Images under its file name without the extension.
 ''' </summary>
-Public Class hm
+Public Class ImageLoader
     Public Const Folder As String = "image"
 
     ''' <summary>False when the folder is missing or holds no image.</summary>
-    Public Function few() As Boolean
+    Public Function LoadImages() As Boolean
         Dim dir = Path.Combine(Application.StartupPath, Folder)
         If Not Directory.Exists(dir) Then Return False
         Dim files = Directory.GetFiles(dir, "*.png")

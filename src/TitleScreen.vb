@@ -1,15 +1,16 @@
 ''' <summary>
-''' タイトル画面. While MainForm loads, feh shows each loading step and fei the part of it under way;
-''' feg fades the title in and then offers the menu: new game (gna), continue (gnb), and the BGM
-''' and SE volumes (gne, gnf with the new value, 0 to 100 in steps of 10).
+''' タイトル画面. While MainForm loads, AddLoadingStep shows each loading step and
+''' AppendToLoadingStep the part of it under way; FadeIn fades the title in and then offers the
+''' menu: new game (NewGameChosen), continue (ContinueChosen), and the BGM and SE volumes
+''' (BgmVolumeChanged, SeVolumeChanged with the new value, 0 to 100 in steps of 10).
 ''' </summary>
-Public Class hh
+Public Class TitleScreen
     Inherits PictureBox
 
-    Public Event gna()
-    Public Event gnb()
-    Public Event gne(ByVal value As Integer)
-    Public Event gnf(ByVal value As Integer)
+    Public Event NewGameChosen()
+    Public Event ContinueChosen()
+    Public Event BgmVolumeChanged(ByVal value As Integer)
+    Public Event SeVolumeChanged(ByVal value As Integer)
 
     Private Const VolumeStep As Integer = 10
     Private ReadOnly _skipFade As Boolean
@@ -50,20 +51,20 @@ Public Class hh
     End Sub
 
     ''' <summary>Shows a new loading step.</summary>
-    Public Sub feh(ByVal text As String)
+    Public Sub AddLoadingStep(ByVal text As String)
         _steps.Add(text)
         Redraw()
     End Sub
 
     ''' <summary>Shows the part of the current step that is under way.</summary>
-    Public Sub fei(ByVal text As String)
+    Public Sub AppendToLoadingStep(ByVal text As String)
         If _steps.Count = 0 Then _steps.Add("")
         _steps(_steps.Count - 1) &= "　" & text
         Redraw()
     End Sub
 
     ''' <summary>Clears the loading steps and fades the title in; the menu follows.</summary>
-    Public Sub feg()
+    Public Sub FadeIn()
         _steps.Clear()
         _fade = If(_skipFade, 0, 255)
         Redraw()
@@ -104,13 +105,13 @@ Public Class hh
         Select Case index
             Case 0, 1
                 Visible = False
-                If index = 0 Then RaiseEvent gna() Else RaiseEvent gnb()
+                If index = 0 Then RaiseEvent NewGameChosen() Else RaiseEvent ContinueChosen()
             Case 2
                 _bgm = Math.Max(0, Math.Min(100, _bgm + change))
-                RaiseEvent gne(_bgm)
+                RaiseEvent BgmVolumeChanged(_bgm)
             Case 3
                 _se = Math.Max(0, Math.Min(100, _se + change))
-                RaiseEvent gnf(_se)
+                RaiseEvent SeVolumeChanged(_se)
         End Select
         ShowVolumes()
     End Sub

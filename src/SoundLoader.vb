@@ -3,11 +3,11 @@
 ''' SceneRenderer.Rooms under its file name without the extension; .ogg files are music (looped),
 ''' .wav files are effects.
 ''' </summary>
-Public Class hn
+Public Class SoundLoader
     Public Const Folder As String = "sound"
 
     ''' <summary>False when the folder is missing or holds no sound.</summary>
-    Public Function fex() As Boolean
+    Public Function LoadSounds() As Boolean
         Dim dir = Path.Combine(Application.StartupPath, Folder)
         If Not Directory.Exists(dir) Then Return False
         Dim count As Integer = 0
