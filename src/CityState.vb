@@ -2272,17 +2272,17 @@ Public Class CityState
     End Sub
     '習得状況
     Public Function AreRequirementsMet(q101 As TextCatalog.HelpTopic, id As Integer) As Boolean
-        ' Every hc row matching the topic and id must pass. Rows are checked in order and the
+        ' Every requirement row matching the topic and id must pass. Rows are checked in order and the
         ' first failure ends the loop. An id with no rows counts as met.
         Dim ret As Boolean = True
         Dim ewx As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxq()
         Dim str2 As Boolean = False
-        For Each aohg As hc In ewx
+        For Each aohg As RequirementRow In ewx
             With aohg
-                If .glu = CInt(q101) AndAlso .glv = id Then
-                    Dim str As Boolean = CheckRequirement(CType(.glw, TextCatalog.ContentKind), .glx, .gly)
+                If .Topic = CInt(q101) AndAlso .TargetId = id Then
+                    Dim str As Boolean = CheckRequirement(CType(.Kind, TextCatalog.ContentKind), .FirstParameter, .SecondParameter)
                     If str2 = True Then
-                        GraphicsHelper.xg(CStr(aohg.glt), CStr(str), "", "", False, True)
+                        GraphicsHelper.xg(CStr(aohg.RowId), CStr(str), "", "", False, True)
                     End If
                     '取得条件チェック
                     If str = False Then
@@ -2861,11 +2861,11 @@ Public Class CityState
                     SetFriendFlag(cls.gmf)
                     SceneRenderer.pp(mhc, "city", cls.gma & "しました", True, "ffffff", 0, "", "")
                     Dim sitigeba As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dwz()
-                    Dim cls5 As he
+                    Dim cls5 As CitySpecialty
                     For Each cls5 In sitigeba
-                        If cls5.gmi = cls.gmf Then
-                            SceneRenderer.Facilities.doc(CType(cls5.gmk, TextCatalog.Ingredient))
-                            SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.IngredientText(CType(cls5.gmk, TextCatalog.Ingredient)) & "が流通します", True, "ffffff", 0, "", "")
+                        If cls5.CityId = cls.gmf Then
+                            SceneRenderer.Facilities.doc(CType(cls5.Ingredient, TextCatalog.Ingredient))
+                            SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.IngredientText(CType(cls5.Ingredient, TextCatalog.Ingredient)) & "が流通します", True, "ffffff", 0, "", "")
                         End If
                     Next
                     Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxd()
@@ -3004,7 +3004,7 @@ Public Class CityState
     End Function
 
     ''' <summary>
-    ''' Returns four parts, indexes 0 to 3, so every hf row's gmn must lie in that range.
+    ''' Returns four parts, indexes 0 to 3, so every reward part's PartIndex must lie in that range.
     ''' Repeating kinds replace the table values using round bands: rounds 1 to 10 give r 1, 11
     ''' to 20 give 3, 21 to 30 give 6, 31 to 50 give 10, 51 to 100 give 15, and above that 20.
     ''' </summary>
@@ -3015,10 +3015,10 @@ Public Class CityState
         Dim clstnr As ProposalRecord
         Dim kind As TextCatalog.TownPlan
         Dim index As Integer
-        For Each clsTrn As hf In list
+        For Each clsTrn As PlanRewardPart In list
             With clsTrn
-                If .gmm = id Then
-                    retNN(.gmn) = .gmo
+                If .PlanId = id Then
+                    retNN(.PartIndex) = .Amount
                 End If
             End With
         Next

@@ -1,25 +1,25 @@
 ''' <summary>
-''' One reward part of a plan (CityState.GetRewardParts walks this section as hf).
+''' One reward part of a plan (CityState.GetRewardParts walks this section as PlanRewardPart).
 ''' Data file part 24 (SaveManager.LoadCosts), one record a line, 4 columns separated by ',':
 ''' Id,Value1,Value2,Value3
 ''' </summary>
 Public Class CostRecord
-    Inherits hf
+    Inherits PlanRewardPart
 
     ''' <summary>
     ''' Record id, the collection key.
     ''' </summary>
     Private idCounter As Counter
     ''' <summary>
-    ''' Plan id (hf.gmm).
+    ''' Plan id (PlanRewardPart.PlanId).
     ''' </summary>
     Private value1Counter As Counter
     ''' <summary>
-    ''' Part index 0..3 (hf.gmn).
+    ''' Part index 0..3 (PlanRewardPart.PartIndex).
     ''' </summary>
     Private value2Counter As Counter
     ''' <summary>
-    ''' Amount of that part (hf.gmo).
+    ''' Amount of that part (PlanRewardPart.Amount).
     ''' </summary>
     Private value3Counter As Counter
 
@@ -74,18 +74,18 @@ Public Class CostRecord
         value3Counter = New Counter(key, 0, "")
     End Sub
 
-    ' The names hf declares (callers walk this section's collection as hf)
-    Public Overrides ReadOnly Property gmm As Integer
+    ' The names PlanRewardPart declares (callers walk this section's collection as PlanRewardPart)
+    Public Overrides ReadOnly Property PlanId As Integer
         Get
             Return Value1
         End Get
     End Property
-    Public Overrides ReadOnly Property gmn As Integer
+    Public Overrides ReadOnly Property PartIndex As Integer
         Get
             Return Value2
         End Get
     End Property
-    Public Overrides ReadOnly Property gmo As Integer
+    Public Overrides ReadOnly Property Amount As Integer
         Get
             Return Value3
         End Get

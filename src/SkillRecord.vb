@@ -4,22 +4,22 @@
 ''' Id,Value1,Value2,Value3
 ''' </summary>
 Public Class SkillRecord
-    Inherits he
+    Inherits CitySpecialty
 
     ''' <summary>
     ''' Record id, the collection key.
     ''' </summary>
     Private idCounter As Counter
     ''' <summary>
-    ''' Id of the city (friend) the speciality belongs to (he.gmi).
+    ''' Id of the city (friend) the speciality belongs to (CitySpecialty.CityId).
     ''' </summary>
     Private value1Counter As Counter
     ''' <summary>
-    ''' Slot of the speciality within its city, from 1 (he.gmj).
+    ''' Slot of the speciality within its city, from 1 (CitySpecialty.Slot).
     ''' </summary>
     Private value2Counter As Counter
     ''' <summary>
-    ''' The ingredient, a TextCatalog.Ingredient value (he.gmk).
+    ''' The ingredient, a TextCatalog.Ingredient value (CitySpecialty.Ingredient).
     ''' </summary>
     Private value3Counter As Counter
 
@@ -74,18 +74,18 @@ Public Class SkillRecord
         value3Counter = New Counter(key, 0, "")
     End Sub
 
-    ' The names he declares (callers walk this section's collection as he)
-    Public Overrides ReadOnly Property gmi As Integer
+    ' The names CitySpecialty declares (callers walk this section's collection as CitySpecialty)
+    Public Overrides ReadOnly Property CityId As Integer
         Get
             Return Value1
         End Get
     End Property
-    Public Overrides ReadOnly Property gmj As Integer
+    Public Overrides ReadOnly Property Slot As Integer
         Get
             Return Value2
         End Get
     End Property
-    Public Overrides ReadOnly Property gmk As Integer
+    Public Overrides ReadOnly Property Ingredient As Integer
         Get
             Return Value3
         End Get

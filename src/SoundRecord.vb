@@ -1,35 +1,34 @@
 ''' <summary>
-''' One requirement row (CityState.AreRequirementsMet walks this section as hc): for a topic
-''' and an id, a ContentKind check with two parameters. The getters map Value2 -> Value3,
-''' Value3 -> Value4, Value4 -> Value5, Value5 -> Value2 (SaveManager's numbering).
+''' One requirement row (CityState.AreRequirementsMet walks this section as RequirementRow):
+''' for a topic and an id, a ContentKind check with two parameters.
 ''' Data file part 19 (SaveManager.LoadSounds), one record a line, 6 columns separated by ',':
 ''' Id,Value1,Value2,Value3,Value4,Value5
 ''' </summary>
 Public Class SoundRecord
-    Inherits hc
+    Inherits RequirementRow
 
     ''' <summary>
-    ''' Record id, the collection key (hc.glt).
+    ''' Record id, the collection key (RequirementRow.RowId).
     ''' </summary>
     Private idCounter As Counter
     ''' <summary>
-    ''' TextCatalog.HelpTopic the row belongs to (hc.glu).
+    ''' TextCatalog.HelpTopic the row belongs to (RequirementRow.Topic).
     ''' </summary>
     Private value1Counter As Counter
     ''' <summary>
-    ''' Id the row applies to (hc.glv).
+    ''' Id the row applies to (RequirementRow.TargetId).
     ''' </summary>
     Private value2Counter As Counter
     ''' <summary>
-    ''' TextCatalog.ContentKind checked (hc.glw).
+    ''' TextCatalog.ContentKind checked (RequirementRow.Kind).
     ''' </summary>
     Private value3Counter As Counter
     ''' <summary>
-    ''' First parameter of the check (hc.glx).
+    ''' First parameter of the check (RequirementRow.FirstParameter).
     ''' </summary>
     Private value4Counter As Counter
     ''' <summary>
-    ''' Second parameter of the check (hc.gly).
+    ''' Second parameter of the check (RequirementRow.SecondParameter).
     ''' </summary>
     Private value5Counter As Counter
 
@@ -98,33 +97,33 @@ Public Class SoundRecord
         value5Counter = New Counter(key, 0, "")
     End Sub
 
-    ' The names hc declares (callers walk this section's collection as hc)
-    Public Overrides ReadOnly Property glt As Integer
+    ' The names RequirementRow declares (callers walk this section's collection as RequirementRow)
+    Public Overrides ReadOnly Property RowId As Integer
         Get
             Return Id
         End Get
     End Property
-    Public Overrides ReadOnly Property glu As Integer
+    Public Overrides ReadOnly Property Topic As Integer
         Get
             Return Value1
         End Get
     End Property
-    Public Overrides ReadOnly Property glv As Integer
+    Public Overrides ReadOnly Property TargetId As Integer
         Get
             Return Value2
         End Get
     End Property
-    Public Overrides ReadOnly Property glw As Integer
+    Public Overrides ReadOnly Property Kind As Integer
         Get
             Return Value3
         End Get
     End Property
-    Public Overrides ReadOnly Property glx As Integer
+    Public Overrides ReadOnly Property FirstParameter As Integer
         Get
             Return Value4
         End Get
     End Property
-    Public Overrides ReadOnly Property gly As Integer
+    Public Overrides ReadOnly Property SecondParameter As Integer
         Get
             Return Value5
         End Get

@@ -781,9 +781,9 @@ Partial Public Class TownPanel
 
                     Dim myDataList = SceneRenderer.Cities.dwz()
 
-                    For Each myData3 As he In myDataList
-                        If myData3.gmi = itemId Then
-                            GraphicsHelper.wx(canvas, "特産" & myData3.gmj & " " & SceneRenderer.Guilds.IngredientText(myData3.gmk), Fonts.Meiryo12, New RectangleF(x + 0, y + 2 + 20 + myData3.gmj * 20, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                    For Each myData3 As CitySpecialty In myDataList
+                        If myData3.CityId = itemId Then
+                            GraphicsHelper.wx(canvas, "特産" & myData3.Slot & " " & SceneRenderer.Guilds.IngredientText(myData3.Ingredient), Fonts.Meiryo12, New RectangleF(x + 0, y + 2 + 20 + myData3.Slot * 20, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                         End If
                     Next
                 End If

@@ -1,23 +1,23 @@
 ''' <summary>
 ''' A record of the data file's twenty-fifth section (SaveManager.LoadCosts, collection dxv) as
 ''' CityState names it: one reward part of a plan. SaveManager creates these as CostRecord, which
-''' inherits hf and supplies the values from its Value1 to Value3.
+''' inherits PlanRewardPart and supplies the values from its Value1 to Value3.
 ''' </summary>
-Public MustInherit Class hf
+Public MustInherit Class PlanRewardPart
 
     ''' <summary>
     ''' Id of the plan (ProposalRecord) the part belongs to.
     ''' </summary>
-    Public MustOverride ReadOnly Property gmm As Integer
+    Public MustOverride ReadOnly Property PlanId As Integer
 
     ''' <summary>
     ''' Index of the part, 0 to 3 (GetRewardParts returns four parts).
     ''' </summary>
-    Public MustOverride ReadOnly Property gmn As Integer
+    Public MustOverride ReadOnly Property PartIndex As Integer
 
     ''' <summary>
     ''' Amount of that part.
     ''' </summary>
-    Public MustOverride ReadOnly Property gmo As Integer
+    Public MustOverride ReadOnly Property Amount As Integer
 
 End Class
