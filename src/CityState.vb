@@ -1628,17 +1628,17 @@ Public Class CityState
         Return ret
     End Function
     ''' <summary>
-    ''' Lists the glr of every hb entry not yet held as a milestone whose 雇用取得 requirements all
+    ''' Lists the HireId of every HireCandidate not yet held as a milestone whose 雇用取得 requirements all
     ''' pass.
     ''' </summary>
     Public Function GetAvailableHires() As Microsoft.VisualBasic.Collection
         Dim ret As New Microsoft.VisualBasic.Collection
         Dim ewx As Microsoft.VisualBasic.Collection
         ewx = SceneRenderer.Cities.dxw()
-        For Each item As hb In ewx
-            If Me.HasMilestone(item.glr) = False Then
-                If Me.AreRequirementsMet(TextCatalog.HelpTopic.雇用取得, item.glr) = True Then
-                    ret.Add(item.glr)
+        For Each item As HireCandidate In ewx
+            If Me.HasMilestone(item.HireId) = False Then
+                If Me.AreRequirementsMet(TextCatalog.HelpTopic.雇用取得, item.HireId) = True Then
+                    ret.Add(item.HireId)
                 End If
             End If
         Next

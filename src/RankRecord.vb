@@ -1,14 +1,14 @@
 ''' <summary>
-''' A hire (CityState.GetAvailableHires walks this section as hb).
+''' A hire (CityState.GetAvailableHires walks this section as HireCandidate).
 ''' Data file part 25 (SaveManager.LoadRanks), one record a line, 2 columns separated by ',':
 ''' Id,Name
 ''' A text column may not hold ',' or ';'.
 ''' </summary>
 Public Class RankRecord
-    Inherits hb
+    Inherits HireCandidate
 
     ''' <summary>
-    ''' Hire id (hb.glr), the collection key; also its milestone and requirement id.
+    ''' Hire id (HireCandidate.HireId), the collection key; also its milestone and requirement id.
     ''' </summary>
     Private idCounter As Counter
     ''' <summary>
@@ -53,8 +53,8 @@ Public Class RankRecord
         nameText = ""
     End Sub
 
-    ' The names hb declares (callers walk this section's collection as hb)
-    Public Overrides ReadOnly Property glr As Integer
+    ' The names HireCandidate declares (callers walk this section's collection as HireCandidate)
+    Public Overrides ReadOnly Property HireId As Integer
         Get
             Return Id
         End Get

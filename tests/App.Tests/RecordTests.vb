@@ -9,7 +9,7 @@ Public Class RecordTests
     <InlineData("FacilityInfo", "2,裏庭,3000,500", "gjj=2 gjk=裏庭 gjl=3000 gjm=500")>
     <InlineData("Material", "5,9,14", "Id=5 gji=14")>
     <InlineData("ProposalRecord", "8,水路整備,14,1,30,2,6,7", "glz=8 gma=水路整備 gmb=14 gmc=True gmd=30 gme=2 gmf=6 Value5=7")>
-    <InlineData("RankRecord", "4,料理人", "glr=4 Name=料理人")>
+    <InlineData("RankRecord", "4,料理人", "HireId=4 Name=料理人")>
     <InlineData("RecipeIngredient", "9,31,12,3", "Id=9 gki=31 gkj=12 gkk=3")>
     <InlineData("Requirement", "6,144,2,5,3", "Id=6 gkd=144 Value2=2 gkf=5 gkg=3")>
     <InlineData("SkillRecord", "10,2,1,5", "Id=10 CityId=2 Slot=1 Ingredient=5")>
