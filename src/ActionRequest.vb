@@ -1,5 +1,5 @@
 ''' <summary>
-''' Sort order for a list of ListItem rows, handed to GraphicsHelper.vj / SortItems. Each key is a
+''' Sort order for a list of ListItem rows, handed to GraphicsHelper.SortItems. Each key is a
 ''' ListItem column; keys apply in the order given, the first one deciding first. A key starts
 ''' ascending, and giving the same column again right after it makes that key descending. For
 ''' example yc(2), yc(1), yc(1) sorts by column 2 ascending, then by column 1 descending.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' An exploration place (CityState missions, FindNpc = dyd).
+''' An exploration place (CityState missions, SaveManager.FindNpc).
 ''' Data file part 6 (SaveManager.LoadNpcs), one record a line, 4 columns separated by ',':
 ''' Id,Name,Value1,Value2
 ''' A text column may not hold ',' or ';'.

@@ -220,19 +220,4 @@ Public Class RecordStore
         objK.Note = arg_Note
         _names.Add(objK)
     End Sub
-    Public Function fqf(ByVal arg_ID As Integer) As String
-        Return GetNameById(arg_ID)
-    End Function
-    Public Function fqg(ByVal arg_ID As Integer) As String
-        Return GetNoteById(arg_ID)
-    End Function
-    Public Function fqh(ByVal arg_ShipID As Integer, ByVal arg_LV As Integer) As LevelRecord
-        Return FindLevel(arg_ShipID, arg_LV)
-    End Function
-    Public Function fqi(ByVal arg_ShipID As Integer) As String
-        Return GetTextById(arg_ShipID)
-    End Function
-    Public Function fqj(ByVal arg_ShipID As Integer) As Integer
-        Return CountLevels(arg_ShipID)
-    End Function
 End Class

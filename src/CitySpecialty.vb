@@ -1,5 +1,5 @@
 ''' <summary>
-''' A record of the data file's third section (SaveManager.LoadSkills, collection dwz) as CityState
+''' A record of the data file's third section (SaveManager.LoadSkills, collection SkillCollection) as CityState
 ''' and TownPanel name it: a city's speciality ingredient. SaveManager creates these as SkillRecord,
 ''' which inherits CitySpecialty and supplies the three values from its Value1 to Value3.
 ''' </summary>

@@ -646,19 +646,19 @@ Public Class CityState
         parts(17) = CStr(_tournamentFlag.yr())
         For Each w3 In _friends
             ' Each item is followed by ':', and the joined text is then passed through
-            ' GraphicsHelper.vx before it is stored. With an empty collection the loop adds
-            ' nothing and the part is still Nothing when vx gets it.
+            ' GraphicsHelper.RemoveLastSeparator before it is stored. With an empty collection the loop adds
+            ' nothing and the part is still Nothing when RemoveLastSeparator gets it.
             parts(18) = parts(18) & w3.Serialize() & ":"
         Next
-        parts(18) = GraphicsHelper.vx(parts(18))
+        parts(18) = GraphicsHelper.RemoveLastSeparator(parts(18))
         For Each w4 In _projects
             parts(19) = parts(19) & w4.Serialize() & ":"
         Next
-        parts(19) = GraphicsHelper.vx(parts(19))
+        parts(19) = GraphicsHelper.RemoveLastSeparator(parts(19))
         For Each w5 In _quests
             parts(20) = parts(20) & w5.eye() & ":"
         Next
-        parts(20) = GraphicsHelper.vx(parts(20))
+        parts(20) = GraphicsHelper.RemoveLastSeparator(parts(20))
 
         parts(21) = CStr(_auxValueA.yr())
         parts(22) = CStr(_auxValueB.yr())
@@ -666,15 +666,15 @@ Public Class CityState
         For Each w6 In _commodities
             parts(24) = parts(24) & w6.eyo() & ":"
         Next
-        parts(24) = GraphicsHelper.vx(parts(24))
+        parts(24) = GraphicsHelper.RemoveLastSeparator(parts(24))
         For Each w7 In _travels
             parts(25) = parts(25) & w7.eze() & ":"
         Next
-        parts(25) = GraphicsHelper.vx(parts(25))
+        parts(25) = GraphicsHelper.RemoveLastSeparator(parts(25))
         For Each w7y In _missions
             parts(26) = parts(26) & w7y.fac() & ":"
         Next
-        parts(26) = GraphicsHelper.vx(parts(26))
+        parts(26) = GraphicsHelper.RemoveLastSeparator(parts(26))
 
         parts(27) = CStr(_stockA.yr())
         parts(28) = CStr(_stockB.yr())
@@ -688,16 +688,16 @@ Public Class CityState
         For Each ewy In _stockEntries
             parts(34) = parts(34) & ewy.Serialize() & ":"
         Next
-        parts(34) = GraphicsHelper.vx(parts(34))
+        parts(34) = GraphicsHelper.RemoveLastSeparator(parts(34))
         For Each ea4 In _zones
             parts(35) = parts(35) & ea4.Serialize() & ":"
         Next
-        parts(35) = GraphicsHelper.vx(parts(35))
+        parts(35) = GraphicsHelper.RemoveLastSeparator(parts(35))
 
         For Each ecx As MilestoneRecord In _milestones
             parts(36) = parts(36) & ecx.fak() & ":"
         Next
-        parts(36) = GraphicsHelper.vx(parts(36))
+        parts(36) = GraphicsHelper.RemoveLastSeparator(parts(36))
         parts(37) = CStr(_festivalKind.yr())
         parts(38) = CStr(_festivalDaysLeft.yr())
 
@@ -964,9 +964,9 @@ Public Class CityState
     '健康度による怪我人の発生確率
     Private Function RollInjury(ba As Integer) As Boolean
         Dim ret As Boolean = False
-        ' The threshold is (11 - ba) * 8 + 20, compared with GraphicsHelper.vo(1, 100). ba 3
+        ' The threshold is (11 - ba) * 8 + 20, compared with GraphicsHelper.RandomRange(1, 100). ba 3
         ' gives 84, ba 10 gives 28 and ba 11 gives 20. A lower ba raises the threshold.
-        If (11 - ba) * 8 + 20 >= GraphicsHelper.vo(1, 100) Then
+        If (11 - ba) * 8 + 20 >= GraphicsHelper.RandomRange(1, 100) Then
             ret = True
         End If
         Return ret
@@ -988,20 +988,20 @@ Public Class CityState
         Dim mission As MissionRecord
         Dim city As Assignment
         For Each mission In _missions
-            ' city comes from SceneRenderer.Cities.dyd for the mission's gll. Its gkr, gks and
+            ' city comes from SceneRenderer.Cities.FindNpc for the mission's gll. Its gkr, gks and
             ' gkp drive the injury thresholds, the level term and the multiplier below.
-            city = SceneRenderer.Cities.dyd(mission.gll)
+            city = SceneRenderer.Cities.FindNpc(mission.gll)
             If mission.glk < 20 Then
-                mission.ezp(GraphicsHelper.vo(20, 50))
+                mission.ezp(GraphicsHelper.RandomRange(20, 50))
             Else
                 Dim risk As Integer
-                ' risk = gkr * vo(20, 30) + cityLevel^2 * vo(3, 8), then multiplied by project
+                ' risk = gkr * RandomRange(20, 30) + cityLevel^2 * RandomRange(3, 8), then multiplied by project
                 ' level + 1. Example: gkr 2 with 25, city level 3 with 5, and project level 1
                 ' give (50 + 45) * 2 = 190.
-                risk = CInt(city.gkr * GraphicsHelper.vo(20, 30) + GetCityLevel(city.gks) ^ 2 * GraphicsHelper.vo(3, 8))
+                risk = CInt(city.gkr * GraphicsHelper.RandomRange(20, 30) + GetCityLevel(city.gks) ^ 2 * GraphicsHelper.RandomRange(3, 8))
                 Dim mult As Integer = GetProjectLevel(city.gkp) + 1
                 risk = risk * mult
-                Dim r As Integer = GraphicsHelper.vo(1, 100)
+                Dim r As Integer = GraphicsHelper.RandomRange(1, 100)
                 ' r splits the day into three outcomes: up to 30, up to 60, and above 60.
                 If r <= 30 Then
                     For i As Integer = 1 To 2
@@ -1018,7 +1018,7 @@ Public Class CityState
                                 mission.ezz(1)
                             End If
                         Next
-                        mission.ezq(GraphicsHelper.vo(10, risk \ 2))
+                        mission.ezq(GraphicsHelper.RandomRange(10, risk \ 2))
                         If RollInjury(city.gkr) = True Then
                             Dim gemN As Integer = PickRewardItem(mission.gll)
                             ' PickRewardItem returns 0 when no item fits the place and tier,
@@ -1028,7 +1028,7 @@ Public Class CityState
                             End If
                         End If
                     Else
-                        mission.ezq(GraphicsHelper.vo(risk \ 2, risk))
+                        mission.ezq(GraphicsHelper.RandomRange(risk \ 2, risk))
                     End If
                 ElseIf r <= 60 Then
                     If risk <= mission.gln Then
@@ -1041,7 +1041,7 @@ Public Class CityState
                         End If
                         For i As Integer = 1 To 2
                             If RollInjury(city.gkr) = True Then
-                                mission.ezz(GraphicsHelper.vo(m1 \ 4, m1 \ 2))
+                                mission.ezz(GraphicsHelper.RandomRange(m1 \ 4, m1 \ 2))
                             End If
                         Next
                         If RollInjury(city.gkr) = True Then
@@ -1051,7 +1051,7 @@ Public Class CityState
                             End If
                         End If
                     Else
-                        mission.ezz(GraphicsHelper.vo(1, 3))
+                        mission.ezz(GraphicsHelper.RandomRange(1, 3))
                     End If
                 Else
                     ' Starts with 3 reward checks and adds one for each of three passing tests
@@ -1059,7 +1059,7 @@ Public Class CityState
                     ' threshold of 70.
                     Dim haniN As Integer = 3
                     For i As Integer = 1 To 3
-                        If GraphicsHelper.vo(1, 100) <= (11 - city.gkr) * 10 Then
+                        If GraphicsHelper.RandomRange(1, 100) <= (11 - city.gkr) * 10 Then
                             haniN = haniN + 1
                         End If
                     Next
@@ -1086,7 +1086,7 @@ Public Class CityState
             End If
         Next
 
-        SceneRenderer.pp(mhc, "city", "ニュース", False, "ffffff", 0, "", "")
+        SceneRenderer.AddReport(mhc, "city", "ニュース", False, "ffffff", 0, "", "")
     End Sub
 
     ''' <summary>
@@ -1107,7 +1107,7 @@ Public Class CityState
         If Me(2) = 0 Then
             AddEnergyCapped(6)
             Dim str As Integer
-            str = GraphicsHelper.vo(CInt(MaxEnergy * 0.1), CInt(MaxEnergy * 0.2))
+            str = GraphicsHelper.RandomRange(CInt(MaxEnergy * 0.1), CInt(MaxEnergy * 0.2))
             If str > maxRestore Then
                 str = maxRestore
             End If
@@ -1128,19 +1128,19 @@ Public Class CityState
         ' both ratings.
         UpdateEconomy()
         If befN <> Economy Then
-            SceneRenderer.pp(mhc, "city", "景気が" & SceneRenderer.Guilds.RatingText(CType(befN, TextCatalog.Rating)) & "から" & SceneRenderer.Guilds.RatingText(CType(Economy, TextCatalog.Rating)) & "になりました", True, "ffffff", 1, "", "")
+            SceneRenderer.AddReport(mhc, "city", "景気が" & SceneRenderer.Guilds.RatingText(CType(befN, TextCatalog.Rating)) & "から" & SceneRenderer.Guilds.RatingText(CType(Economy, TextCatalog.Rating)) & "になりました", True, "ffffff", 1, "", "")
         End If
 
         '治安の設定
         Dim befA As Integer = Security
         UpdateSecurity()
         If befA <> Security Then
-            SceneRenderer.pp(mhc, "city", "治安が" & SceneRenderer.Guilds.RatingText(CType(befA, TextCatalog.Rating)) & "から" & SceneRenderer.Guilds.RatingText(CType(Security, TextCatalog.Rating)) & "になりました", True, "ffffff", 1, "", "")
+            SceneRenderer.AddReport(mhc, "city", "治安が" & SceneRenderer.Guilds.RatingText(CType(befA, TextCatalog.Rating)) & "から" & SceneRenderer.Guilds.RatingText(CType(Security, TextCatalog.Rating)) & "になりました", True, "ffffff", 1, "", "")
         End If
 
         '世界共通の天気を決める
         DecideWeather()
-        SceneRenderer.pp(mhc, "city", "今日の天気は" & SceneRenderer.Guilds.WeatherText(CType(Weather, TextCatalog.Weather)) & "です", True, "ffffff", 1, "", "")
+        SceneRenderer.AddReport(mhc, "city", "今日の天気は" & SceneRenderer.Guilds.WeatherText(CType(Weather, TextCatalog.Weather)) & "です", True, "ffffff", 1, "", "")
 
         ' FestivalKind 0 means no festival is running. FestivalDaysLeft then counts down a gap
         ' before another may start. A running festival counts down its own days in the Else
@@ -1184,7 +1184,7 @@ Public Class CityState
                     End If
                     If kinds.Count > 0 Then
                         ' Collection indexes start at 1, hence the range 1 to kinds.Count.
-                        FestivalKind = CInt(kinds(GraphicsHelper.vo(1, kinds.Count, rolls(1))))
+                        FestivalKind = CInt(kinds(GraphicsHelper.RandomRange(1, kinds.Count, rolls(1))))
                         FestivalDaysLeft = 10
                     End If
                 End If
@@ -1202,7 +1202,7 @@ Public Class CityState
             End If
             ' Announces a festival that was set on this same day.
             If FestivalKind > 0 Then
-                SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "を開催します", True, "ffffff", 1, "", "")
+                SceneRenderer.AddReport(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "を開催します", True, "ffffff", 1, "", "")
             End If
         Else
             ' Example: a festival set to 10 days on day D reaches 0 here on day D + 10. The
@@ -1210,11 +1210,11 @@ Public Class CityState
             ' festival.
             ReduceStockG(1)
             If FestivalDaysLeft = 0 Then
-                SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "が終了しました", True, "ffffff", 1, "", "")
+                SceneRenderer.AddReport(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "が終了しました", True, "ffffff", 1, "", "")
                 FestivalKind = 0
                 FestivalDaysLeft = 5
             Else
-                SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "が開催中です(あと" & FestivalDaysLeft & "日)", True, "ffffff", 1, "", "")
+                SceneRenderer.AddReport(mhc, "city", SceneRenderer.Guilds.FestivalText(CType(FestivalKind, TextCatalog.Festival)) & "が開催中です(あと" & FestivalDaysLeft & "日)", True, "ffffff", 1, "", "")
             End If
         End If
 
@@ -1238,8 +1238,8 @@ Public Class CityState
                 If wc.Quantity > 0 Then
                     If wc.Level > 0 Then
                         Dim base As Integer = GetCityLevel(wc.Quantity)
-                        If 5 + base * 4 >= GraphicsHelper.vo(1, 100) Then
-                            wc.SetLevel(GraphicsHelper.vo(2, 4 + base \ 2))
+                        If 5 + base * 4 >= GraphicsHelper.RandomRange(1, 100) Then
+                            wc.SetLevel(GraphicsHelper.RandomRange(2, 4 + base \ 2))
                             If wc.Level < 0 Then
                                 wc.Level = 0
                             End If
@@ -1249,7 +1249,7 @@ Public Class CityState
                 End If
             Next
             If c > 0 Then
-                SceneRenderer.pp(mhc, "city", c & "都市で友好度が減少しました", True, "ffffff", 0, "", "")
+                SceneRenderer.AddReport(mhc, "city", c & "都市で友好度が減少しました", True, "ffffff", 0, "", "")
             End If
         End If
 
@@ -1300,9 +1300,9 @@ Public Class CityState
             End If
             If lodg_nbr(i) > cls2(i) Then
                 cls2(i) = lodg_nbr(i)
-                SceneRenderer.pp(mhc, wt4, wt2, True, "ffffff", 1, "更新", wt3)
+                SceneRenderer.AddReport(mhc, wt4, wt2, True, "ffffff", 1, "更新", wt3)
             ElseIf wf = True Then
-                SceneRenderer.pp(mhc, wt4, wt2, True, "ffffff", 1, "", wt3)
+                SceneRenderer.AddReport(mhc, wt4, wt2, True, "ffffff", 1, "", wt3)
             End If
         Next
 
@@ -1346,13 +1346,13 @@ Public Class CityState
     Private Function PickRewardItem(id As Integer) As Integer
         Dim ret As Integer
         Dim items As Microsoft.VisualBasic.Collection
-        items = SceneRenderer.Cities.dxe()
+        items = SceneRenderer.Cities.EventCollection()
         Dim mc As Integer
         mc = Me.GetMaxRank(id)
         Dim imin As Integer = 1
         Dim retN As Integer = 0
         If mc = 4 Then
-            Dim ir As Integer = GraphicsHelper.vo(1, 100)
+            Dim ir As Integer = GraphicsHelper.RandomRange(1, 100)
             If ir <= 30 Then
                 imin = 1
             ElseIf ir <= 55 Then
@@ -1363,7 +1363,7 @@ Public Class CityState
                 imin = 4
             End If
         ElseIf mc = 3 Then
-            Dim ir As Integer = GraphicsHelper.vo(1, 100)
+            Dim ir As Integer = GraphicsHelper.RandomRange(1, 100)
             If ir <= 40 Then
                 imin = 1
             ElseIf ir <= 75 Then
@@ -1402,7 +1402,7 @@ Public Class CityState
             Case Else
                 wI = {0, 0, 0, 0, 0, 1, 1, 1, 2, 2}
         End Select
-        Weather = wI(GraphicsHelper.vo(0, wI.Count - 1))
+        Weather = wI(GraphicsHelper.RandomRange(0, wI.Count - 1))
     End Sub
 
     ''' <summary>
@@ -1426,12 +1426,12 @@ Public Class CityState
             Dim chg As Boolean = True
             If checkAgaru = True AndAlso checkHageshiku = False Then
                 ' Only StockA reached thr. wN1 is StockB as a percentage of thr, and a value
-                ' above 100 from vo(1, 100 + wN1) lowers Economy instead. Example: thr 300 and
+                ' above 100 from RandomRange(1, 100 + wN1) lowers Economy instead. Example: thr 300 and
                 ' StockB 150 give wN1 50, so 101 to 150 of the range 1 to 150 lower it.
                 wN1 = CInt((StockB / thr) * 100)
 
                 '景気が下がる
-                If GraphicsHelper.vo(1, 100 + wN1) > 100 Then
+                If GraphicsHelper.RandomRange(1, 100 + wN1) > 100 Then
                     chg = False
                 End If
 
@@ -1439,10 +1439,10 @@ Public Class CityState
                 ' Only StockB reached thr. Here a value up to 100 lowers Economy, and a larger
                 ' StockA widens the part above 100 that raises it.
                 wN1 = CInt((StockA / thr) * 100)
-                If GraphicsHelper.vo(1, 100 + wN1) <= 100 Then
+                If GraphicsHelper.RandomRange(1, 100 + wN1) <= 100 Then
                     chg = False
                 End If
-            ElseIf GraphicsHelper.vo(1, 200) <= 100 Then
+            ElseIf GraphicsHelper.RandomRange(1, 200) <= 100 Then
                 ' Both reached thr, and a value up to 100 out of 200 lowers Economy.
                 chg = False
             End If
@@ -1486,16 +1486,16 @@ Public Class CityState
             If checkAgaru = True AndAlso checkHageshiku = False Then
                 wN1 = CInt((SecurityAccumB / thr) * 100)
 
-                If GraphicsHelper.vo(1, 100 + wN1) > 100 Then
+                If GraphicsHelper.RandomRange(1, 100 + wN1) > 100 Then
                     chg = False
                 End If
 
             ElseIf checkAgaru = False AndAlso checkHageshiku = True Then
                 wN1 = CInt((SecurityAccumA / thr) * 100)
-                If GraphicsHelper.vo(1, 100 + wN1) <= 100 Then
+                If GraphicsHelper.RandomRange(1, 100 + wN1) <= 100 Then
                     chg = False
                 End If
-            ElseIf GraphicsHelper.vo(1, 200) <= 100 Then
+            ElseIf GraphicsHelper.RandomRange(1, 200) <= 100 Then
                 chg = False
             End If
 
@@ -1522,7 +1522,7 @@ Public Class CityState
     Public Function GetMaxRank(mindf As Integer) As Integer
         Dim retN As Integer = 0
         Dim items As Microsoft.VisualBasic.Collection
-        items = SceneRenderer.Cities.dxe()
+        items = SceneRenderer.Cities.EventCollection()
         For Each item As Equipment In items
             '場所
             If item.gkm = mindf Then
@@ -1583,7 +1583,7 @@ Public Class CityState
     End Sub
     ''' <summary>
     ''' Moves every entry for planId out of _stockEntries. For each one it hands item and count
-    ''' to Facilities.dos, records them through AddTravel and removes the entry. It returns the
+    ''' to Facilities.AddItemStock, records them through AddTravel and removes the entry. It returns the
     ''' total count.
     ''' </summary>
     Private Function ReturnStockEntries(planId As Integer) As Integer
@@ -1594,7 +1594,7 @@ Public Class CityState
             Dim entry As CounterSet = CType(_stockEntries.Item(i), CounterSet)
             If entry.SecondCounter = planId Then
                 '帰還
-                SceneRenderer.Facilities.dos(entry.ThirdCounter, entry.FourthCounter)
+                SceneRenderer.Facilities.AddItemStock(entry.ThirdCounter, entry.FourthCounter)
                 Me.AddTravel(planId, entry.ThirdCounter, entry.FourthCounter)
                 Me._stockEntries.Remove("ID" & entry.FirstCounter)
                 ret = ret + entry.FourthCounter
@@ -1634,7 +1634,7 @@ Public Class CityState
     Public Function GetAvailableHires() As Microsoft.VisualBasic.Collection
         Dim ret As New Microsoft.VisualBasic.Collection
         Dim ewx As Microsoft.VisualBasic.Collection
-        ewx = SceneRenderer.Cities.dxw()
+        ewx = SceneRenderer.Cities.RankCollection()
         For Each item As HireCandidate In ewx
             If Me.HasMilestone(item.HireId) = False Then
                 If Me.AreRequirementsMet(TextCatalog.HelpTopic.雇用取得, item.HireId) = True Then
@@ -1780,7 +1780,7 @@ Public Class CityState
         Security = 3
         ' Friend id 0 is added here. The season-start friendship loss skips Quantity 0.
         AddFriend(0)
-        Seed = GraphicsHelper.vo(1, 100000)
+        Seed = GraphicsHelper.RandomRange(1, 100000)
         ' Zone counts must match the rotation bounds: 13 年記録 and 13 最終記録 slots for the wrap
         ' after 12, and 31 記録集計 slots for the wrap after 30. With the three single zones that
         ' makes 60 zones, ids 1 to 60.
@@ -1818,7 +1818,7 @@ Public Class CityState
         parts(3) = _playTime.abd(DateDiff(DateInterval.Second, _timerStart, Now))
         parts(4) = CStr(Day)
         parts(5) = CStr(Gold)
-        parts(6) = CStr(SceneRenderer.Progress.dsq())
+        parts(6) = CStr(SceneRenderer.Progress.TotalMembers())
         parts(7) = CStr(SceneRenderer.Finance.Energy)
         parts(8) = CStr(MaxEnergy)
         parts(9) = ""
@@ -1934,13 +1934,13 @@ Public Class CityState
             Case TextCatalog.ActionType.kate_do_iroha_kino
                 retInt = 4 + me_lv * 3
                 ' Example me_lv 4, ju_lv 9: Ceiling(2 * 3) = 6, and 6 \ 2 + 3 = 6. Results
-                ' from 100 go through GraphicsHelper.vz with 1, and results from 1000 with 2.
+                ' from 100 go through GraphicsHelper.RoundDigits with 1, and results from 1000 with 2.
                 retInt = CInt(Math.Ceiling(Math.Sqrt(me_lv) * Math.Sqrt(ju_lv)) \ 2 + 3)
                 Select Case retInt
                     Case Is >= 1000
-                        retInt = GraphicsHelper.vz(retInt, 2)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 2)
                     Case Is >= 100
-                        retInt = GraphicsHelper.vz(retInt, 1)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 1)
                 End Select
             Case TextCatalog.ActionType.kate_do_iroha_kidoku
                 retInt = 0
@@ -1951,8 +1951,8 @@ Public Class CityState
                 ' Uses the town level from SceneRenderer, not me_lv. Level 3 gives 36.
                 retInt = CInt(Math.Ceiling(SceneRenderer.GetCityLevel() ^ 2 * 4))
             Case TextCatalog.ActionType.kate_do_siz1_mage_shueki
-                ' Example me_lv 2, ju_lv 3, dob() 100: 5 + 8 + 12 + Ceiling(1000 / 40) = 50.
-                retInt = CInt(5 + (me_lv - 1) ^ 2 * 8 + ju_lv * 4 + Math.Ceiling(SceneRenderer.Facilities.dob() ^ 1.5 / 40))
+                ' Example me_lv 2, ju_lv 3, CountUnlockedRecipes() 100: 5 + 8 + 12 + Ceiling(1000 / 40) = 50.
+                retInt = CInt(5 + (me_lv - 1) ^ 2 * 8 + ju_lv * 4 + Math.Ceiling(SceneRenderer.Facilities.CountUnlockedRecipes() ^ 1.5 / 40))
             Case TextCatalog.ActionType.kate_do_siz1_system
                 retInt = 0
             Case TextCatalog.ActionType.kate_do_siz1_kitei
@@ -2036,16 +2036,16 @@ Public Class CityState
                 retInt = 0
             Case TextCatalog.ActionType.kate_do_taikai
                 ' Example me_lv 1000, ju_lv 16: 40 * 4 / 1.5 is about 106.7, Ceiling gives
-                ' 107, then vz with 1. Anything below 10 is raised to 10. ComputeTravelReward
+                ' 107, then RoundDigits with 1. Anything below 10 is raised to 10. ComputeTravelReward
                 ' passes the reward total as me_lv and the mission duration as ju_lv.
                 retInt = CInt(Math.Ceiling(me_lv / 25 * Math.Sqrt(ju_lv) / 1.5))
                 If retInt < 10 Then
                     retInt = 10
                 ElseIf retInt >= 100 Then
                     If retInt < 1000 Then
-                        retInt = GraphicsHelper.vz(retInt, 1)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 1)
                     Else
-                        retInt = GraphicsHelper.vz(retInt, 2)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 2)
                     End If
                 End If
             Case TextCatalog.ActionType.kate_do_iroha_kiroku
@@ -2053,9 +2053,9 @@ Public Class CityState
                 retInt = CInt(10 + Math.Ceiling(Math.Sqrt(me_lv) * (ju_lv / 3) / 10))
                 If retInt >= 100 Then
                     If retInt < 1000 Then
-                        retInt = GraphicsHelper.vz(retInt, 1)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 1)
                     Else
-                        retInt = GraphicsHelper.vz(retInt, 2)
+                        retInt = GraphicsHelper.RoundDigits(retInt, 2)
                     End If
                 End If
             Case TextCatalog.ActionType.kate_do_kinu_kihon
@@ -2120,7 +2120,7 @@ Public Class CityState
     ''' <summary>
     ''' Returns the message for a condition that blocks the action, or "" when the action is
     ''' allowed. Condition 5 blocks the 学校 actions and kume_group. Condition 1 blocks
-    ''' mana_kaifuku unless Facilities.doz() is True. Condition 4 blocks the kinu, fine and ale
+    ''' mana_kaifuku unless Facilities.HasActiveSideEffectItem() is True. Condition 4 blocks the kinu, fine and ale
     ''' actions. Condition 6 blocks the iroha, sade, taikai and alps actions, and condition 7
     ''' blocks siz1_mage_shueki.
     ''' </summary>
@@ -2139,7 +2139,7 @@ Public Class CityState
                 End If
 
             Case TextCatalog.ActionType.kate_do_mana_kaifuku
-                If Me(1) > 0 AndAlso Not SceneRenderer.Facilities.doz() Then
+                If Me(1) > 0 AndAlso Not SceneRenderer.Facilities.HasActiveSideEffectItem() Then
                     ret = "マナ酔いがするため、この行動はできません"
                 End If
             Case TextCatalog.ActionType.kate_do_kinu_taiatari, TextCatalog.ActionType.kate_do_kinu_kihon, TextCatalog.ActionType.kate_do_kinu_koutai, TextCatalog.ActionType.kate_do_fine_kyushu, TextCatalog.ActionType.kate_do_fine_yasai, TextCatalog.ActionType.kate_do_fine_hikigane, TextCatalog.ActionType.kate_do_fine_simin, TextCatalog.ActionType.kate_do_fine_komugi, TextCatalog.ActionType.kate_do_ale_koukoku, TextCatalog.ActionType.kate_do_ale_kakuchou, TextCatalog.ActionType.kate_do_ale_miryou
@@ -2275,14 +2275,14 @@ Public Class CityState
         ' Every requirement row matching the topic and id must pass. Rows are checked in order and the
         ' first failure ends the loop. An id with no rows counts as met.
         Dim ret As Boolean = True
-        Dim ewx As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxq()
+        Dim ewx As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.SoundCollection()
         Dim str2 As Boolean = False
         For Each aohg As RequirementRow In ewx
             With aohg
                 If .Topic = CInt(q101) AndAlso .TargetId = id Then
                     Dim str As Boolean = CheckRequirement(CType(.Kind, TextCatalog.ContentKind), .FirstParameter, .SecondParameter)
                     If str2 = True Then
-                        GraphicsHelper.xg(CStr(aohg.RowId), CStr(str), "", "", False, True)
+                        GraphicsHelper.Log(CStr(aohg.RowId), CStr(str), "", "", False, True)
                     End If
                     '取得条件チェック
                     If str = False Then
@@ -2315,25 +2315,25 @@ Public Class CityState
             Case TextCatalog.ContentKind.sekkyoku_certain_prospects
                 retBool = GetFriendFlag(int2)
             Case TextCatalog.ContentKind.sekkyoku_kaihatsu_heisoku
-                retBool = SceneRenderer.Progress.dul(int2)
+                retBool = SceneRenderer.Progress.IsResearchUnlocked(int2)
             Case TextCatalog.ContentKind.sekkyoku_kinyouhouku
-                If SceneRenderer.Facilities.dod(CType(int2, TextCatalog.Ingredient)) >= int3 Then
+                If SceneRenderer.Facilities.GetDecorationCount(CType(int2, TextCatalog.Ingredient)) >= int3 Then
                     retBool = True
                 End If
             Case TextCatalog.ContentKind.sekkyoku_potion
-                If SceneRenderer.Progress.dsp(CType(int2, TextCatalog.WorkerKind)) >= int3 Then
+                If SceneRenderer.Progress.GetFactionMembers(CType(int2, TextCatalog.WorkerKind)) >= int3 Then
                     retBool = True
                 End If
             Case TextCatalog.ContentKind.sekkyoku_bukky
-                If SceneRenderer.Progress.dsq() >= int3 Then
+                If SceneRenderer.Progress.TotalMembers() >= int3 Then
                     retBool = True
                 End If
             Case TextCatalog.ContentKind.sekkyoku_heisoku
-                retBool = SceneRenderer.Facilities.doa(int2)
+                retBool = SceneRenderer.Facilities.IsRecipeUnlocked(int2)
             Case TextCatalog.ContentKind.sekkyoku_killing_bee
-                retBool = SceneRenderer.Progress.dtc(int2)
+                retBool = SceneRenderer.Progress.HasLandmark(int2)
             Case TextCatalog.ContentKind.sekkyoku_kouchi_shindo
-                retBool = SceneRenderer.Facilities.dov(int2)
+                retBool = SceneRenderer.Facilities.IsItemReady(int2)
             Case TextCatalog.ContentKind.sekkyoku_rankai
                 If int3 = 0 Then
                     retBool = IsProjectDone(int2)
@@ -2353,37 +2353,37 @@ Public Class CityState
                     End If
                 End If
             Case TextCatalog.ContentKind.sekkyoku_offer
-                retBool = SceneRenderer.Progress.dtf(int2)
+                retBool = SceneRenderer.Progress.HasFacility(int2)
             Case TextCatalog.ContentKind.sekkyoku_date
                 retBool = CheckGameStat(CType(int2, TextCatalog.GameStat), int3)
 
             Case TextCatalog.ContentKind.sekkyoku_pc
                 If int3 = 0 Then
-                    If SceneRenderer.Facilities.dna(int2) = True Then
+                    If SceneRenderer.Facilities.IsInstalled(int2) = True Then
                         retBool = True
                     End If
                 Else
-                    If SceneRenderer.Facilities.dnt(int2, 0) >= int3 Then
+                    If SceneRenderer.Facilities.GetFacilityUse(int2, 0) >= int3 Then
                         retBool = True
                     End If
                 End If
 
             Case TextCatalog.ContentKind.sekkyoku_kitei
-                If SceneRenderer.Facilities.dmy(CType(int2, TextCatalog.BuildingWing)) >= int3 Then
+                If SceneRenderer.Facilities.GetRoomLevel(CType(int2, TextCatalog.BuildingWing)) >= int3 Then
                     retBool = True
                 End If
             Case TextCatalog.ContentKind.sekkyoku_money
-                If CInt(SceneRenderer.Facilities.dlz()) >= int2 Then
+                If CInt(SceneRenderer.Facilities.GetHotelRank()) >= int2 Then
                     retBool = True
                 End If
             Case TextCatalog.ContentKind.sekkyoku_key
                 ' An int3 other than 0 or 1 returns False.
                 If int3 = 0 Then
-                    If SceneRenderer.Facilities.dqj(int2) = True Then
+                    If SceneRenderer.Facilities.IsAssigned(int2) = True Then
                         retBool = True
                     End If
                 ElseIf int3 = 1 Then
-                    retBool = SceneRenderer.Facilities.dqh(int2)
+                    retBool = SceneRenderer.Facilities.IsStaffAvailable(int2)
                 End If
         End Select
         Return retBool
@@ -2433,7 +2433,7 @@ Public Class CityState
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_kaitaku
-                If SceneRenderer.Facilities.dqs() >= dd Then
+                If SceneRenderer.Facilities.CountAssignedStaff() >= dd Then
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_project
@@ -2445,7 +2445,7 @@ Public Class CityState
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_mage
-                If SceneRenderer.Facilities.dob() >= dd Then
+                If SceneRenderer.Facilities.CountUnlockedRecipes() >= dd Then
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_shisetsu
@@ -2453,11 +2453,11 @@ Public Class CityState
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_zenmetu
-                If SceneRenderer.Facilities.dnw() >= dd Then
+                If SceneRenderer.Facilities.SumFacilityCounts() >= dd Then
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_buki
-                If SceneRenderer.Facilities.dow() >= dd Then
+                If SceneRenderer.Facilities.CountReadyItems() >= dd Then
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_pc
@@ -2465,13 +2465,13 @@ Public Class CityState
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_kinyu
-                retBool = SceneRenderer.Facilities.dpy()
+                retBool = SceneRenderer.Facilities.HasShownItem()
             Case TextCatalog.GameStat.sekkyoku_eat
-                retBool = SceneRenderer.Facilities.dpv()
+                retBool = SceneRenderer.Facilities.HasAnyItemStock()
             Case TextCatalog.GameStat.sekkyoku_lv1
-                retBool = SceneRenderer.Facilities.dpa()
+                retBool = SceneRenderer.Facilities.CanCraftAny()
             Case TextCatalog.GameStat.sekkyoku_kiroku
-                If SceneRenderer.Facilities.dlw(TextCatalog.Occupation.幸福回復, TextCatalog.RankTier.鉄のペン) >= dd Then
+                If SceneRenderer.Facilities.SumCropYield(TextCatalog.Occupation.幸福回復, TextCatalog.RankTier.鉄のペン) >= dd Then
                     retBool = True
                 End If
 
@@ -2481,7 +2481,7 @@ Public Class CityState
                 End If
 
             Case TextCatalog.GameStat.sekkyoku_toge_sentei
-                If dd <= SceneRenderer.Facilities.dmj() Then
+                If dd <= SceneRenderer.Facilities.GetGardenPlotCount() Then
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_Rukred
@@ -2489,28 +2489,28 @@ Public Class CityState
                     retBool = True
                 End If
             Case TextCatalog.GameStat.sekkyoku_Rukred_seal_white2
-                retBool = SceneRenderer.Progress.dtw(dd)
+                retBool = SceneRenderer.Progress.HasEnoughGuilds(dd)
 
             Case TextCatalog.GameStat.sekkyoku_Rukred_seal_red
-                retBool = SceneRenderer.Progress.dtx(dd)
+                retBool = SceneRenderer.Progress.HasGuildAtLevel(dd)
 
             Case TextCatalog.GameStat.sekkyoku_murabushi
-                If SceneRenderer.Progress.dst(TextCatalog.WorkerKind.あたし) >= dd Then
+                If SceneRenderer.Progress.GetFactionMaxInfluence(TextCatalog.WorkerKind.あたし) >= dd Then
                     retBool = True
                 End If
 
             Case TextCatalog.GameStat.sekkyoku_cancel
-                If SceneRenderer.Progress.dst(TextCatalog.WorkerKind.あざみ) >= dd Then
+                If SceneRenderer.Progress.GetFactionMaxInfluence(TextCatalog.WorkerKind.あざみ) >= dd Then
                     retBool = True
                 End If
 
             Case TextCatalog.GameStat.sekkyoku_bug
-                If SceneRenderer.Progress.dst(TextCatalog.WorkerKind.バグ) >= dd Then
+                If SceneRenderer.Progress.GetFactionMaxInfluence(TextCatalog.WorkerKind.バグ) >= dd Then
                     retBool = True
                 End If
 
             Case TextCatalog.GameStat.sekkyoku_vibration
-                If SceneRenderer.Progress.dst(TextCatalog.WorkerKind.振動隊長) >= dd Then
+                If SceneRenderer.Progress.GetFactionMaxInfluence(TextCatalog.WorkerKind.振動隊長) >= dd Then
                     retBool = True
                 End If
 
@@ -2612,7 +2612,7 @@ Public Class CityState
         Dim retNum As Integer = 0
         ' This differs from SceneRenderer.GetCityLevel(): it reads SixthAttribute of the given
         ' city's MapRecord.
-        retNum = SceneRenderer.Cities.dxy(id).SixthAttribute
+        retNum = SceneRenderer.Cities.FindMonster(id).SixthAttribute
         Return retNum
     End Function
 
@@ -2638,7 +2638,7 @@ Public Class CityState
     Public Sub AddQuest(rel_i As Integer)
         Dim DEFSTR As String = "体験版　王国裏街道の宿場街"
         Dim w2 As New ProposalEntry(DEFSTR)
-        Dim cls As ProposalRecord = SceneRenderer.Cities.dyu(rel_i)
+        Dim cls As ProposalRecord = SceneRenderer.Cities.FindChest(rel_i)
         With w2
             .gkx = rel_i
             .gkz = cls.gmc
@@ -2682,7 +2682,7 @@ Public Class CityState
     ''' effect by gme. mhc may be Nothing, and the 提案 and 認可 notices are skipped then.
     ''' </summary>
     Public Sub ProcessProposals(Optional mhc As Microsoft.VisualBasic.Collection = Nothing)
-        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxu()
+        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.ChestCollection()
         Dim index As Integer = 0
         For Each rec As ProposalRecord In list
             ' A gkx of 0 on FindQuest's result means the proposal is not held yet.
@@ -2705,10 +2705,10 @@ Public Class CityState
                             If IsNothing(mhc) Then
                                 Continue For
                             End If
-                            SceneRenderer.pp(mhc, "city", rec.gma & "が提案できます", True, "ffffff", 0, "", "")
+                            SceneRenderer.AddReport(mhc, "city", rec.gma & "が提案できます", True, "ffffff", 0, "", "")
 
                         Case TextCatalog.TownPlan.工房許可
-                            SceneRenderer.pp(mhc, "city", rec.gma & "が可能です", True, "ffffff", 0, "", "")
+                            SceneRenderer.AddReport(mhc, "city", rec.gma & "が可能です", True, "ffffff", 0, "", "")
 
                     End Select
                 End If
@@ -2733,7 +2733,7 @@ Public Class CityState
     ''' </summary>
     Public Function GetQuestTitle(index As Integer) As String
         Dim s As String
-        Dim rec As ProposalRecord = SceneRenderer.Cities.dyu(index)
+        Dim rec As ProposalRecord = SceneRenderer.Cities.FindChest(index)
         Select Case CType(rec.gme, TextCatalog.TownPlan)
             Case TextCatalog.TownPlan.大会祭種
                 s = "第" & CStr(SceneRenderer.Progress.gdv + 1) & "回" & rec.gma
@@ -2758,7 +2758,7 @@ Public Class CityState
         For Each gel As ProposalEntry In _quests
             With gel
                 Dim gec_h As Boolean = True
-                Select Case CType(SceneRenderer.Cities.dyu(.gkx).gme, TextCatalog.TownPlan)
+                Select Case CType(SceneRenderer.Cities.FindChest(.gkx).gme, TextCatalog.TownPlan)
                     Case TextCatalog.TownPlan.大会祭種
                 End Select
                 If .gky > 0 OrElse .gla > 0 Then
@@ -2783,31 +2783,31 @@ Public Class CityState
     ''' </summary>
     Public Sub CompleteQuest(id As Integer, mhc As Microsoft.VisualBasic.Collection)
         Dim gev As ProposalEntry = FindQuest(id)
-        Dim cls As ProposalRecord = SceneRenderer.Cities.dyu(id)
+        Dim cls As ProposalRecord = SceneRenderer.Cities.FindChest(id)
 
         If gev.glb = False Then
             Dim gemC As Integer = 0
             Dim gecZ As String = ""
             Select Case CType(cls.gme, TextCatalog.TownPlan)
                 Case TextCatalog.TownPlan.建設
-                    SceneRenderer.Progress.dtb(cls.gmf)
+                    SceneRenderer.Progress.AddLandmark(cls.gmf)
                     gecZ = cls.gma.Replace("の建設", "")
-                    SceneRenderer.pp(mhc, "city", gecZ & "が完成しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", gecZ & "が完成しました", True, "ffffff", 0, "", "")
                 Case TextCatalog.TownPlan.開発
-                    SceneRenderer.Progress.duk(cls.gmf)
+                    SceneRenderer.Progress.AddResearch(cls.gmf)
                     gecZ = cls.gma.Replace("の開発", "")
-                    SceneRenderer.pp(mhc, "city", gecZ & "が完成しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", gecZ & "が完成しました", True, "ffffff", 0, "", "")
                     If SceneRenderer.Cities.dyb(cls.gmf).ggx = True Then
-                        SceneRenderer.pp(mhc, "city", gecZ & "が購入できます", True, "ffffff", 0, "", "")
+                        SceneRenderer.AddReport(mhc, "city", gecZ & "が購入できます", True, "ffffff", 0, "", "")
                     End If
                 Case TextCatalog.TownPlan.ダンジョン拡張
-                    SceneRenderer.Progress.drw(1)
-                    SceneRenderer.pp(mhc, "city", "人工ダンジョンの拡張が終了しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.Progress.AddFame(1)
+                    SceneRenderer.AddReport(mhc, "city", "人工ダンジョンの拡張が終了しました", True, "ffffff", 0, "", "")
                 Case TextCatalog.TownPlan.冒険者登録
                     Dim clsEnt1 As Integer = GetCityLevel(cls.gmf)
                     ' minum1 = 4 + cityLevel^2 is the divisor. Higher friendship multiplies it
                     ' by 1.5, 3, 5 or 7 and shifts the clamp range. Example: city level 2,
-                    ' friendship 15 and dsp 200 give 8 * 3 = 24, and 200 \ 24 = 8, inside 4 to
+                    ' friendship 15 and GetFactionMembers 200 give 8 * 3 = 24, and 200 \ 24 = 8, inside 4 to
                     ' 11, so +8. minum1 is at least 4, so the division never has a zero
                     ' divisor.
                     Dim minum1 As Integer = CInt(4 + 1 * clsEnt1 ^ 2)
@@ -2834,24 +2834,24 @@ Public Class CityState
                             min_min = 2
                     End Select
                     Dim gzz_min As Integer
-                    gzz_min = SceneRenderer.Progress.dsp(TextCatalog.WorkerKind.あたし) \ minum1
+                    gzz_min = SceneRenderer.Progress.GetFactionMembers(TextCatalog.WorkerKind.あたし) \ minum1
                     If gzz_min < min_min Then
                         gzz_min = min_min
                     ElseIf gzz_min > min_max Then
                         gzz_min = min_max
                     End If
                     AddFriendship(cls.gmf, gzz_min)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "しました", True, "ffffff", 0, "", "")
-                    Dim clcity As MapRecord = SceneRenderer.Cities.dxy(cls.gmf)
-                    SceneRenderer.pp(mhc, "city", clcity.Name & "の友好度" & GetFriendship(cls.gmf) & "(+" & gzz_min & ")", True, "ffffff", 0, "", "")
-                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxd()
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "しました", True, "ffffff", 0, "", "")
+                    Dim clcity As MapRecord = SceneRenderer.Cities.FindMonster(cls.gmf)
+                    SceneRenderer.AddReport(mhc, "city", clcity.Name & "の友好度" & GetFriendship(cls.gmf) & "(+" & gzz_min & ")", True, "ffffff", 0, "", "")
+                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.NpcCollection()
                     For Each cls3 As Assignment In w8
                         If cls3.gks = cls.gmf Then
                             Dim minsid As Integer = GetQuestIdByType(TextCatalog.TownPlan.冒険者探索, cls3.gkp)
                             If minsid > 0 Then
                                 If HasQuest(minsid) = False Then
                                     If AreRequirementsMet(TextCatalog.HelpTopic.ピルエット取得, minsid) = True Then
-                                        SceneRenderer.pp(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
+                                        SceneRenderer.AddReport(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
                                     End If
                                 End If
                             End If
@@ -2859,16 +2859,16 @@ Public Class CityState
                     Next
                 Case TextCatalog.TownPlan.工房許可
                     SetFriendFlag(cls.gmf)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "しました", True, "ffffff", 0, "", "")
-                    Dim sitigeba As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dwz()
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "しました", True, "ffffff", 0, "", "")
+                    Dim sitigeba As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.SkillCollection()
                     Dim cls5 As CitySpecialty
                     For Each cls5 In sitigeba
                         If cls5.CityId = cls.gmf Then
-                            SceneRenderer.Facilities.doc(CType(cls5.Ingredient, TextCatalog.Ingredient))
-                            SceneRenderer.pp(mhc, "city", SceneRenderer.Guilds.IngredientText(CType(cls5.Ingredient, TextCatalog.Ingredient)) & "が流通します", True, "ffffff", 0, "", "")
+                            SceneRenderer.Facilities.IncrementDecoration(CType(cls5.Ingredient, TextCatalog.Ingredient))
+                            SceneRenderer.AddReport(mhc, "city", SceneRenderer.Guilds.IngredientText(CType(cls5.Ingredient, TextCatalog.Ingredient)) & "が流通します", True, "ffffff", 0, "", "")
                         End If
                     Next
-                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxd()
+                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.NpcCollection()
                     Dim cls3 As Assignment
                     For Each cls3 In w8
                         If cls3.gks = cls.gmf Then
@@ -2876,15 +2876,15 @@ Public Class CityState
                             If minsid > 0 Then
                                 If HasQuest(minsid) = False Then
                                     If AreRequirementsMet(TextCatalog.HelpTopic.ピルエット取得, minsid) = True Then
-                                        SceneRenderer.pp(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
+                                        SceneRenderer.AddReport(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
                                     End If
                                 End If
                             End If
                         End If
                     Next
                 Case TextCatalog.TownPlan.大会祭種
-                    SceneRenderer.Progress.dsa(1)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.Progress.AddPopulation(1)
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
                 Case TextCatalog.TownPlan.冒険者探索
                     Dim cls2 As MissionRecord = FindMission(cls.gmf)
                     ' The mission's glo, capped at 50, becomes project progress.
@@ -2897,14 +2897,14 @@ Public Class CityState
                     AdvanceProject(cls.gmf, gemC)
                     '除去
                     _missions.Remove("ID" & cls2.glj)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "から帰還(探索+" & gemC & ")", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "から帰還(探索+" & gemC & ")", True, "ffffff", 0, "", "")
                     If min1 > 0 Then
 
-                        SceneRenderer.pp(mhc, "city", min1 & "個のアイテムを受け取りました", True, "ffffff", 0, "", "")
+                        SceneRenderer.AddReport(mhc, "city", min1 & "個のアイテムを受け取りました", True, "ffffff", 0, "", "")
                     End If
 
-                    Dim mineid As Integer = SceneRenderer.Cities.dyd(cls.gmf).gks
-                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxd()
+                    Dim mineid As Integer = SceneRenderer.Cities.FindNpc(cls.gmf).gks
+                    Dim w8 As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.NpcCollection()
                     For Each cls3 As Assignment In w8
                         '判定場所
                         If cls3.gks = mineid Then
@@ -2912,7 +2912,7 @@ Public Class CityState
                             If minsid > 0 Then
                                 If HasQuest(minsid) = False Then
                                     If AreRequirementsMet(TextCatalog.HelpTopic.ピルエット取得, minsid) = True Then
-                                        SceneRenderer.pp(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
+                                        SceneRenderer.AddReport(mhc, "city", cls3.gkq & "が探索可能です", True, "ffffff", 0, "", "")
                                     End If
                                 End If
                             End If
@@ -2921,44 +2921,44 @@ Public Class CityState
 
                 Case TextCatalog.TownPlan.水花の伝承
                     AddStockA(1)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
 
                 Case TextCatalog.TownPlan.提案
                     AddStockB(1)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "が終了しました", True, "ffffff", 0, "", "")
 
                 Case TextCatalog.TownPlan.幸せのスキル
                     With SceneRenderer.Progress
-                        .dte(cls.gmf)
+                        .AddFacility(cls.gmf)
                     End With
 
-                    SceneRenderer.pp(mhc, "city", cls.gma & "が完了しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "が完了しました", True, "ffffff", 0, "", "")
 
-                    Dim cls2 As LabelledCounter = SceneRenderer.Cities.dyg(cls.gmf)
+                    Dim cls2 As LabelledCounter = SceneRenderer.Cities.FindArea(cls.gmf)
                     Select Case cls2.Title
                         Case "牧場"
-                            SceneRenderer.Facilities.doc(TextCatalog.Ingredient.豚肉)
-                            SceneRenderer.pp(mhc, "city", "豚肉が流通します", True, "ffffff", 0, "", "")
+                            SceneRenderer.Facilities.IncrementDecoration(TextCatalog.Ingredient.豚肉)
+                            SceneRenderer.AddReport(mhc, "city", "豚肉が流通します", True, "ffffff", 0, "", "")
 
                         Case "水田"
-                            SceneRenderer.Facilities.doc(TextCatalog.Ingredient.米)
-                            SceneRenderer.pp(mhc, "city", "米が流通します", True, "ffffff", 0, "", "")
+                            SceneRenderer.Facilities.IncrementDecoration(TextCatalog.Ingredient.米)
+                            SceneRenderer.AddReport(mhc, "city", "米が流通します", True, "ffffff", 0, "", "")
 
                         Case "生け簀"
-                            SceneRenderer.Facilities.doc(TextCatalog.Ingredient.魚)
-                            SceneRenderer.pp(mhc, "city", "魚が流通します", True, "ffffff", 0, "", "")
+                            SceneRenderer.Facilities.IncrementDecoration(TextCatalog.Ingredient.魚)
+                            SceneRenderer.AddReport(mhc, "city", "魚が流通します", True, "ffffff", 0, "", "")
 
                         Case "船着き場"
-                            SceneRenderer.pp(mhc, "city", "魚が流通します", True, "ffffff", 0, "", "")
+                            SceneRenderer.AddReport(mhc, "city", "魚が流通します", True, "ffffff", 0, "", "")
 
-                            SceneRenderer.Facilities.doc(TextCatalog.Ingredient.魚)
+                            SceneRenderer.Facilities.IncrementDecoration(TextCatalog.Ingredient.魚)
                         Case Else
 
                     End Select
                 Case TextCatalog.TownPlan.認可
                     ' Raises Rank directly on its Counter.
                     _rank.yp(1)
-                    SceneRenderer.pp(mhc, "city", cls.gma & "が認可されました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(mhc, "city", cls.gma & "が認可されました", True, "ffffff", 0, "", "")
 
             End Select
             gev.glb = True
@@ -2972,7 +2972,7 @@ Public Class CityState
     End Sub
     Public Function GetQuestIdByType(kID As TextCatalog.TownPlan, unkID As Integer) As Integer
         Dim retInt As Integer = 0
-        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxu()
+        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.ChestCollection()
         Dim clsTrn As ProposalRecord
         For Each clsTrn In list
             With clsTrn
@@ -3011,7 +3011,7 @@ Public Class CityState
     Public Function GetRewardParts(id As Integer) As Integer()
         Dim ret() As Integer
         Dim retNN(3) As Integer
-        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxv()
+        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.CostCollection()
         Dim clstnr As ProposalRecord
         Dim kind As TextCatalog.TownPlan
         Dim index As Integer
@@ -3022,7 +3022,7 @@ Public Class CityState
                 End If
             End With
         Next
-        clstnr = SceneRenderer.Cities.dyu(id)
+        clstnr = SceneRenderer.Cities.FindChest(id)
         kind = CType(clstnr.gme, TextCatalog.TownPlan)
         index = 0
         Select Case kind
@@ -3085,7 +3085,7 @@ Public Class CityState
     End Function
 
     Public Sub ProcessAllMissions()
-        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.dxu()
+        Dim list As Microsoft.VisualBasic.Collection = SceneRenderer.Cities.ChestCollection()
         Dim clsN As ProposalRecord
         For Each clsN In list
             Dim wb() As Integer = SceneRenderer.Finance.GetRewardParts(clsN.glz)
@@ -3098,7 +3098,7 @@ Public Class CityState
 
     End Sub
     ''' <summary>
-    ''' Sets the quest timer to the mission duration and passes each reward part to Progress.dsw
+    ''' Sets the quest timer to the mission duration and passes each reward part to Progress.IncreaseFactionReserve
     ''' under WorkerKind i. WorkerKind values 0 to 3 must line up with the part indexes. The
     ''' priced cost is then taken from Energy.
     ''' </summary>
@@ -3107,33 +3107,33 @@ Public Class CityState
         gev.gky = GetMissionDuration(index)
         Dim wI() As Integer = GetRewardParts(index)
         For i As Integer = 0 To wI.Count - 1
-            SceneRenderer.Progress.dsw(CType(i, TextCatalog.WorkerKind), wI(i))
+            SceneRenderer.Progress.IncreaseFactionReserve(CType(i, TextCatalog.WorkerKind), wI(i))
         Next
         Dim WY As Integer = ComputeTravelReward(index)
         Me.UseEnergy(WY)
 
 
-        Dim cls As ProposalRecord = SceneRenderer.Cities.dyu(index)
+        Dim cls As ProposalRecord = SceneRenderer.Cities.FindChest(index)
         Select Case CType(cls.gme, TextCatalog.TownPlan)
             Case TextCatalog.TownPlan.冒険者探索
                 Dim DEFSTR As String = "体験版　王国裏街道の宿場街"
                 Dim cls4 As New MissionRecord(DEFSTR)
-                Dim clsCity As Assignment = SceneRenderer.Cities.dyd(cls.gmf)
+                Dim clsCity As Assignment = SceneRenderer.Cities.FindNpc(cls.gmf)
                 With cls4
                     .glj = cls.gmf
-                    ' glk starts at 50 plus 5 for each point of dsp(あざみ).
-                    .glk = 50 + SceneRenderer.Progress.dsp(TextCatalog.WorkerKind.あざみ) * 5
+                    ' glk starts at 50 plus 5 for each point of GetFactionMembers(あざみ).
+                    .glk = 50 + SceneRenderer.Progress.GetFactionMembers(TextCatalog.WorkerKind.あざみ) * 5
                     .gll = cls.gmf
-                    ' In VB, ^ binds tighter than \, so dsp is divided by (gkr + 1)^2. gkr 2
-                    ' with dsp 90 adds 10. gln is then held at 20 or more.
-                    .gln = CInt(20 + SceneRenderer.Progress.dsm(TextCatalog.TownStat.あざみ, False) * 12 - SceneRenderer.Progress.dsm(TextCatalog.TownStat.あざみ, True) * 8 + SceneRenderer.Progress.dui(TextCatalog.TownEffect.献身死亡比率) * 6 - SceneRenderer.Progress.dui(TextCatalog.TownEffect.自暴自棄) * 4 + SceneRenderer.Progress.dsp(TextCatalog.WorkerKind.あざみ) \ (clsCity.gkr + 1) ^ 2)
+                    ' In VB, ^ binds tighter than \, so GetFactionMembers is divided by (gkr + 1)^2. gkr 2
+                    ' with GetFactionMembers 90 adds 10. gln is then held at 20 or more.
+                    .gln = CInt(20 + SceneRenderer.Progress.dsm(TextCatalog.TownStat.あざみ, False) * 12 - SceneRenderer.Progress.dsm(TextCatalog.TownStat.あざみ, True) * 8 + SceneRenderer.Progress.SumFacilityBonus(TextCatalog.TownEffect.献身死亡比率) * 6 - SceneRenderer.Progress.SumFacilityBonus(TextCatalog.TownEffect.自暴自棄) * 4 + SceneRenderer.Progress.GetFactionMembers(TextCatalog.WorkerKind.あざみ) \ (clsCity.gkr + 1) ^ 2)
                     If .gln < 20 Then
                         .gln = 20
                     End If
-                    .glm = CInt(20 + SceneRenderer.Progress.dsm(TextCatalog.TownStat.爽やか, False) * 8 - SceneRenderer.Progress.dsm(TextCatalog.TownStat.爽やか, True) * 5 + SceneRenderer.Progress.dsp(TextCatalog.WorkerKind.あざみ) \ (clsCity.gkr + 1) ^ 2 + SceneRenderer.Progress.dui(TextCatalog.TownEffect.食事の友) * 5 - SceneRenderer.Progress.dui(TextCatalog.TownEffect.怠惰) * 3)
+                    .glm = CInt(20 + SceneRenderer.Progress.dsm(TextCatalog.TownStat.爽やか, False) * 8 - SceneRenderer.Progress.dsm(TextCatalog.TownStat.爽やか, True) * 5 + SceneRenderer.Progress.GetFactionMembers(TextCatalog.WorkerKind.あざみ) \ (clsCity.gkr + 1) ^ 2 + SceneRenderer.Progress.SumFacilityBonus(TextCatalog.TownEffect.食事の友) * 5 - SceneRenderer.Progress.SumFacilityBonus(TextCatalog.TownEffect.怠惰) * 3)
                     '転生時ボーナス
                     If SceneRenderer.Progress.gdu > 0 Then
-                        .glm += GraphicsHelper.vo(1, SceneRenderer.Progress.gdu)
+                        .glm += GraphicsHelper.RandomRange(1, SceneRenderer.Progress.gdu)
                     End If
                     If .glm < 20 Then
                         .glm = 20
@@ -3151,7 +3151,7 @@ Public Class CityState
     Public Function GetMissionDuration(index As Integer) As Integer
         Dim retInt As Integer
 
-        Dim cls As ProposalRecord = SceneRenderer.Cities.dyu(index)
+        Dim cls As ProposalRecord = SceneRenderer.Cities.FindChest(index)
         Select Case CType(cls.gme, TextCatalog.TownPlan)
             Case TextCatalog.TownPlan.ダンジョン拡張
                 retInt = (SceneRenderer.Progress.gdu \ 5) * 2 + 10
@@ -3252,7 +3252,7 @@ Public Class CityState
         Dim mhc As ArrayList = New ArrayList
         Dim clsRet As Microsoft.VisualBasic.Collection
 
-        clsRet = SceneRenderer.Cities.dxd()
+        clsRet = SceneRenderer.Cities.NpcCollection()
         For Each edx As Assignment In clsRet
             Dim data As ListItem = New ListItem(10, False)
             data.ftd = CStr(edx.gkp)
@@ -3417,138 +3417,12 @@ Public Class CityState
         End Get
     End Property
 
-    Public Sub ddd(amount As Integer)
-        AddGold(amount)
-    End Sub
-    Public Sub dde(amount As Integer)
-        SpendGold(amount)
-    End Sub
-    Public Sub ddk(amount As Integer)
-        UseEnergy(amount)
-    End Sub
-    Public Sub ddn(amount As Integer)
-        AddMaxEnergy(amount)
-    End Sub
-    Public Sub ddx(index As Integer, amount As Integer)
-        AddCondition(index, amount)
-    End Sub
-    Public Sub ddy(index As Integer, amount As Integer)
-        ReduceCondition(index, amount)
-    End Sub
-    Public Function deb(id As Integer, Optional flag As Boolean = True) As ProgressRecord
-        Return FindFriend(id, flag)
-    End Function
-    Public Function dec(id As Integer, Optional flag As Boolean = True) As ExtendedCounters
-        Return FindProject(id, flag)
-    End Function
     Public Function ded(id As Integer, Optional flag As Boolean = True) As ProposalEntry
         Return FindQuest(id, flag)
-    End Function
-    Public Function dfv() As String
-        Return SaveState()
-    End Function
-    Public Sub dfw(s As String)
-        LoadState(s)
-    End Sub
-    Public Sub dfx()
-        ResetDailyCounts()
-    End Sub
-    Public Function dfy() As Integer
-        Return SumDailyCounts()
-    End Function
-    Public Sub dga(mhc As Microsoft.VisualBasic.Collection)
-        AdvanceQuestsAndMissions(mhc)
-    End Sub
-    Public Sub dgb(mhc As Microsoft.VisualBasic.Collection)
-        AdvanceDay(mhc)
-    End Sub
-    Public Sub dgj(id As Integer)
-        AddMilestone(id)
-    End Sub
-    Public Function dgk(id As Integer) As Boolean
-        Return HasMilestone(id)
-    End Function
-    Public Function dgl() As Microsoft.VisualBasic.Collection
-        Return GetAvailableHires()
-    End Function
-    Public Sub dgn(gef_k As TextCatalog.ReportItem, gem_count As Integer)
-        ApplyZoneEffect(gef_k, gem_count)
-    End Sub
-    Public Function dgo(gef_k As TextCatalog.RecordPeriod, Optional gem_lg As Integer = 0) As SlotRecord
-        Return FindZoneByType(gef_k, gem_lg)
     End Function
     Public Sub dgs()
         StartNewGame()
     End Sub
-    Public Function dgt() As String
-        Return BuildSaveKey()
-    End Function
-    Public Sub dgu()
-        TouchTimer()
-    End Sub
-    Public Function dgv(s2 As String) As String
-        Return FormatDate(s2)
-    End Function
-    Public Function dgx() As Integer
-        Return GetSeasonIndex()
-    End Function
-    Public Function dha(id As TextCatalog.ActionType, Optional me_lv As Integer = 0, Optional ju_lv As Integer = 0, Optional shu As Integer = 0, Optional sub_mokuhyo As Integer = 0) As Integer
-        Return ComputeActionCost(id, me_lv, ju_lv, shu, sub_mokuhyo)
-    End Function
-    Public Function dhb(id As TextCatalog.ActionType) As String
-        Return GetBlockReason(id)
-    End Function
-    Public Sub dhc(ty As TextCatalog.MenuCategory, ByRef mhc As Microsoft.VisualBasic.Collection)
-        BuildActions(ty, mhc)
-    End Sub
-    Public Sub dhe(amount As Integer)
-        AddEnergyCapped(amount)
-    End Sub
-    Public Sub dhf()
-        RestoreEnergy()
-    End Sub
-    Public Function dhg(q101 As TextCatalog.HelpTopic, id As Integer) As Boolean
-        Return AreRequirementsMet(q101, id)
-    End Function
-    Public Function dhn(id As Integer) As Integer
-        Return GetFriendship(id)
-    End Function
-    Public Function dhp(id As Integer) As Boolean
-        Return GetFriendFlag(id)
-    End Function
-    Public Function dht() As ArrayList
-        Return GetItemList()
-    End Function
-    Public Function dhz() As ArrayList
-        Return GetActiveQuestList()
-    End Function
-    Public Function dia(index As Integer) As String
-        Return GetQuestTitle(index)
-    End Function
-    Public Function dib(id As Integer) As Integer
-        Return GetQuestProgress(id)
-    End Function
-    Public Function dic() As ArrayList
-        Return GetQuestsReadyToShow()
-    End Function
-    Public Function dif(id As Integer) As Integer
-        Return ComputeTravelReward(id)
-    End Function
-    Public Function dig(id As Integer) As Integer()
-        Return GetRewardParts(id)
-    End Function
-    Public Sub dii(ByVal index As Integer)
-        StartMission(index)
-    End Sub
-    Public Function dij(index As Integer) As Integer
-        Return GetMissionDuration(index)
-    End Function
-    Public Function diq() As ArrayList
-        Return GetCommodityList()
-    End Function
-    Public Function dis(planId As Integer, minea As Integer) As Integer
-        Return GetTravelValue(planId, minea)
-    End Function
 
     Public ReadOnly Property Mana As Integer
         Get

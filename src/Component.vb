@@ -177,7 +177,7 @@ Public Class OverlayPictureBox
                              GraphicsUnit.Pixel)
                 ' フェードイン、アウト用フィルタ
                 If _shadowSize > 0 Then
-                    GraphicsHelper.wl(gr, New Point(0, 0), New Size(Me.Width, Me.Height), BackColor, _shadowSize)
+                    GraphicsHelper.FillTranslucent(gr, New Point(0, 0), New Size(Me.Width, Me.Height), BackColor, _shadowSize)
                 End If
                 ' 図描画
                 If Me.Enabled = True OrElse IsNothing(_disabledImage) OrElse _forceOverlay = True Then
@@ -223,7 +223,7 @@ Public Class OverlayPictureBox
                     If _textOutlineWidth = 0 Then
                         GraphicsHelper.wx(gr, _overlayText, _textFont, New RectangleF(0, 0, Me.Width, Me.Height), _textColor, StringAlignment.Center, StringAlignment.Center, False)
                     Else
-                        GraphicsHelper.ww(gr, _overlayText, _textFont, _textOutlineWidth, 0, 0, Me.Width, Me.Height, _textColor, _outlineColor, StringAlignment.Center, StringAlignment.Center)
+                        GraphicsHelper.DrawOutlinedText(gr, _overlayText, _textFont, _textOutlineWidth, 0, 0, Me.Width, Me.Height, _textColor, _outlineColor, StringAlignment.Center, StringAlignment.Center)
                     End If
                 End If
             End Using
@@ -262,7 +262,7 @@ Public Class OverlayPictureBox
                              GraphicsUnit.Pixel)
                 ' フェードイン、アウト用フィルタ
                 If _shadowSize > 0 Then
-                    GraphicsHelper.wl(gr, New Point(0, 0), New Size(Me.Width, Me.Height), BackColor, _shadowSize)
+                    GraphicsHelper.FillTranslucent(gr, New Point(0, 0), New Size(Me.Width, Me.Height), BackColor, _shadowSize)
                 End If
 
                 If IsNothing(_hoverImage) = False Then
@@ -278,7 +278,7 @@ Public Class OverlayPictureBox
                     If _textOutlineWidth = 0 Then
                         GraphicsHelper.wx(gr, _overlayText, _textFont, New RectangleF(0, 0, Me.Width, Me.Height), _textColor, StringAlignment.Center, StringAlignment.Center, False)
                     Else
-                        GraphicsHelper.ww(gr, _overlayText, _textFont, _textOutlineWidth, 0, 0, Me.Width, Me.Height, _textColor, _outlineColor, StringAlignment.Center, StringAlignment.Center)
+                        GraphicsHelper.DrawOutlinedText(gr, _overlayText, _textFont, _textOutlineWidth, 0, 0, Me.Width, Me.Height, _textColor, _outlineColor, StringAlignment.Center, StringAlignment.Center)
                     End If
                 End If
 
@@ -584,7 +584,7 @@ Partial Public Class ValueSlider
                              GraphicsUnit.Pixel)
             End If
             ' メイン枠
-            GraphicsHelper.wl(gr, New Point(0, 0), Me.Size, _glowColor, _glowSize)
+            GraphicsHelper.FillTranslucent(gr, New Point(0, 0), Me.Size, _glowColor, _glowSize)
 
             If _showArrows = False Then
                 ' フル配置

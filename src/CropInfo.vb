@@ -1,5 +1,5 @@
 ''' <summary>
-''' An item definition (FindDialog = dyk): name, research, price, planting and its effects.
+''' An item definition (SaveManager.FindDialog): name, research, price, planting and its effects.
 ''' GetDialogValue10 reads SecondFlag, GetDialogValue11/12 read Value10/Value11.
 ''' Data file part 13 (SaveManager.LoadDialogs), one record a line, 15 columns separated by ',':
 ''' Id,Text,Flag,Value1,Value2,Value3,Value4,Value5,Value6,Value7,Value8,Value9,SecondFlag,Value10,Value11

@@ -1,5 +1,5 @@
 ''' <summary>
-''' A dish (FindScene = dyn, GetDish): what it earns and costs, its appeal per season and what
+''' A dish (SaveManager.FindScene, GetDish): what it earns and costs, its appeal per season and what
 ''' unlocks it.
 ''' Data file part 16 (SaveManager.LoadScenes), one record a line, 16 columns separated by ',':
 ''' Id,Name,Value1,Value2,Value3,Value4,Value5,Value6,Value7,Value8,Value9,Value10,Value11,Value12,Value13,Value14

@@ -1,5 +1,5 @@
 ''' <summary>
-''' A backyard facility kind (FindDoor = dyt).
+''' A backyard facility kind (SaveManager.FindDoor).
 ''' Data file part 22 (SaveManager.LoadDoors), one record a line, 4 columns separated by ',':
 ''' Id,Name,Value1,Value2
 ''' A text column may not hold ',' or ';'.

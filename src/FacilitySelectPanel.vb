@@ -59,7 +59,7 @@ Public Class FacilitySelectPanel
                     line3 = "栽培は肥料を消費します(所持" & SceneRenderer.Facilities.gdn & ")"
                 Case Else
             End Select
-            GraphicsHelper.ww(img, title, Fonts.Meiryo18Bold, 1, ox, oy, w, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(img, title, Fonts.Meiryo18Bold, 1, ox, oy, w, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
 
             '建物一覧
@@ -78,15 +78,15 @@ Public Class FacilitySelectPanel
                             img.DrawRectangle(Pens.White, New Rectangle(ox, oy, 160, 130))
                         Case TextCatalog.ActionType.Cultivate
                             img.DrawImage(SceneRenderer.Images.GetBitmap("by" & item.SecondValue.ToString("00")), ox, oy, New Rectangle(0, 30, 160, 130), GraphicsUnit.Pixel)
-                            GraphicsHelper.wl(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
+                            GraphicsHelper.FillTranslucent(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
                             img.DrawRectangle(Pens.Black, New Rectangle(ox, oy, 50, 50))
                             'すでに設置されている右下番号
                             SceneRenderer.DrawIcon(img, "i" & _selectedNumber.ToString("000"), ox, oy, 50)
-                            GraphicsHelper.wx(img, SceneRenderer.Facilities.dmx(_selectedNumber), Fonts.Meiryo12, New RectangleF(ox, oy, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
+                            GraphicsHelper.wx(img, SceneRenderer.Facilities.GetCropHarvestTime(_selectedNumber), Fonts.Meiryo12, New RectangleF(ox, oy, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
                         Case Else
                     End Select
                     If item.ThirdValue > 0 Then
-                        GraphicsHelper.wl(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
+                        GraphicsHelper.FillTranslucent(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
                         img.DrawRectangle(Pens.Black, New Rectangle(ox, oy, 50, 50))
                         SceneRenderer.DrawIcon(img, "i" & item.ThirdValue.ToString("000"), ox, oy, 50)
                         GraphicsHelper.wx(img, item.FourthValue, Fonts.Meiryo12, New RectangleF(ox, oy, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
@@ -94,7 +94,7 @@ Public Class FacilitySelectPanel
                 Else
                     img.DrawImage(SceneRenderer.Images.GetBitmap("by" & item.SecondValue.ToString("00")), ox, oy, New Rectangle(0, 30, 160, 130), GraphicsUnit.Pixel) 'このままで問題ない(インターフェイスとしてのキャレクター
                     If item.ThirdValue > 0 Then
-                        GraphicsHelper.wl(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
+                        GraphicsHelper.FillTranslucent(img, New Point(ox, oy), New Size(50, 50), Color.Black, 50)
                         img.DrawRectangle(Pens.Black, New Rectangle(ox, oy, 50, 50))
                         SceneRenderer.DrawIcon(img, "i" & item.ThirdValue.ToString("000"), ox, oy, 50)
                         GraphicsHelper.wx(img, item.FourthValue, Fonts.Meiryo12, New RectangleF(ox, oy, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center) 'ここreturn使ってます※
@@ -140,7 +140,7 @@ Public Class FacilitySelectPanel
         _selectedPlace = 0
         _hoverNumber = 0
 
-        _items = SceneRenderer.Facilities.dmr(_actionType)
+        _items = SceneRenderer.Facilities.ListGardenPlots(_actionType)
         Reset()
 
         DrawScreen()
@@ -255,7 +255,7 @@ Public Class FacilitySelectPanel
                     Case TextCatalog.ActionType.Build '設置---------
                         If item.SecondValue = 0 Then
                             '空き地
-                            Dim c As Collection = SceneRenderer.Facilities.dms(_actionType)
+                            Dim c As Collection = SceneRenderer.Facilities.GetBuildableRooms(_actionType)
                             If c.Count > 0 Then
                                 Dim ids As Integer() = New Integer(c.Count - 1) {}
                                 For i As Integer = 1 To c.Count
@@ -273,7 +273,7 @@ Public Class FacilitySelectPanel
                             '畑　レベル
                             If item.ThirdValue = 0 Then
                                 '栽培中か
-                                Dim crops As ArrayList = SceneRenderer.Facilities.dpt(item.FirstValue)
+                                Dim crops As ArrayList = SceneRenderer.Facilities.ListItemsForPlot(item.FirstValue)
                                 If crops.Count > 0 Then
                                     Dim ids As Integer() = New Integer(crops.Count - 1) {}
                                     For i As Integer = 1 To crops.Count
@@ -322,7 +322,7 @@ Public Class FacilitySelectPanel
             Case TextCatalog.ActionType.Build '設置 '基本垂直---------------------------------
                 ha.DrawImage(SceneRenderer.Images.GetBitmap("by" & y.ToString("00")), ox, oy, New Rectangle(0, 0, 160, 160), GraphicsUnit.Pixel)
 
-                Dim p As FacilityInfo = SceneRenderer.Cities.dyt(y)
+                Dim p As FacilityInfo = SceneRenderer.Cities.FindDoor(y)
 
                 'ブロック座標
                 Dim jy As Integer
@@ -334,14 +334,14 @@ Public Class FacilitySelectPanel
                 GraphicsHelper.wx(ha, "設置費用 " & p.gjl, Fonts.Meiryo14Regular, New RectangleF(ox, oy + 20 + jy, w, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
 
                 'マナ消費
-                Dim eng As Integer = SceneRenderer.Finance.dha(_actionType, y, 0, 0, 0)
+                Dim eng As Integer = SceneRenderer.Finance.ComputeActionCost(_actionType, y, 0, 0, 0)
                 GraphicsHelper.wx(ha, "消費マナ " & eng, Fonts.Meiryo14Regular, New RectangleF(ox, oy + 40 + jy, w, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
 
             Case TextCatalog.ActionType.Cultivate '栽培----------------------------------------
                 'ボックス座標が渡される
                 SceneRenderer.DrawIcon(ha, "i" & y.ToString("000"), ox, oy, 50)
 
-                Dim bl As CropInfo = SceneRenderer.Cities.dyk(y)
+                Dim bl As CropInfo = SceneRenderer.Cities.FindDialog(y)
                 Dim pl As FlagRecord = SceneRenderer.Facilities.dju(y, True)
                 GraphicsHelper.wx(ha, bl.gjo, Fonts.Meiryo12, New RectangleF(ox + 50, oy + 15, w - 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center)
                 GraphicsHelper.wx(ha, "No." & bl.gjn, Fonts.Meiryo11, New RectangleF(ox + 50, oy + 0, w - 50, 16), Color.White, StringAlignment.Far, StringAlignment.Center)
@@ -386,7 +386,7 @@ Public Class FacilitySelectPanel
                     SceneRenderer.DrawIcon(ha, "hiryo", ox, oy + lx1 - 5, ss)
                     GraphicsHelpers.DrawTextLines(ha, bl.gjt, Fonts.Meiryo12, New RectangleF(ox + ss, oy + lx1, lw1, tt), Color.White, StringAlignment.Near, True)
                     SceneRenderer.DrawIcon(ha, "time", ox + rx1, oy + lx1 - 5, ss)
-                    GraphicsHelpers.DrawTextLines(ha, SceneRenderer.Facilities.dmx(y), Fonts.Meiryo12, New RectangleF(ox + rx1 + ss, oy + lx1, lw1, tt), Color.White, StringAlignment.Near, True)
+                    GraphicsHelpers.DrawTextLines(ha, SceneRenderer.Facilities.GetCropHarvestTime(y), Fonts.Meiryo12, New RectangleF(ox + rx1 + ss, oy + lx1, lw1, tt), Color.White, StringAlignment.Near, True)
                 End If
             Case TextCatalog.ActionType.Upgrade '強化-------------------------------------
             Case Else
@@ -415,9 +415,9 @@ Public Class FacilitySelectPanel
 
         Select Case _actionType
             Case TextCatalog.ActionType.Build '設置---------
-                Dim cb As FacilityInfo = SceneRenderer.Cities.dyt(_selectedNumber)
+                Dim cb As FacilityInfo = SceneRenderer.Cities.FindDoor(_selectedNumber)
                 Dim soc As Integer = cb.gjl '必要金額
-                Dim eng As Integer = SceneRenderer.Finance.dha(_actionType, _selectedNumber, 0, 0, 0) '必要マナ
+                Dim eng As Integer = SceneRenderer.Finance.ComputeActionCost(_actionType, _selectedNumber, 0, 0, 0) '必要マナ
                 Dim rs(2) As String
                 rs(0) = cb.gjk & "を設置します"
                 rs(1) = "設置費用 金" & soc
@@ -435,10 +435,10 @@ Public Class FacilitySelectPanel
                 End If
                 ShowInfo(rs(0), rs(1), rs(2))
             Case TextCatalog.ActionType.Cultivate '栽培-------
-                Dim cb As CropInfo = SceneRenderer.Cities.dyk(_selectedNumber)
+                Dim cb As CropInfo = SceneRenderer.Cities.FindDialog(_selectedNumber)
                 Dim fet As Integer = cb.gjt '必要肥料
-                Dim eng As Integer = SceneRenderer.Finance.dha(_actionType, cb.gjs, 0, 0, 0) '必要マナ
-                Dim kp As Integer = SceneRenderer.Facilities.dmx(_selectedNumber) '必要日数
+                Dim eng As Integer = SceneRenderer.Finance.ComputeActionCost(_actionType, cb.gjs, 0, 0, 0) '必要マナ
+                Dim kp As Integer = SceneRenderer.Facilities.GetCropHarvestTime(_selectedNumber) '必要日数
                 Dim rs(3) As String
                 rs(0) = cb.gjo & "を栽培します"
                 rs(1) = "消費肥料" & fet
@@ -458,9 +458,9 @@ Public Class FacilitySelectPanel
                 ShowInfo(rs(0), rs(1), rs(2), rs(3))
             Case TextCatalog.ActionType.Upgrade 'パワーアップ---------
                 Dim item As ItemStatSet = DirectCast(_items(_hoverNumber - 1), ItemStatSet)
-                Dim cb As FacilityInfo = SceneRenderer.Cities.dyt(item.SecondValue)
-                Dim eng As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.Upgrade, item.SecondValue, item.FifthValue, 0, 0) 'マナ
-                Dim soc As Integer = SceneRenderer.Facilities.dmw(cb.gjj, item.FifthValue) 'コイン
+                Dim cb As FacilityInfo = SceneRenderer.Cities.FindDoor(item.SecondValue)
+                Dim eng As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.Upgrade, item.SecondValue, item.FifthValue, 0, 0) 'マナ
+                Dim soc As Integer = SceneRenderer.Facilities.GetRoomUpgradeCost(cb.gjj, item.FifthValue) 'コイン
                 Dim rs(2) As String
                 rs(0) = cb.gjk & "を強化します"
                 rs(1) = "強化費用 金" & soc
@@ -488,14 +488,14 @@ Public Class FacilitySelectPanel
         'コマンド発動
         Select Case _actionType
             Case TextCatalog.ActionType.Build
-                SceneRenderer.Rooms.qa("建設")
-                SceneRenderer.Facilities.dmt(_buildingId, _selectedNumber)
+                SceneRenderer.Rooms.PlayByName("建設")
+                SceneRenderer.Facilities.BuildRoom(_buildingId, _selectedNumber)
             Case TextCatalog.ActionType.Upgrade
-                SceneRenderer.Rooms.qa("other")
-                SceneRenderer.Facilities.dmu(_buildingId)
+                SceneRenderer.Rooms.PlayByName("other")
+                SceneRenderer.Facilities.UpgradeGardenPlot(_buildingId)
             Case TextCatalog.ActionType.Cultivate
-                SceneRenderer.Rooms.qa("other")
-                SceneRenderer.Facilities.dmv(_buildingId, _selectedNumber)
+                SceneRenderer.Rooms.PlayByName("other")
+                SceneRenderer.Facilities.PlantCrop(_buildingId, _selectedNumber)
             Case Else
         End Select
 

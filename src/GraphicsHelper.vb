@@ -5,7 +5,7 @@ Imports System.Security.Cryptography
 ''' <summary>
 ''' Shared helpers the screens and the game state call: bitmaps, text and frame drawing, random
 ''' numbers, sorting of ListItem rows, small text helpers, and the cipher of the save and data
-''' files. Every member is Shared; SceneRenderer imports the class to call wx, ww and wl without
+''' files. Every member is Shared; SceneRenderer imports the class to call wx, DrawOutlinedText and FillTranslucent without
 ''' the class name. The short names the callers use are grouped at the end.
 ''' </summary>
 Public NotInheritable Class GraphicsHelper
@@ -622,14 +622,6 @@ Public NotInheritable Class GraphicsHelper
         Return CreateBitmap(size.Width, size.Height)
     End Function
 
-    Public Shared Sub vj(ByVal list As IList, ByVal request As ActionRequest)
-        SortItems(list, request)
-    End Sub
-
-    Public Shared Function vo(ByVal minValue As Integer, ByVal maxValue As Integer, Optional ByVal seed As Integer = 0) As Integer
-        Return RandomRange(minValue, maxValue, seed)
-    End Function
-
     Public Shared Function vq(ByVal first As Integer, ByVal last As Integer) As Integer()
         Return NumberRange(first, last)
     End Function
@@ -638,41 +630,13 @@ Public NotInheritable Class GraphicsHelper
         Return RandomRolls(count, minValue, maxValue, seed)
     End Function
 
-    Public Shared Function vt(ByVal values() As Integer, Optional ByVal seed As Integer = 0) As Integer()
-        Return Shuffle(values, seed)
-    End Function
-
-    Public Shared Function vv(ByVal count As Integer) As Integer
-        Return PickFavoringFirst(count)
-    End Function
-
-    Public Shared Function vx(ByVal text As String) As String
-        Return RemoveLastSeparator(text)
-    End Function
-
-    Public Shared Function vz(ByVal value As Integer, ByVal digits As Integer) As Integer
-        Return RoundDigits(value, digits)
-    End Function
-
-    Public Shared Function wa(ByVal text As String, ByVal line As String) As String
-        Return AddLine(text, line)
-    End Function
-
     Public Shared Sub wb(ByRef text As String, ByVal line As String)
         AppendLine(text, line)
     End Sub
 
-    Public Shared Function we(ByVal data() As Byte, ByVal password As String) As Byte()
-        Return Encrypt(data, password)
-    End Function
-
     Public Shared Function wf(ByVal data() As Byte, ByVal password As String) As Byte()
         Return Decrypt(data, password)
     End Function
-
-    Public Shared Sub wl(ByVal g As Graphics, ByVal location As Point, ByVal size As Size, ByVal color As Color, ByVal percent As Integer)
-        FillTranslucent(g, location, size, color, percent)
-    End Sub
 
     Public Shared Sub FillBox(ByVal g As Graphics, ByVal location As Point, ByVal size As Size, ByVal color As Color, ByVal percent As Integer)
         FillTranslucent(g, location, size, color, percent)
@@ -684,14 +648,6 @@ Public NotInheritable Class GraphicsHelper
 
     Public Shared Sub ws(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal width As Integer, ByVal color As Color)
         DrawFrame(g, bounds, width, color)
-    End Sub
-
-    Public Shared Function wv(ByVal container As Control) As Bitmap
-        Return CaptureImage(container)
-    End Function
-
-    Public Shared Sub ww(ByVal g As Graphics, ByVal text As String, ByVal textFont As Font, ByVal outlineWidth As Single, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, ByVal textColor As Color, ByVal outlineColor As Color, Optional ByVal alignment As StringAlignment = StringAlignment.Near, Optional ByVal lineAlignment As StringAlignment = StringAlignment.Near)
-        DrawOutlinedText(g, text, textFont, outlineWidth, x, y, width, height, textColor, outlineColor, alignment, lineAlignment)
     End Sub
 
     Public Shared Sub wx(ByVal g As Graphics, ByVal text As String, ByVal textFont As Font, ByVal bounds As RectangleF, ByVal textColor As Color, Optional ByVal alignment As StringAlignment = StringAlignment.Near, Optional ByVal lineAlignment As StringAlignment = StringAlignment.Near, Optional ByVal wrap As Boolean = True)
@@ -708,14 +664,6 @@ Public NotInheritable Class GraphicsHelper
 
     Public Shared Sub DrawWindowFrame(ByVal g As Graphics, ByVal frameImage As Image, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal cornerWidth As Integer, ByVal cornerHeight As Integer)
         DrawFrame(g, frameImage, x, y, width, height, cornerWidth, cornerHeight)
-    End Sub
-
-    Public Shared Function xd(ByVal seconds As String, Optional ByVal withSeconds As Boolean = True) As String
-        Return FormatPlayTime(seconds, withSeconds)
-    End Function
-
-    Public Shared Sub xg(ByVal text1 As String, Optional ByVal text2 As String = "", Optional ByVal text3 As String = "", Optional ByVal text4 As String = "", Optional ByVal isError As Boolean = False, Optional ByVal debugOnly As Boolean = True)
-        Log(text1, text2, text3, text4, isError, debugOnly)
     End Sub
 
     Public Shared Sub ShowError(ByVal text1 As String, Optional ByVal text2 As String = "", Optional ByVal text3 As String = "", Optional ByVal text4 As String = "", Optional ByVal isError As Boolean = True, Optional ByVal debugOnly As Boolean = True)

@@ -52,15 +52,15 @@ Public Class GuildPanel
             '船名
             smlX = 120
             lrgX = 750
-            GraphicsHelper.xa(bm, SceneRenderer.Images.mv(""), smlH, fmlY, smlW, 50, 20, 20)
+            GraphicsHelper.xa(bm, SceneRenderer.Images.GetBitmap(""), smlH, fmlY, smlW, 50, 20, 20)
             SceneRenderer.Guilds.ActionTypeText(_actionType)
-            Dim ship As CharacterRecord = SceneRenderer.Cities.dyi(_skills.FirstValue)
-            GraphicsHelper.ww(bm, ship.Name & "へ指南", Fonts.Meiryo18Bold, 1, smlH, fmlY, smlW, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            Dim ship As CharacterRecord = SceneRenderer.Cities.FindCharacter(_skills.FirstValue)
+            GraphicsHelper.DrawOutlinedText(bm, ship.Name & "へ指南", Fonts.Meiryo18Bold, 1, smlH, fmlY, smlW, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
             '経験値
-            GraphicsHelper.xa(bm, SceneRenderer.Images.mv(""), smlX + lrgX + 160 + 0, fmlY, 160, 50, 20, 20)
+            GraphicsHelper.xa(bm, SceneRenderer.Images.GetBitmap(""), smlX + lrgX + 160 + 0, fmlY, 160, 50, 20, 20)
             SceneRenderer.DrawIcon(bm, "exp", smlX + lrgX + 160 + 20 + 0, fmlY + 10, 30)
-            GraphicsHelper.ww(bm, _experience.yr, Fonts.Meiryo16, 1, smlX + lrgX + 160 + 20 + 30, fmlY, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(bm, _experience.yr, Fonts.Meiryo16, 1, smlX + lrgX + 160 + 20 + 30, fmlY, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
 
             '秘書達の指南項目達
             smlY = 120
@@ -74,9 +74,9 @@ Public Class GuildPanel
             sMsg(5) = "レベルアップ時、確率で経験値アップ"
 
             For ctlY = 0 To 5
-                GraphicsHelper.xa(bm, SceneRenderer.Images.mv(""), smlX, smlY + ctlY * RowHeight, lrgX, 50, 20, 20)
+                GraphicsHelper.xa(bm, SceneRenderer.Images.GetBitmap(""), smlX, smlY + ctlY * RowHeight, lrgX, 50, 20, 20)
                 SceneRenderer.DrawIcon(bm, "ss" & ctlY, smlX + 20, smlY + ctlY * RowHeight + 10, 30)
-                GraphicsHelper.ww(bm, SceneRenderer.Guilds.AbilityText(ctlY), Fonts.Meiryo16, 1, smlX + 120 - 70, smlY + ctlY * RowHeight, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+                GraphicsHelper.DrawOutlinedText(bm, SceneRenderer.Guilds.AbilityText(ctlY), Fonts.Meiryo16, 1, smlX + 120 - 70, smlY + ctlY * RowHeight, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
 
                 For n As Integer = 0 To 9
                     Dim sName As String
@@ -85,13 +85,13 @@ Public Class GuildPanel
                     SceneRenderer.DrawIcon(bm, sName, smlX + 120 + 10 + n * 60, smlY + ctlY * RowHeight, 50)
                 Next
 
-                GraphicsHelper.wl(bm, New Point(smlX + 120 - 70, smlY + ctlY * RowHeight + 55), New Size(500, 20), Color.Black, 50)
+                GraphicsHelper.FillTranslucent(bm, New Point(smlX + 120 - 70, smlY + ctlY * RowHeight + 55), New Size(500, 20), Color.Black, 50)
                 GraphicsHelper.wx(bm, sMsg(ctlY), Fonts.Meiryo12, New RectangleF(smlX + 120 - 70, smlY + ctlY * RowHeight + 55 + 1, 600, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                 '値段
-                GraphicsHelper.xa(bm, SceneRenderer.Images.mv(""), smlX + lrgX + 160, smlY + ctlY * RowHeight, 160, 50, 20, 20)
+                GraphicsHelper.xa(bm, SceneRenderer.Images.GetBitmap(""), smlX + lrgX + 160, smlY + ctlY * RowHeight, 160, 50, 20, 20)
                 SceneRenderer.DrawIcon(bm, "exp", smlX + lrgX + 160 + 20, smlY + ctlY * RowHeight + 10, 30)
-                GraphicsHelper.ww(bm, ((_levels(ctlY).yr + 1) * 2) & "消費", Fonts.Meiryo16, 1, smlX + lrgX + 160 + 50, smlY + ctlY * RowHeight + 2, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+                GraphicsHelper.DrawOutlinedText(bm, ((_levels(ctlY).yr + 1) * 2) & "消費", Fonts.Meiryo16, 1, smlX + lrgX + 160 + 50, smlY + ctlY * RowHeight + 2, 120, 50, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
 
             Next
 
@@ -112,7 +112,7 @@ Public Class GuildPanel
                 Using gg As Graphics = Graphics.FromImage(.Image)
                     gg.DrawImage(Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
                     SceneRenderer.DrawIconSized(gg, btMsg, 0, 0, 120, 50)
-                    GraphicsHelper.ww(gg, "指南する", Fonts.Meiryo16Bold, 1, 0, 0, .Width, .Height, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
+                    GraphicsHelper.DrawOutlinedText(gg, "指南する", Fonts.Meiryo16Bold, 1, 0, 0, .Width, .Height, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
                 End Using
                 .Refresh()
             End With
@@ -134,7 +134,7 @@ Public Class GuildPanel
             Graphics.DrawImage(Image, 0, 0, New Rectangle(MessageLeft, MessageTop, MessageWidth, RowHeight), GraphicsUnit.Pixel)
 
             'msg
-            GraphicsHelper.xa(Graphics, SceneRenderer.Images.mv(""), 0, 0, MessageWidth, RowHeight, 20, 20)
+            GraphicsHelper.xa(Graphics, SceneRenderer.Images.GetBitmap(""), 0, 0, MessageWidth, RowHeight, 20, 20)
             For n As Integer = 0 To lines.Count - 1
                 If lines(n) <> "" Then
                     GraphicsHelper.wx(Graphics, lines(n), Fonts.Meiryo14Regular, New RectangleF(25, 10 + n * 20, 790, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -169,8 +169,8 @@ Public Class GuildPanel
 
         Dim kakuninEnd As Boolean = False
 
-        Dim s As CharacterRecord = SceneRenderer.Cities.dyi(_skills.FirstValue)
-        Dim HoutekiMana As Integer = SceneRenderer.Finance.dha(_actionType, s.EighthAttribute, s.SeventhAttribute, 0, 0)
+        Dim s As CharacterRecord = SceneRenderer.Cities.FindCharacter(_skills.FirstValue)
+        Dim HoutekiMana As Integer = SceneRenderer.Finance.ComputeActionCost(_actionType, s.EighthAttribute, s.SeventhAttribute, 0, 0)
         Msg(0) = "消費マナ" & HoutekiMana
 
         If SceneRenderer.Finance.gcu >= HoutekiMana AndAlso _changed Then
@@ -212,13 +212,13 @@ Public Class GuildPanel
         'OK
         '指南実行
 
-        Dim ship As CharacterRecord = SceneRenderer.Cities.dyi(_skills.FirstValue)
-        Dim HoutekiMana As Integer = SceneRenderer.Finance.dha(_actionType, ship.EighthAttribute, ship.SeventhAttribute, 0, 0)
+        Dim ship As CharacterRecord = SceneRenderer.Cities.FindCharacter(_skills.FirstValue)
+        Dim HoutekiMana As Integer = SceneRenderer.Finance.ComputeActionCost(_actionType, ship.EighthAttribute, ship.SeventhAttribute, 0, 0)
 
-        SceneRenderer.Rooms.qa("other")
+        SceneRenderer.Rooms.PlayByName("other")
 
         If SceneRenderer.Finance.gcu >= HoutekiMana Then
-            SceneRenderer.Finance.ddk(HoutekiMana)
+            SceneRenderer.Finance.UseEnergy(HoutekiMana)
 
             _skills.ThirdValue = _experience.yr
             For n As Integer = 0 To _levels.Count - 1
@@ -255,7 +255,7 @@ Public Class GuildPanel
         IctlY = 0
         LctlY = 0
 
-        _skills = SceneRenderer.Progress.drp(newWno, True)
+        _skills = SceneRenderer.Progress.FindGuild(newWno, True)
 
         _changed = False
 
@@ -281,8 +281,8 @@ Public Class GuildPanel
             Using bm As Graphics = System.Drawing.Graphics.FromImage(cInit.Image)
                 bm.DrawImage(Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
 
-                bm.DrawImage(SceneRenderer.Images.mv(""), 0, 0, New Rectangle(0, 0, 120, 50), GraphicsUnit.Pixel)
-                GraphicsHelper.ww(bm, "元に戻す", Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
+                bm.DrawImage(SceneRenderer.Images.GetBitmap(""), 0, 0, New Rectangle(0, 0, 120, 50), GraphicsUnit.Pixel)
+                GraphicsHelper.DrawOutlinedText(bm, "元に戻す", Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
 
             End Using
             .Refresh()

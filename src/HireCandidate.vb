@@ -1,5 +1,5 @@
 ''' <summary>
-''' A record of the data file's last section (SaveManager.LoadRanks, collection dxw) as CityState
+''' A record of the data file's last section (SaveManager.LoadRanks, collection RankCollection) as CityState
 ''' names it: a hire. SaveManager creates these as RankRecord, which inherits HireCandidate and
 ''' supplies the value from its Id.
 ''' </summary>

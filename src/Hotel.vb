@@ -340,48 +340,48 @@ Public Class Hotel
             parts(1) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(1) = GraphicsHelper.vx(parts(1))
+        parts(1) = GraphicsHelper.RemoveLastSeparator(parts(1))
         For Each entry As PlayerProfile In cells
             parts(2) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(2) = GraphicsHelper.vx(parts(2))
+        parts(2) = GraphicsHelper.RemoveLastSeparator(parts(2))
         For Each entry As ItemStatSet In gardenPlots
             parts(3) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(3) = GraphicsHelper.vx(parts(3))
+        parts(3) = GraphicsHelper.RemoveLastSeparator(parts(3))
         For Each entry As InventorySlots In installations
             parts(4) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(4) = GraphicsHelper.vx(parts(4))
+        parts(4) = GraphicsHelper.RemoveLastSeparator(parts(4))
         For Each entry As ExtendedInventory In staffMembers
             parts(5) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(5) = GraphicsHelper.vx(parts(5))
+        parts(5) = GraphicsHelper.RemoveLastSeparator(parts(5))
         For Each entry As CounterRecord In recipes
             parts(6) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(6) = GraphicsHelper.vx(parts(6))
+        parts(6) = GraphicsHelper.RemoveLastSeparator(parts(6))
         For Each entry As CounterSet2 In zones
             parts(7) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(7) = GraphicsHelper.vx(parts(7))
+        parts(7) = GraphicsHelper.RemoveLastSeparator(parts(7))
         parts(8) = reserveCounter.yr()
         For Each entry As TripleRecord In decorations
             parts(9) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(9) = GraphicsHelper.vx(parts(9))
+        parts(9) = GraphicsHelper.RemoveLastSeparator(parts(9))
         For Each entry As FlagRecord In pantryItems
             parts(10) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(10) = GraphicsHelper.vx(parts(10))
+        parts(10) = GraphicsHelper.RemoveLastSeparator(parts(10))
         parts(11) = leaders(0).yr()
         parts(12) = leaders(1).yr()
         parts(13) = leaders(2).yr()
@@ -392,19 +392,19 @@ Public Class Hotel
             parts(17) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(17) = GraphicsHelper.vx(parts(17))
+        parts(17) = GraphicsHelper.RemoveLastSeparator(parts(17))
         For Each entry As ResourceState In guests
             parts(18) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(18) = GraphicsHelper.vx(parts(18))
+        parts(18) = GraphicsHelper.RemoveLastSeparator(parts(18))
         parts(19) = ratingCounter.yr()
         parts(20) = difficultyCounter.yr()
         For Each entry As InventoryRecord In crops
             parts(21) &= entry.Serialize & ":"
             entry = Nothing
         Next
-        parts(21) = GraphicsHelper.vx(parts(21))
+        parts(21) = GraphicsHelper.RemoveLastSeparator(parts(21))
         parts(22) = popularityCounter.yr()
         parts(23) = reputationCounter.yr()
         result = Join(parts, "/")
@@ -572,7 +572,7 @@ Public Class Hotel
         For staffId = 1 To 13
             Dim key = "体験版　王国裏街道の宿場街"
             Dim member As New ExtendedInventory(key)
-            Dim profile As ProgressRecord2 = SceneRenderer.Cities.dyr(staffId)
+            Dim profile As ProgressRecord2 = SceneRenderer.Cities.FindBgm(staffId)
             With member
                 .First = staffId
                 Dim skills() As Integer = New Integer() {profile.Width, profile.Height, profile.Depth, profile.Weight, profile.Price}
@@ -635,8 +635,8 @@ Public Class Hotel
     Private Function CalculateFoodIncome() As Integer
         Dim total As Integer = 0
         For Each lodging As StatSet In lodgings
-            If lodging.SecondValue = SceneRenderer.Finance.dgx() AndAlso lodging.FourthValue > 0 Then
-                Dim dish As DishData = SceneRenderer.Cities.dyn(lodging.FourthValue)
+            If lodging.SecondValue = SceneRenderer.Finance.GetSeasonIndex() AndAlso lodging.FourthValue > 0 Then
+                Dim dish As DishData = SceneRenderer.Cities.FindScene(lodging.FourthValue)
                 total += dish.git
             End If
             lodging = Nothing
@@ -649,7 +649,7 @@ Public Class Hotel
             Dim demand As Integer = 0
             For Each lodging As StatSet In lodgings
                 If lodging.SecondValue = day AndAlso lodging.FourthValue > 0 Then
-                    Dim dish As DishData = SceneRenderer.Cities.dyn(lodging.FourthValue)
+                    Dim dish As DishData = SceneRenderer.Cities.FindScene(lodging.FourthValue)
                     demand += dish.giu
                 End If
                 lodging = Nothing
@@ -667,7 +667,7 @@ Public Class Hotel
         guests.Clear()
         Dim roomRevenue As Integer = 0
         Dim cleaningLoad As Double = SumRoomCost() / SumStaffSkill(TextCatalog.DutyType.Cleaning)
-        SceneRenderer.pp(report, "hotel", "宿屋情報", False, "ffffff", 0, "", "")
+        SceneRenderer.AddReport(report, "hotel", "宿屋情報", False, "ffffff", 0, "", "")
         Dim priceScale As Double = GetScaleFactor()
         Dim fame As Integer = SceneRenderer.Progress.dsm(TextCatalog.TownStat.Fame, False)
         Dim stableLevel As Integer = GetRoomLevel(TextCatalog.BuildingWing.Stable)
@@ -694,19 +694,19 @@ Public Class Hotel
             End If
             cell = Nothing
         Next
-        SceneRenderer.Finance.ddd(roomRevenue)
-        SceneRenderer.Finance.dgn(TextCatalog.ReportItem.RoomRevenue, roomRevenue)
-        SceneRenderer.Finance.dgn(TextCatalog.ReportItem.Guests, guests.Count)
+        SceneRenderer.Finance.AddGold(roomRevenue)
+        SceneRenderer.Finance.ApplyZoneEffect(TextCatalog.ReportItem.RoomRevenue, roomRevenue)
+        SceneRenderer.Finance.ApplyZoneEffect(TextCatalog.ReportItem.Guests, guests.Count)
         If GetRestaurantRank() > 0 Then
             AddPopularity(guests.Count)
         End If
         If hasDirtyRoom Then
-            SceneRenderer.pp(report, "hotel", "部屋が汚れて使用できませんでした", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "部屋が汚れて使用できませんでした", True, "ffffff", 0, "", "")
         End If
         Dim foodRevenue As Integer = 0
         Dim dishesServed As Integer = 0
         Dim menu As New Collection
-        Dim materials As Collection = SceneRenderer.Cities.dxp()
+        Dim materials As Collection = SceneRenderer.Cities.AnimationCollection()
         Dim cookingSkill As Integer = SumStaffSkill(TextCatalog.DutyType.Cooking)
         Dim totalDemand As Integer = 0
         Dim orderChance As Integer = 0
@@ -715,7 +715,7 @@ Public Class Hotel
         Dim diningComplaint As Integer = 0
         Select Case GetBathRank()
             Case 1
-                orderChance = CInt(40 + Math.Ceiling(30 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.dgx())) + (15 - priceScale * 10))
+                orderChance = CInt(40 + Math.Ceiling(30 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.GetSeasonIndex())) + (15 - priceScale * 10))
                 If reputationRank = TextCatalog.InnReputation.Good Then
                     orderChance -= (reputationRank - 1) * 6
                     diningComplaint = 1
@@ -724,16 +724,16 @@ Public Class Hotel
                     diningComplaint = 1
                 End If
             Case 2
-                orderChance = CInt(30 + Math.Ceiling(40 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.dgx())) + (15 - priceScale * 10))
+                orderChance = CInt(30 + Math.Ceiling(40 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.GetSeasonIndex())) + (15 - priceScale * 10))
                 If reputationRank >= TextCatalog.InnReputation.Superior Then
                     orderChance -= (reputationRank - 1) * 14
                     diningComplaint = 1
                 End If
             Case 3
-                orderChance = CInt(20 + Math.Ceiling(50 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.dgx())) + (15 - priceScale * 10))
+                orderChance = CInt(20 + Math.Ceiling(50 / GetKitchenCapacity() * CountLodgingsOnFloor(SceneRenderer.Finance.GetSeasonIndex())) + (15 - priceScale * 10))
         End Select
         If diningComplaint = 1 Then
-            SceneRenderer.pp(report, "hotel", "宿泊客は食堂のランクに不満です", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿泊客は食堂のランクに不満です", True, "ffffff", 0, "", "")
         End If
         Dim bathComplaint As Integer = 0
         Select Case GetRestaurantRank()
@@ -758,13 +758,13 @@ Public Class Hotel
             Case 3
         End Select
         If bathComplaint = 1 Then
-            SceneRenderer.pp(report, "hotel", "宿泊客は風呂がないので不満です", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿泊客は風呂がないので不満です", True, "ffffff", 0, "", "")
         ElseIf bathComplaint = 2 Then
-            SceneRenderer.pp(report, "hotel", "宿泊客は風呂のランクに不満です", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿泊客は風呂のランクに不満です", True, "ffffff", 0, "", "")
         End If
         For Each lodging As StatSet In lodgings
-            If lodging.SecondValue = SceneRenderer.Finance.dgx() AndAlso lodging.FourthValue > 0 Then
-                Dim dish As DishData = SceneRenderer.Cities.dyn(lodging.FourthValue)
+            If lodging.SecondValue = SceneRenderer.Finance.GetSeasonIndex() AndAlso lodging.FourthValue > 0 Then
+                Dim dish As DishData = SceneRenderer.Cities.FindScene(lodging.FourthValue)
                 menu.Add(dish)
                 totalDemand += dish.giu
             End If
@@ -779,9 +779,9 @@ Public Class Hotel
                 Dim ordered As New Collection
                 Dim orderCount As Integer = 0
                 Do
-                    Dim dish As DishData = SceneRenderer.Cities.dyn(ChooseMenuDish(menu))
+                    Dim dish As DishData = SceneRenderer.Cities.FindScene(ChooseMenuDish(menu))
                     Dim seasonTrait As Integer = 0
-                    Select Case SceneRenderer.Finance.dgx()
+                    Select Case SceneRenderer.Finance.GetSeasonIndex()
                         Case 0
                             seasonTrait = dish.gix
                         Case 1
@@ -791,7 +791,7 @@ Public Class Hotel
                         Case 3
                             seasonTrait = dish.gja
                     End Select
-                    If orderChance + seasonTrait * 8 >= GraphicsHelper.vo(1, 100) Then
+                    If orderChance + seasonTrait * 8 >= GraphicsHelper.RandomRange(1, 100) Then
                         foodRevenue += dish.gis
                         GraphicsHelpers.AddOrIncrementCount(ordered, dish.giq, 1)
                         Dim repeated As Boolean = False
@@ -821,7 +821,7 @@ Public Class Hotel
                         guest.DecreaseScore(dish.gjd)
                         dishesServed += 1
                         orderCount += 1
-                        If demandRatio > 1 AndAlso GraphicsHelper.vo(1, 100) < CInt(4 * demandRatio) Then
+                        If demandRatio > 1 AndAlso GraphicsHelper.RandomRange(1, 100) < CInt(4 * demandRatio) Then
                             guest.IncreaseShield(1)
                             ordersLate = True
                             lateCount += 1
@@ -839,16 +839,16 @@ Public Class Hotel
                 guest = Nothing
             Next
         Else
-            GraphicsHelper.xg("No Menu", "", "", "", False, True)
+            GraphicsHelper.Log("No Menu", "", "", "", False, True)
         End If
-        SceneRenderer.Finance.ddd(foodRevenue)
-        SceneRenderer.Finance.dgn(TextCatalog.ReportItem.FoodRevenue, foodRevenue)
-        SceneRenderer.Finance.dgn(TextCatalog.ReportItem.DishesServed, dishesServed)
+        SceneRenderer.Finance.AddGold(foodRevenue)
+        SceneRenderer.Finance.ApplyZoneEffect(TextCatalog.ReportItem.FoodRevenue, foodRevenue)
+        SceneRenderer.Finance.ApplyZoneEffect(TextCatalog.ReportItem.DishesServed, dishesServed)
         If ordersLate Then
-            SceneRenderer.pp(report, "hotel", "料理の注文が間に合いませんでした", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "料理の注文が間に合いませんでした", True, "ffffff", 0, "", "")
         End If
         If unhappyCount > 0 Then
-            SceneRenderer.pp(report, "hotel", unhappyCount & "人が料理の種類と質に不満です", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", unhappyCount & "人が料理の種類と質に不満です", True, "ffffff", 0, "", "")
         End If
         Dim hospitality As Integer = SumStaffSkill(TextCatalog.DutyType.Hospitality)
         Dim maintenance As Integer = SumStaffSkill(TextCatalog.DutyType.Maintenance)
@@ -859,14 +859,14 @@ Public Class Hotel
             Dim threshold As Integer = GetRepairThreshold(part, zone.Fourth, zone.Third, zone.Second)
             Dim repairs As Integer = maintenance \ threshold
             Dim remainder As Integer = maintenance Mod threshold
-            If repairs > 1 AndAlso Math.Ceiling(remainder / threshold * 100) >= GraphicsHelper.vo(1, 100) Then
+            If repairs > 1 AndAlso Math.Ceiling(remainder / threshold * 100) >= GraphicsHelper.RandomRange(1, 100) Then
                 repairs += 1
             End If
             zone.AddToSixth(repairs)
             If zone.Sixth >= 100 AndAlso zone.Fifth < 10 Then
                 zone.SubtractFromSixth(100)
                 zone.eqj(1)
-                SceneRenderer.pp(report, "hotel", SceneRenderer.Guilds.InnPartText(zone.First) & "の耐久が回復しました(" & zone.Fifth & ")", True, "ffffff", 0, "", "")
+                SceneRenderer.AddReport(report, "hotel", SceneRenderer.Guilds.InnPartText(zone.First) & "の耐久が回復しました(" & zone.Fifth & ")", True, "ffffff", 0, "", "")
             ElseIf zone.Sixth > 100 Then
                 zone.Sixth = 100
             End If
@@ -964,29 +964,29 @@ Public Class Hotel
         Next
         Dim gradeNames() As String = {"最高", "良い", "普通", "悪い", "最悪"}
         For index = 0 To gradeCounts.Count - 1
-            SceneRenderer.pp(report, "hotel", "評価　" & gradeNames(index), True, "ffffff", 0, "", gradeCounts(index) & "人")
+            SceneRenderer.AddReport(report, "hotel", "評価　" & gradeNames(index), True, "ffffff", 0, "", gradeCounts(index) & "人")
         Next
         evaluationScore -= penalty
         If evaluationScore < 0 Then
             evaluationScore = 0
         End If
-        SceneRenderer.Finance.dgn(TextCatalog.ReportItem.RatingGain, evaluationScore)
+        SceneRenderer.Finance.ApplyZoneEffect(TextCatalog.ReportItem.RatingGain, evaluationScore)
         Dim previousRank As TextCatalog.InnReputation = GetHotelRank()
         AddRating(evaluationScore)
         Dim ratingCap As Integer = GetRankCap()
         If Rating > ratingCap Then
             Rating = ratingCap
-            SceneRenderer.pp(report, "hotel", "宿屋の評価が上限に達しています", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿屋の評価が上限に達しています", True, "ffffff", 0, "", "")
         End If
         Dim newRank As TextCatalog.InnReputation = GetHotelRank()
         If previousRank <> newRank Then
-            SceneRenderer.pp(report, "hotel", "宿屋の評価が" & SceneRenderer.Guilds.InnReputationText(newRank) & "になりました", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿屋の評価が" & SceneRenderer.Guilds.InnReputationText(newRank) & "になりました", True, "ffffff", 0, "", "")
         End If
         Dim threatRatio As Double = CalculateSecurityLevel() / SumStaffSkill(TextCatalog.DutyType.Security)
         Dim securityRating As TextCatalog.Rating = SceneRenderer.Finance.gdg
         Dim intrusionChance As Integer = 10 - securityRating
         Dim intruded As Boolean = False
-        If threatRatio > 1 AndAlso GraphicsHelper.vo(1, 100, SceneRenderer.Finance.gdj + SceneRenderer.Finance.gct) <= intrusionChance * threatRatio Then
+        If threatRatio > 1 AndAlso GraphicsHelper.RandomRange(1, 100, SceneRenderer.Finance.gdj + SceneRenderer.Finance.gct) <= intrusionChance * threatRatio Then
             Dim candidates As New Collection
             For Each zone As CounterSet2 In zones
                 If zone.Fourth > 0 Then
@@ -1005,7 +1005,7 @@ Public Class Hotel
             Next
             intruded = True
             If candidates.Count > 0 Then
-                Dim target As ListItem = candidates(GraphicsHelper.vo(1, candidates.Count, SceneRenderer.Finance.gdj + SceneRenderer.Finance.gct))
+                Dim target As ListItem = candidates(GraphicsHelper.RandomRange(1, candidates.Count, SceneRenderer.Finance.gdj + SceneRenderer.Finance.gct))
                 For Each zone As CounterSet2 In zones
                     If zone.First = CInt(target.uo(0)) Then
                         Dim tier As TextCatalog.ServiceTier = CInt(target.uo(1))
@@ -1024,7 +1024,7 @@ Public Class Hotel
                                 zone.Fifth -= 1
                                 message &= "耐久にダメージ"
                         End Select
-                        SceneRenderer.pp(report, "hotel", message, True, "ffffff", 0, "", "")
+                        SceneRenderer.AddReport(report, "hotel", message, True, "ffffff", 0, "", "")
                         Exit For
                     End If
                     zone = Nothing
@@ -1034,7 +1034,7 @@ Public Class Hotel
             intruded = True
         End If
         If intruded Then
-            SceneRenderer.pp(report, "hotel", "宿屋の周囲に怪しい人影があります", True, "ffffff", 0, "", "")
+            SceneRenderer.AddReport(report, "hotel", "宿屋の周囲に怪しい人影があります", True, "ffffff", 0, "", "")
         End If
         Dim gradeWeights() As Integer = {8, 2, 0, -30, -60}
         Dim reputationChange As Integer = 0 - dirtyCount * 20 - lateCount * 10
@@ -1058,16 +1058,16 @@ Public Class Hotel
             Reputation = 1
         End If
         If reputationChange >= 0 Then
-            SceneRenderer.pp(report, "hotel", "評判", True, "ffffff", 0, "+" & reputationChange, CStr(Reputation - 1000))
+            SceneRenderer.AddReport(report, "hotel", "評判", True, "ffffff", 0, "+" & reputationChange, CStr(Reputation - 1000))
         Else
-            SceneRenderer.pp(report, "hotel", "評判", True, "ffffff", 0, CStr(reputationChange), CStr(Reputation - 1000))
+            SceneRenderer.AddReport(report, "hotel", "評判", True, "ffffff", 0, CStr(reputationChange), CStr(Reputation - 1000))
         End If
         For duty = SceneRenderer.Guilds.DutyTypeMin() To SceneRenderer.Guilds.DutyTypeMax()
             For Each member As ExtendedInventory In staffMembers
                 If member.IsHidden Then
-                    SceneRenderer.Cities.dyr(member.First)
+                    SceneRenderer.Cities.FindBgm(member.First)
                     Dim aptitude As Integer = GetStaffAptitude(member.First, duty)
-                    Dim gain As Integer = 1 + GraphicsHelper.vo(0, (aptitude + 1) \ 2)
+                    Dim gain As Integer = 1 + GraphicsHelper.RandomRange(0, (aptitude + 1) \ 2)
                     If Leader(duty) = member.First Then
                         gain += 3
                     End If
@@ -1083,7 +1083,7 @@ Public Class Hotel
             If plot.SecondValue = TextCatalog.BuildingWing.Farm AndAlso plot.ThirdValue > 0 Then
                 plot.DecreaseFourthValue(1)
                 If plot.FourthValue = 1 Then
-                    SceneRenderer.pp(report, "hotel", "裏庭で" & GetItemName(plot.ThirdValue) & "を収穫しました", True, "ffffff", 0, "", "")
+                    SceneRenderer.AddReport(report, "hotel", "裏庭で" & GetItemName(plot.ThirdValue) & "を収穫しました", True, "ffffff", 0, "", "")
                     AddItemStock(plot.ThirdValue, 10)
                     plot.ThirdValue = 0
                     plot.FourthValue = 0
@@ -1094,15 +1094,15 @@ Public Class Hotel
         Dim unlockedFacilities As Integer = 0
         Dim facilityDefs As Collection = SceneRenderer.Cities.dwx()
         For Each facility As SummaryRecord In facilityDefs
-            If Not IsInstalled(facility.Code) AndAlso SceneRenderer.Finance.dhg(TextCatalog.HelpTopic.FacilityUnlock, facility.Code) Then
+            If Not IsInstalled(facility.Code) AndAlso SceneRenderer.Finance.AreRequirementsMet(TextCatalog.HelpTopic.FacilityUnlock, facility.Code) Then
                 SetInstalled(facility.Code, True)
-                SceneRenderer.pp(report, "hotel", facility.Title & "が設置可能", True, "ffffff", 0, "", "")
+                SceneRenderer.AddReport(report, "hotel", facility.Title & "が設置可能", True, "ffffff", 0, "", "")
                 unlockedFacilities += 1
             End If
         Next
         Dim unlockedStaff As Integer = 0
         For Each member As ExtendedInventory In staffMembers
-            If Not member.IsUnlocked AndAlso SceneRenderer.Finance.dhg(TextCatalog.HelpTopic.StaffUnlock, member.First) Then
+            If Not member.IsUnlocked AndAlso SceneRenderer.Finance.AreRequirementsMet(TextCatalog.HelpTopic.StaffUnlock, member.First) Then
                 member.IsUnlocked = True
                 unlockedStaff += 1
             End If
@@ -1118,13 +1118,13 @@ Public Class Hotel
             Dim menuDish As DishData = menu(index)
             dishIds(index - 1) = menuDish.giq
         Next
-        GraphicsHelper.vt(dishIds, 0)
+        GraphicsHelper.Shuffle(dishIds, 0)
         Dim ranked As New ArrayList
         For trait = 5 To 1 Step -1
             For index = 0 To dishIds.Count - 1
-                Dim dish As DishData = SceneRenderer.Cities.dyn(dishIds(index))
+                Dim dish As DishData = SceneRenderer.Cities.FindScene(dishIds(index))
                 Dim traitValue As Integer = 0
-                Select Case SceneRenderer.Finance.dgx()
+                Select Case SceneRenderer.Finance.GetSeasonIndex()
                     Case 0
                         traitValue = dish.gix
                     Case 1
@@ -1142,10 +1142,10 @@ Public Class Hotel
                 End If
             Next
         Next
-        If menu.Count = 1 OrElse GraphicsHelper.vo(1, 100) Mod 2 = 0 Then
-            chosen = CType(menu(GraphicsHelper.vo(1, menu.Count)), DishData).giq
+        If menu.Count = 1 OrElse GraphicsHelper.RandomRange(1, 100) Mod 2 = 0 Then
+            chosen = CType(menu(GraphicsHelper.RandomRange(1, menu.Count)), DishData).giq
         Else
-            chosen = CInt(CType(ranked(GraphicsHelper.vv(ranked.Count) - 1), ListItem).uo(0))
+            chosen = CInt(CType(ranked(GraphicsHelper.PickFavoringFirst(ranked.Count) - 1), ListItem).uo(0))
         End If
         Return chosen
     End Function
@@ -1165,133 +1165,133 @@ Public Class Hotel
         ElseIf reputationFactor < 0.5 Then
             reputationFactor = 0.5
         End If
-        arrivalFactor += GraphicsHelper.vo(-20, 20) / 100
+        arrivalFactor += GraphicsHelper.RandomRange(-20, 20) / 100
         Select Case theme
             Case TextCatalog.RoomTheme.Basic
                 GraphicsHelpers.AddOrIncrementCount(occupations, 3, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 7, 1)
                 femaleChance = 30
-                arrivalFactor += GraphicsHelper.vo(-10, 10) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(-10, 10) / 100
             Case TextCatalog.RoomTheme.Rustic
                 GraphicsHelpers.AddOrIncrementCount(occupations, 1, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 8, 1)
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 2, 1)
                 End If
                 femaleChance = 65
-                arrivalFactor -= GraphicsHelper.vo(0, 20) / 100
+                arrivalFactor -= GraphicsHelper.RandomRange(0, 20) / 100
             Case TextCatalog.RoomTheme.Cozy
                 GraphicsHelpers.AddOrIncrementCount(occupations, 6, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 9, 1)
-                If stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 5, 1)
                 End If
                 femaleChance = 55
-                arrivalFactor += GraphicsHelper.vo(10, 30) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(10, 30) / 100
             Case TextCatalog.RoomTheme.Refined
                 GraphicsHelpers.AddOrIncrementCount(occupations, 3, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 1, 1)
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 2, 1)
                 End If
                 femaleChance = 80
-                arrivalFactor += GraphicsHelper.vo(20, 60) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(20, 60) / 100
             Case TextCatalog.RoomTheme.Royal
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 4, 1)
                 End If
                 GraphicsHelpers.AddOrIncrementCount(occupations, 9, 1)
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 2, 1)
                 End If
-                arrivalFactor += GraphicsHelper.vo(20, 120) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(20, 120) / 100
             Case TextCatalog.RoomTheme.Noble
-                If stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 5, 1)
                 End If
                 GraphicsHelpers.AddOrIncrementCount(occupations, 1, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 7, 1)
                 femaleChance = 35
-                arrivalFactor += GraphicsHelper.vo(30, 90) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(30, 90) / 100
             Case TextCatalog.RoomTheme.Artisan
-                If stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 5, 1)
                 End If
                 GraphicsHelpers.AddOrIncrementCount(occupations, 3, 1)
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 2, 1)
                 End If
-                arrivalFactor -= GraphicsHelper.vo(10, 50) / 100
+                arrivalFactor -= GraphicsHelper.RandomRange(10, 50) / 100
             Case TextCatalog.RoomTheme.Tranquil
                 GraphicsHelpers.AddOrIncrementCount(occupations, 1, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 6, 1)
                 femaleChance = 75
-                arrivalFactor += GraphicsHelper.vo(0, 20) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(0, 20) / 100
             Case TextCatalog.RoomTheme.Scholarly
                 GraphicsHelpers.AddOrIncrementCount(occupations, 3, 1)
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 4, 1)
                 End If
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 2, 1)
                 End If
                 femaleChance = 70
-                arrivalFactor -= GraphicsHelper.vo(0, 40) / 100
+                arrivalFactor -= GraphicsHelper.RandomRange(0, 40) / 100
             Case TextCatalog.RoomTheme.Oriental
-                If chapelLevel * 20 >= GraphicsHelper.vo(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.vo(1, 100) Then
+                If chapelLevel * 20 >= GraphicsHelper.RandomRange(1, 100) AndAlso stableLevel * 20 >= GraphicsHelper.RandomRange(1, 100) Then
                     GraphicsHelpers.AddOrIncrementCount(occupations, 4, 1)
                 End If
                 GraphicsHelpers.AddOrIncrementCount(occupations, 6, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 8, 1)
                 femaleChance = 60
-                arrivalFactor += GraphicsHelper.vo(-20, 20) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(-20, 20) / 100
             Case TextCatalog.RoomTheme.Exotic
                 GraphicsHelpers.AddOrIncrementCount(occupations, 9, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 8, 1)
                 GraphicsHelpers.AddOrIncrementCount(occupations, 7, 1)
                 femaleChance = 30
-                arrivalFactor += GraphicsHelper.vo(20, 80) / 100
+                arrivalFactor += GraphicsHelper.RandomRange(20, 80) / 100
             Case Else
                 accepted = False
         End Select
         If accepted Then
             Dim dirtChance As Integer = CInt(Math.Ceiling(Math.Sqrt(facility.Defense) * cleaningLoad))
-            If cleaningLoad > 1 AndAlso dirtChance >= GraphicsHelper.vo(1, 100) Then
+            If cleaningLoad > 1 AndAlso dirtChance >= GraphicsHelper.RandomRange(1, 100) Then
                 accepted = False
                 dirtyFlag = 1
             End If
             Dim floorFactor As Integer = 32 - FloorCount * 1
             Dim rankFactor As Double = (1 + GetRankMultiplier()) / 2
             Dim priceFactor As Double = Math.Pow(GetScaleFactor(), 2) / 3
-            If CInt(floorFactor * (0.3 + rankFactor) * (priceFactor / 1) * arrivalFactor * reputationFactor) > GraphicsHelper.vo(1, 100) Then
+            If CInt(floorFactor * (0.3 + rankFactor) * (priceFactor / 1) * arrivalFactor * reputationFactor) > GraphicsHelper.RandomRange(1, 100) Then
                 accepted = False
             End If
         End If
         If accepted AndAlso occupations.Count > 0 Then
-            occupation = CInt(CType(occupations(GraphicsHelper.vo(1, occupations.Count)), ListItem).uo(0))
+            occupation = CInt(CType(occupations(GraphicsHelper.RandomRange(1, occupations.Count)), ListItem).uo(0))
             Dim key As String = "体験版　王国裏街道の宿場街"
             Dim guest As New ResourceState(key)
             With guest
                 .Rank = guests.Count + 1
                 .Width = occupation
                 .Height = 0
-                If GraphicsHelper.vo(1, 100) <= femaleChance Then
+                If GraphicsHelper.RandomRange(1, 100) <= femaleChance Then
                     .Height = 1
                 End If
-                .Depth = GraphicsHelper.vo(1, 4)
+                .Depth = GraphicsHelper.RandomRange(1, 4)
                 If facility.Speed = 1 Then
                     .Bonus = 1
                 ElseIf facility.Speed = 2 Then
-                    If GraphicsHelper.vo(1, 100) <= 20 + GraphicsHelper.vo(fame \ 2, fame) Then
+                    If GraphicsHelper.RandomRange(1, 100) <= 20 + GraphicsHelper.RandomRange(fame \ 2, fame) Then
                         .Bonus = 2
                     Else
                         .Bonus = 1
                     End If
                 ElseIf facility.Speed = 3 Then
-                    Dim roll As Integer = GraphicsHelper.vo(1, 100)
-                    If roll <= 10 + GraphicsHelper.vo(fame \ 3, fame \ 2) Then
+                    Dim roll As Integer = GraphicsHelper.RandomRange(1, 100)
+                    If roll <= 10 + GraphicsHelper.RandomRange(fame \ 3, fame \ 2) Then
                         .Bonus = 3
-                    ElseIf roll <= 20 + GraphicsHelper.vo(fame \ 2, fame) Then
+                    ElseIf roll <= 20 + GraphicsHelper.RandomRange(fame \ 2, fame) Then
                         .Bonus = 2
                     Else
                         .Bonus = 1
@@ -1299,7 +1299,7 @@ Public Class Hotel
                 End If
                 .Score = CalculateAppetite(.Width, .Height, .Depth, .Bonus)
                 Dim preferences As Collection = BuildPreferences(.Width, .Height, .Depth, .Bonus)
-                Dim preferenceCount As Integer = GraphicsHelper.vo(2, 5)
+                Dim preferenceCount As Integer = GraphicsHelper.RandomRange(2, 5)
                 If preferenceCount > preferences.Count Then
                     preferenceCount = preferences.Count
                 End If
@@ -1308,7 +1308,7 @@ Public Class Hotel
                     Dim entry As ListItem = preferences(index)
                     preferenceIds(index - 1) = CInt(entry.uo(0))
                 Next
-                Dim shuffled() As Integer = GraphicsHelper.vt(preferenceIds, 0)
+                Dim shuffled() As Integer = GraphicsHelper.Shuffle(preferenceIds, 0)
                 For index = 0 To preferenceCount - 1
                     guest(index) = shuffled(index)
                 Next
@@ -1324,26 +1324,26 @@ Public Class Hotel
         Dim factor As Double = 1
         Select Case occupation
             Case TextCatalog.Occupation.Laborer
-                factor += GraphicsHelper.vo(2, 10) / 10
+                factor += GraphicsHelper.RandomRange(2, 10) / 10
             Case TextCatalog.Occupation.Adventurer
-                factor += GraphicsHelper.vo(4, 12) / 10
+                factor += GraphicsHelper.RandomRange(4, 12) / 10
             Case TextCatalog.Occupation.Soldier
-                factor += GraphicsHelper.vo(6, 18) / 10
+                factor += GraphicsHelper.RandomRange(6, 18) / 10
             Case TextCatalog.Occupation.Scholar
-                factor += GraphicsHelper.vo(0, 3) / 10
+                factor += GraphicsHelper.RandomRange(0, 3) / 10
             Case TextCatalog.Occupation.Sailor
-                factor += GraphicsHelper.vo(4, 8) / 10
+                factor += GraphicsHelper.RandomRange(4, 8) / 10
             Case TextCatalog.Occupation.Craftsman
-                factor += GraphicsHelper.vo(3, 9) / 10
+                factor += GraphicsHelper.RandomRange(3, 9) / 10
             Case TextCatalog.Occupation.Merchant
-                factor += GraphicsHelper.vo(1, 11) / 10
+                factor += GraphicsHelper.RandomRange(1, 11) / 10
             Case TextCatalog.Occupation.Farmer
-                factor += GraphicsHelper.vo(1, 5) / 10
+                factor += GraphicsHelper.RandomRange(1, 5) / 10
             Case TextCatalog.Occupation.Hunter
-                factor += GraphicsHelper.vo(3, 7) / 10
+                factor += GraphicsHelper.RandomRange(3, 7) / 10
         End Select
         If gender = TextCatalog.Gender.Male Then
-            factor += GraphicsHelper.vo(2, 6) / 10
+            factor += GraphicsHelper.RandomRange(2, 6) / 10
         End If
         If rankTier = TextCatalog.RankTier.Aristocrat Then
             factor *= 6
@@ -1355,9 +1355,9 @@ Public Class Hotel
     End Function
     Private Function BuildPreferences(ByVal occupation As TextCatalog.Occupation, ByVal gender As TextCatalog.Gender, ByVal ageGroup As TextCatalog.AgeGroup, ByVal rankTier As TextCatalog.RankTier) As Collection
         Dim preferences As New Collection
-        If SceneRenderer.Finance.dgx() = 1 Then
+        If SceneRenderer.Finance.GetSeasonIndex() = 1 Then
             GraphicsHelpers.AddOrIncrementCount(preferences, 4, 1)
-        ElseIf SceneRenderer.Finance.dgx() = 3 Then
+        ElseIf SceneRenderer.Finance.GetSeasonIndex() = 3 Then
             GraphicsHelpers.AddOrIncrementCount(preferences, 2, 1)
             GraphicsHelpers.AddOrIncrementCount(preferences, 13, 1)
         End If
@@ -1399,10 +1399,10 @@ Public Class Hotel
         End Select
         Dim extraCount As Integer = 3
         If preferences.Count <= 3 Then
-            extraCount += GraphicsHelper.vo(2, 4)
+            extraCount += GraphicsHelper.RandomRange(2, 4)
         End If
         For index = 1 To extraCount
-            GraphicsHelpers.AddOrIncrementCount(preferences, GraphicsHelper.vo(SceneRenderer.Guilds.DishTraitMin(), SceneRenderer.Guilds.DishTraitMax()), 1)
+            GraphicsHelpers.AddOrIncrementCount(preferences, GraphicsHelper.RandomRange(SceneRenderer.Guilds.DishTraitMin(), SceneRenderer.Guilds.DishTraitMax()), 1)
         Next
         Return preferences
     End Function
@@ -1507,7 +1507,7 @@ Public Class Hotel
     End Function
     Public Sub LogCrops()
         For Each crop As InventoryRecord In crops
-            GraphicsHelper.xg(CStr(crop.Third), CStr(crop.Fourth), CStr(crop.Fifth), CStr(crop.Second), False, True)
+            GraphicsHelper.Log(CStr(crop.Third), CStr(crop.Fourth), CStr(crop.Fifth), CStr(crop.Second), False, True)
         Next
     End Sub
     Public Function GetScaleFactor() As Double
@@ -1672,23 +1672,23 @@ Public Class Hotel
         Dim multiplier As Double = 1
         Select Case occupation
             Case TextCatalog.Occupation.Farmer
-                baseValue = GraphicsHelper.vo(20, 50)
+                baseValue = GraphicsHelper.RandomRange(20, 50)
             Case TextCatalog.Occupation.Merchant
-                baseValue = GraphicsHelper.vo(40, 95)
+                baseValue = GraphicsHelper.RandomRange(40, 95)
             Case TextCatalog.Occupation.Laborer
-                baseValue = GraphicsHelper.vo(15, 60)
+                baseValue = GraphicsHelper.RandomRange(15, 60)
             Case TextCatalog.Occupation.Soldier
-                baseValue = GraphicsHelper.vo(75, 100)
+                baseValue = GraphicsHelper.RandomRange(75, 100)
             Case TextCatalog.Occupation.Adventurer
-                baseValue = GraphicsHelper.vo(65, 85)
+                baseValue = GraphicsHelper.RandomRange(65, 85)
             Case TextCatalog.Occupation.Craftsman
-                baseValue = GraphicsHelper.vo(30, 55)
+                baseValue = GraphicsHelper.RandomRange(30, 55)
             Case TextCatalog.Occupation.Scholar
-                baseValue = GraphicsHelper.vo(15, 40)
+                baseValue = GraphicsHelper.RandomRange(15, 40)
             Case TextCatalog.Occupation.Hunter
-                baseValue = GraphicsHelper.vo(50, 70)
+                baseValue = GraphicsHelper.RandomRange(50, 70)
             Case TextCatalog.Occupation.Sailor
-                baseValue = GraphicsHelper.vo(60, 80)
+                baseValue = GraphicsHelper.RandomRange(60, 80)
         End Select
         If quality = TextCatalog.ItemQuality.Premium Then
             multiplier = 3
@@ -1700,7 +1700,7 @@ Public Class Hotel
         ElseIf rankTier = TextCatalog.RankTier.Gentry Then
             multiplier += 0.2
         End If
-        Dim levelFactor As Double = (4 - SceneRenderer.Facilities.dmb()) * 2 / 3
+        Dim levelFactor As Double = (4 - SceneRenderer.Facilities.GetRankMultiplier()) * 2 / 3
         levelFactor = levelFactor * GetThemeFactor(theme)
         demand = CInt(Math.Ceiling(baseValue * levelFactor * multiplier))
         RollServiceDemand = demand
@@ -1742,63 +1742,63 @@ Public Class Hotel
         Dim multiplier As Double = 1
         Select Case occupation
             Case TextCatalog.Occupation.Farmer
-                baseValue = GraphicsHelper.vo(20, 50)
+                baseValue = GraphicsHelper.RandomRange(20, 50)
                 If bound = 0 Then
                     baseValue = 20
                 ElseIf bound = 1 Then
                     baseValue = 50
                 End If
             Case TextCatalog.Occupation.Merchant
-                baseValue = GraphicsHelper.vo(40, 95)
+                baseValue = GraphicsHelper.RandomRange(40, 95)
                 If bound = 0 Then
                     baseValue = 40
                 ElseIf bound = 1 Then
                     baseValue = 95
                 End If
             Case TextCatalog.Occupation.Laborer
-                baseValue = GraphicsHelper.vo(15, 60)
+                baseValue = GraphicsHelper.RandomRange(15, 60)
                 If bound = 0 Then
                     baseValue = 15
                 ElseIf bound = 1 Then
                     baseValue = 60
                 End If
             Case TextCatalog.Occupation.Soldier
-                baseValue = GraphicsHelper.vo(75, 100)
+                baseValue = GraphicsHelper.RandomRange(75, 100)
                 If bound = 0 Then
                     baseValue = 75
                 ElseIf bound = 1 Then
                     baseValue = 100
                 End If
             Case TextCatalog.Occupation.Adventurer
-                baseValue = GraphicsHelper.vo(65, 85)
+                baseValue = GraphicsHelper.RandomRange(65, 85)
                 If bound = 0 Then
                     baseValue = 65
                 ElseIf bound = 1 Then
                     baseValue = 85
                 End If
             Case TextCatalog.Occupation.Craftsman
-                baseValue = GraphicsHelper.vo(30, 55)
+                baseValue = GraphicsHelper.RandomRange(30, 55)
                 If bound = 0 Then
                     baseValue = 30
                 ElseIf bound = 1 Then
                     baseValue = 55
                 End If
             Case TextCatalog.Occupation.Scholar
-                baseValue = GraphicsHelper.vo(15, 40)
+                baseValue = GraphicsHelper.RandomRange(15, 40)
                 If bound = 0 Then
                     baseValue = 15
                 ElseIf bound = 1 Then
                     baseValue = 40
                 End If
             Case TextCatalog.Occupation.Hunter
-                baseValue = GraphicsHelper.vo(50, 70)
+                baseValue = GraphicsHelper.RandomRange(50, 70)
                 If bound = 0 Then
                     baseValue = 50
                 ElseIf bound = 1 Then
                     baseValue = 70
                 End If
             Case TextCatalog.Occupation.Sailor
-                baseValue = GraphicsHelper.vo(60, 80)
+                baseValue = GraphicsHelper.RandomRange(60, 80)
                 If bound = 0 Then
                     baseValue = 60
                 ElseIf bound = 1 Then
@@ -1860,7 +1860,7 @@ Public Class Hotel
                                 Dim demand = GetServiceDemandBound(occupations(index), tier, theme, quality, bound)
                                 bounds(bound) = demand
                             Next
-                            report = GraphicsHelper.wa(report, SceneRenderer.Guilds.RoomThemeText(theme) & " " & SceneRenderer.Guilds.ItemQualityText(quality) & " " & SceneRenderer.Guilds.OccupationText(occupations(index)) & " " & SceneRenderer.Guilds.RankTierText(tier) & " " & "最小値" & " = " & bounds(0) & " " & "最大値" & " = " & bounds(1) & " " & "平均値" & " = " & (bounds(0) + bounds(1)) / 2)
+                            report = GraphicsHelper.AddLine(report, SceneRenderer.Guilds.RoomThemeText(theme) & " " & SceneRenderer.Guilds.ItemQualityText(quality) & " " & SceneRenderer.Guilds.OccupationText(occupations(index)) & " " & SceneRenderer.Guilds.RankTierText(tier) & " " & "最小値" & " = " & bounds(0) & " " & "最大値" & " = " & bounds(1) & " " & "平均値" & " = " & (bounds(0) + bounds(1)) / 2)
                         Next
                     Next
                 Next
@@ -1868,12 +1868,12 @@ Public Class Hotel
         Next
         Clipboard.SetText(report)
     End Sub
-    ''' <summary>裏庭を1区画広げる (ExpandGarden)。CanExpandGarden(dmp) で確かめてから呼ばれ、BuildFloor と同じくマナと費用を払う</summary>
+    ''' <summary>裏庭を1区画広げる (ExpandGarden)。CanExpandGarden で確かめてから呼ばれ、BuildFloor と同じくマナと費用を払う</summary>
     Public Sub dmh()
-        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.ExpandGarden, gardenPlots.Count, 0, 0, 0)
+        Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.ExpandGarden, gardenPlots.Count, 0, 0, 0)
         Dim moneyCost As Integer = GetGardenExpandCost()
-        SceneRenderer.Finance.ddk(manaCost)
-        SceneRenderer.Finance.dde(moneyCost)
+        SceneRenderer.Finance.UseEnergy(manaCost)
+        SceneRenderer.Finance.SpendGold(moneyCost)
         AddGardenPlot()
     End Sub
     Private Sub AddGardenPlot()
@@ -1929,7 +1929,7 @@ Public Class Hotel
         If gardenPlots.Count = 15 Then
             GraphicsHelper.wb(message, "これ以上裏庭を拡張できません")
         End If
-        Dim manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.ExpandGarden, gardenPlots.Count, 0, 0, 0)
+        Dim manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.ExpandGarden, gardenPlots.Count, 0, 0, 0)
         If manaCost > SceneRenderer.Finance.gcu Then
             GraphicsHelper.wb(message, "マナが足りません(必要マナ" & manaCost & ")")
         End If
@@ -1959,7 +1959,7 @@ Public Class Hotel
         Return result
     End Function
     Public Function GetBuildableRooms(ByVal action As TextCatalog.ActionType) As Collection
-        Dim definitions = SceneRenderer.Cities.dxt()
+        Dim definitions = SceneRenderer.Cities.DoorCollection()
         Dim result As New Collection
         For Each definition As FacilityInfo In definitions
             Dim info = definition
@@ -1967,7 +1967,7 @@ Public Class Hotel
             Dim kind As TextCatalog.BuildingWing = info.gjj
             Select Case kind
                 Case TextCatalog.BuildingWing.Farm
-                    If SceneRenderer.Finance.dgk(144) Then
+                    If SceneRenderer.Finance.HasMilestone(144) Then
                         available = True
                     End If
                 Case Else
@@ -1975,32 +1975,32 @@ Public Class Hotel
                     If available Then
                         Select Case kind
                             Case TextCatalog.BuildingWing.Workshop
-                                If SceneRenderer.Finance.dgk(143) Then
+                                If SceneRenderer.Finance.HasMilestone(143) Then
                                 Else
                                     available = False
                                 End If
                             Case TextCatalog.BuildingWing.Chapel
-                                If SceneRenderer.Finance.dgk(146) Then
+                                If SceneRenderer.Finance.HasMilestone(146) Then
                                 Else
                                     available = False
                                 End If
                             Case TextCatalog.BuildingWing.Cellar
-                                If SceneRenderer.Finance.dgk(142) Then
+                                If SceneRenderer.Finance.HasMilestone(142) Then
                                 Else
                                     available = False
                                 End If
                             Case TextCatalog.BuildingWing.Stable
-                                If SceneRenderer.Finance.dgk(145) Then
+                                If SceneRenderer.Finance.HasMilestone(145) Then
                                 Else
                                     available = False
                                 End If
                             Case TextCatalog.BuildingWing.Restroom
-                                If SceneRenderer.Finance.dgk(147) Then
+                                If SceneRenderer.Finance.HasMilestone(147) Then
                                 Else
                                     available = False
                                 End If
                             Case TextCatalog.BuildingWing.TrainingHall
-                                If SceneRenderer.Finance.dgk(161) Then
+                                If SceneRenderer.Finance.HasMilestone(161) Then
                                 Else
                                     available = False
                                 End If
@@ -2016,12 +2016,12 @@ Public Class Hotel
     ''' <summary>裏庭適用</summary>
     Public Sub BuildRoom(ByVal plotId As Integer, ByVal facilityId As Integer)
         Dim plot As ItemStatSet = FindGardenPlot(plotId, True)
-        Dim info As FacilityInfo = SceneRenderer.Cities.dyt(facilityId)
+        Dim info As FacilityInfo = SceneRenderer.Cities.FindDoor(facilityId)
         Dim moneyCost As Integer = info.gjl
-        Dim manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.BuildRoom, info.gjj, 0, 0, 0)
+        Dim manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.BuildRoom, info.gjj, 0, 0, 0)
         If SceneRenderer.Finance.gcs >= moneyCost AndAlso SceneRenderer.Finance.gcu >= manaCost Then
-            SceneRenderer.Finance.dde(moneyCost)
-            SceneRenderer.Finance.ddk(manaCost)
+            SceneRenderer.Finance.SpendGold(moneyCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
             plot.SecondValue = facilityId
             plot.FifthValue = 1
         End If
@@ -2029,21 +2029,21 @@ Public Class Hotel
     ''' <summary>裏庭適用</summary>
     Public Sub UpgradeGardenPlot(ByVal plotId As Integer)
         Dim plot As ItemStatSet = FindGardenPlot(plotId, True)
-        Dim info As FacilityInfo = SceneRenderer.Cities.dyt(plot.SecondValue)
+        Dim info As FacilityInfo = SceneRenderer.Cities.FindDoor(plot.SecondValue)
         Dim moneyCost = GetRoomUpgradeCost(plot.SecondValue, plot.FifthValue)
-        Dim manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.UpgradeRoom, info.gjj, plot.FifthValue, 0, 0)
+        Dim manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.UpgradeRoom, info.gjj, plot.FifthValue, 0, 0)
         If SceneRenderer.Finance.gcs >= moneyCost AndAlso SceneRenderer.Finance.gcu >= manaCost Then
-            SceneRenderer.Finance.dde(moneyCost)
-            SceneRenderer.Finance.ddk(manaCost)
+            SceneRenderer.Finance.SpendGold(moneyCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
             plot.FifthValue += 1
         End If
     End Sub
     Public Sub PlantCrop(ByVal plotId As Integer, ByVal cropId As Integer)
         Dim plot As ItemStatSet = FindGardenPlot(plotId, True)
-        Dim crop As CropInfo = SceneRenderer.Cities.dyk(cropId)
-        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.PlantCrop, crop.gjs, 0, 0, 0)
+        Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(cropId)
+        Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.PlantCrop, crop.gjs, 0, 0, 0)
         If Reserve >= crop.gjt AndAlso SceneRenderer.Finance.gcu >= manaCost Then
-            SceneRenderer.Finance.ddk(manaCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
             plot.ThirdValue = cropId
             plot.FourthValue = GetCropHarvestTime(cropId)
             SpendReserve(crop.gjt)
@@ -2052,17 +2052,17 @@ Public Class Hotel
 
     Public Function GetRoomUpgradeCost(ByVal kind As TextCatalog.BuildingWing, ByVal level As Integer) As Integer
         Dim cost As Integer = 0
-        Dim rawCost As Integer = CInt(SceneRenderer.Cities.dyt(kind).gjm * Math.Pow(level + 1, 2 + level / 5))
+        Dim rawCost As Integer = CInt(SceneRenderer.Cities.FindDoor(kind).gjm * Math.Pow(level + 1, 2 + level / 5))
         If rawCost < 100000 Then
-            cost = GraphicsHelper.vz(rawCost, 3)
+            cost = GraphicsHelper.RoundDigits(rawCost, 3)
         ElseIf rawCost >= 100000 Then
-            cost = GraphicsHelper.vz(rawCost, 4)
+            cost = GraphicsHelper.RoundDigits(rawCost, 4)
         End If
         Return cost
     End Function
     Public Function GetCropHarvestTime(ByVal cropId As Integer) As Integer
         Dim days As Integer
-        Dim crop As CropInfo = SceneRenderer.Cities.dyk(cropId)
+        Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(cropId)
         days = 3 + crop.gjs * 3
 
         Return days
@@ -2070,7 +2070,7 @@ Public Class Hotel
     Public Function GetRoomLevel(ByVal kind As TextCatalog.BuildingWing) As Integer
         Dim level As Integer = 0
         For Each plot As ItemStatSet In gardenPlots
-            If plot.SecondValue > 0 AndAlso SceneRenderer.Cities.dyt(plot.SecondValue).gjj = kind Then
+            If plot.SecondValue > 0 AndAlso SceneRenderer.Cities.FindDoor(plot.SecondValue).gjj = kind Then
                 level = plot.FifthValue
                 Exit For
             End If
@@ -2127,10 +2127,10 @@ Public Class Hotel
         End If
     End Sub
     Public Sub BuildFloor()
-        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.BuildFloor, FloorCount, 0, 0, 0)
+        Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.BuildFloor, FloorCount, 0, 0, 0)
         Dim moneyCost As Integer = GetFloorBuildCost()
-        SceneRenderer.Finance.ddk(manaCost)
-        SceneRenderer.Finance.dde(moneyCost)
+        SceneRenderer.Finance.UseEnergy(manaCost)
+        SceneRenderer.Finance.SpendGold(moneyCost)
         floorCounter.yp(1)
         AddFloorCells(FloorCount)
     End Sub
@@ -2139,11 +2139,11 @@ Public Class Hotel
         message = ""
 
         If FloorCount >= SceneRenderer.Finance.gcy * 3 Then
-            message = GraphicsHelper.wa(message, "")
+            message = GraphicsHelper.AddLine(message, "")
         End If
-        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.BuildFloor, FloorCount, 0, 0, 0)
+        Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.BuildFloor, FloorCount, 0, 0, 0)
         If manaCost > SceneRenderer.Finance.gcu Then
-            message = GraphicsHelper.wa(message, "マナが足りません(必要マナ" & manaCost & ")")
+            message = GraphicsHelper.AddLine(message, "マナが足りません(必要マナ" & manaCost & ")")
         End If
         Dim moneyCost As Integer = GetFloorBuildCost()
         If moneyCost > SceneRenderer.Finance.gcs Then
@@ -2213,7 +2213,7 @@ Public Class Hotel
     End Sub
     Public Sub SetCellRoom(ByVal floor As Integer, ByVal position As Integer, ByVal facilityId As Integer)
         FindCellAt(floor, position).Stamina = facilityId
-        Dim span = SceneRenderer.Cities.dyy(facilityId)
+        Dim span = SceneRenderer.Cities.GetItemValue1(facilityId)
         If span > 1 Then
             For offset = 1 To span - 1
                 Dim cell As PlayerProfile = FindCellAt(floor, position + offset)
@@ -2567,12 +2567,12 @@ Public Class Hotel
             End If
             decoration = Nothing
         Next
-        manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.ResearchRecipe, selectedCount, selectedAmount, 0, 0)
+        manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.ResearchRecipe, selectedCount, selectedAmount, 0, 0)
         If SceneRenderer.Finance.gcs >= moneyCost AndAlso SceneRenderer.Finance.gcu >= manaCost Then
-            SceneRenderer.Finance.dde(moneyCost)
-            SceneRenderer.Finance.ddk(manaCost)
-            Dim dishes As Collection = SceneRenderer.Cities.dxn()
-            SceneRenderer.Cities.dxo()
+            SceneRenderer.Finance.SpendGold(moneyCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
+            Dim dishes As Collection = SceneRenderer.Cities.SceneCollection()
+            SceneRenderer.Cities.FlagCollection()
             Dim candidates As New Collection
             For Each dish As DishData In dishes
                 If Not IsRecipeUnlocked(dish.giq) Then
@@ -2588,7 +2588,7 @@ Public Class Hotel
                 End If
             Next
             If candidates.Count > 0 Then
-                Dim picked As DishData = candidates(GraphicsHelper.vo(1, candidates.Count))
+                Dim picked As DishData = candidates(GraphicsHelper.RandomRange(1, candidates.Count))
                 unlocked = picked.giq
                 UnlockRecipe(picked.giq)
             End If
@@ -2601,7 +2601,7 @@ Public Class Hotel
     Private Function MeetsRecipeRequirements(ByVal dishId As Integer) As Boolean
         Dim met As Boolean = True
         Dim matchCount As Integer = 0
-        Dim requirements As Collection = SceneRenderer.Cities.dxo()
+        Dim requirements As Collection = SceneRenderer.Cities.FlagCollection()
         For Each need As Requirement In requirements
             If need.gkd = dishId Then
                 Dim decoration As TripleRecord = FindDecoration(need.gkf, True)
@@ -2692,7 +2692,7 @@ Public Class Hotel
     End Function
     Public Function ListRecipes() As ArrayList
         Dim result As New ArrayList
-        Dim dishes As Collection = SceneRenderer.Cities.dxn()
+        Dim dishes As Collection = SceneRenderer.Cities.SceneCollection()
         For Each dish As DishData In dishes
             Dim entry As New ListItem(10, False)
             entry.ftd = CStr(dish.giq)
@@ -2797,7 +2797,7 @@ Public Class Hotel
                     End If
                 Next
                 If notListed Then
-                    Dim dish As DishData = SceneRenderer.Cities.dyn(recipe.Count)
+                    Dim dish As DishData = SceneRenderer.Cities.FindScene(recipe.Count)
                     Dim trait As Integer = 0
                     Select Case season
                         Case 0
@@ -2823,7 +2823,7 @@ Public Class Hotel
             request.yc(2)
             request.yc(1)
             request.yc(1)
-            GraphicsHelper.vj(result, request)
+            GraphicsHelper.SortItems(result, request)
         End If
         If excluded(slot - 1) > 0 Then
             Dim removeEntry As New ListItem(10, False)
@@ -2862,7 +2862,7 @@ Public Class Hotel
         Try
             Dim item As FlagRecord = FindItem(itemId, False)
             item.Intellect += amount
-            If SceneRenderer.Cities.dyk(itemId).gjq <= item.Intellect Then
+            If SceneRenderer.Cities.FindDialog(itemId).gjq <= item.Intellect Then
                 ready = True
                 item.IsHidden = True
             End If
@@ -2891,7 +2891,7 @@ Public Class Hotel
     End Function
     Public Function ListAllItemDefs() As ArrayList
         Dim result As New ArrayList
-        Dim definitions As Collection = SceneRenderer.Cities.dxk()
+        Dim definitions As Collection = SceneRenderer.Cities.DialogCollection()
         For Each definition As CropInfo In definitions
             Dim entry As New ListItem(10, False)
             entry.ftd = CStr(definition.gjn)
@@ -2906,7 +2906,7 @@ Public Class Hotel
         Dim maximum As Integer = 0
         For Each item As FlagRecord In items
             Dim listed As Boolean = False
-            Dim crop As CropInfo = SceneRenderer.Cities.dyk(item.Strength)
+            Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(item.Strength)
             Select Case action
                 Case TextCatalog.ActionType.SellItem
                     If item.Agility > 0 Then
@@ -2915,7 +2915,7 @@ Public Class Hotel
                 Case TextCatalog.ActionType.CraftItem
                     available = 0
                     If item.IsLocked AndAlso CanCraftWithStock(item.Strength, available) AndAlso crop.gjs <= GetRoomLevel(TextCatalog.BuildingWing.Workshop) * 2 Then
-                        Dim manaPerItem As Integer = SceneRenderer.Finance.dha(action, crop.gjs, 1, 0, 0)
+                        Dim manaPerItem As Integer = SceneRenderer.Finance.ComputeActionCost(action, crop.gjs, 1, 0, 0)
                         listed = True
                         maximum = available
                         If available > SceneRenderer.Finance.gcu \ manaPerItem Then
@@ -2925,7 +2925,7 @@ Public Class Hotel
                 Case TextCatalog.ActionType.UsePantry
                     Dim pantryStock As Integer = GetPantryStock(item.Strength)
                     If GetPantryStock(item.Strength) > 0 Then
-                        GraphicsHelper.xg(CStr(item.Strength), CStr(pantryStock), "", "", False, True)
+                        GraphicsHelper.Log(CStr(item.Strength), CStr(pantryStock), "", "", False, True)
                         listed = True
                         available = GetPantryStock(item.Strength)
                     End If
@@ -2937,7 +2937,7 @@ Public Class Hotel
                             available = crop.gjq - item.Intellect
                         End If
                         maximum = available
-                        Dim manaPerItem As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.AgeItem, crop.gjs, 1, 0, 0)
+                        Dim manaPerItem As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.AgeItem, crop.gjs, 1, 0, 0)
                         If available > SceneRenderer.Finance.gcu \ manaPerItem Then
                             available = SceneRenderer.Finance.gcu \ manaPerItem
                         End If
@@ -2972,7 +2972,7 @@ Public Class Hotel
         Dim found As Boolean = False
         For Each item As FlagRecord In items
             If item.Agility > 0 AndAlso item.IsHidden Then
-                Dim crop As CropInfo = SceneRenderer.Cities.dyk(item.Strength)
+                Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(item.Strength)
                 If crop.gjx = 1 AndAlso crop.gjz Then
                     found = True
                     Exit For
@@ -2984,7 +2984,7 @@ Public Class Hotel
     End Function
     Public Function CanCraftItem(ByVal itemId As Integer) As Boolean
         Dim craftable As Boolean = False
-        Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+        Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
         For Each part As RecipeIngredient In ingredients
             If part.gki = itemId Then
                 craftable = True
@@ -2999,11 +2999,11 @@ Public Class Hotel
     End Function
     Public Function CanCraftWithStock(ByVal itemId As Integer, ByRef maxCount As Integer) As Boolean
         Dim result As Boolean = False
-        Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+        Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
         Dim enough As Boolean = True
         Dim matchCount As Integer = 0
         maxCount = 0
-        SceneRenderer.Cities.dyk(itemId)
+        SceneRenderer.Cities.FindDialog(itemId)
         For Each part As RecipeIngredient In ingredients
             If part.gki = itemId Then
                 matchCount += 1
@@ -3045,28 +3045,28 @@ Public Class Hotel
                 Dim itemId As Integer = CInt(entry.uo(0))
                 Dim item As FlagRecord = FindItem(itemId, True)
                 If quantity > 0 AndAlso item.Agility >= quantity Then
-                    Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
+                    Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
                     income += crop.gjr * quantity
                     soldCount += quantity
                     item.Agility -= quantity
                 End If
             End If
         Next
-        manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.SellItem, soldCount, 0, 0, 0)
+        manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.SellItem, soldCount, 0, 0, 0)
         If SceneRenderer.Finance.gcu >= manaCost Then
-            SceneRenderer.Finance.ddk(manaCost)
-            SceneRenderer.Finance.ddd(income)
+            SceneRenderer.Finance.UseEnergy(manaCost)
+            SceneRenderer.Finance.AddGold(income)
         End If
     End Sub
     Public Function GetCraftCost(ByVal itemId As Integer, ByVal count As Integer) As Integer
         Dim cost As Integer
-        Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
-        cost = SceneRenderer.Finance.dha(TextCatalog.ActionType.CraftItem, crop.gjs, count, 0, 0)
+        Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
+        cost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.CraftItem, crop.gjs, count, 0, 0)
         Return cost
     End Function
     Public Function ListCraftableItems() As ArrayList
         Dim result As New ArrayList
-        Dim definitions As Collection = SceneRenderer.Cities.dxk()
+        Dim definitions As Collection = SceneRenderer.Cities.DialogCollection()
         For Each definition As CropInfo In definitions
             If CanCraftItem(definition.gjn) Then
                 Dim entry As New ListItem(10, False)
@@ -3080,11 +3080,11 @@ Public Class Hotel
     Public Function GetMaterialConsumptionText(ByVal itemId As Integer, ByVal count As Integer) As String()
         Dim result() As String
         Dim lineIndex As Integer = 0
-        Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+        Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
         Dim lines(2) As String
         For Each part As RecipeIngredient In ingredients
             If part.gki = itemId Then
-                Dim material As CropInfo = SceneRenderer.Cities.dyk(part.gkj)
+                Dim material As CropInfo = SceneRenderer.Cities.FindDialog(part.gkj)
                 lines(lineIndex) = material.gjo & "を" & (part.gkk * count) & "個消費(所持" & GetItemStock(part.gkj) & "個)"
                 lineIndex += 1
             End If
@@ -3096,10 +3096,10 @@ Public Class Hotel
     Public Sub CraftItem(ByVal itemId As Integer, ByVal count As Integer)
         Dim maxCount As Integer = 0
         If CanCraftWithStock(itemId, maxCount) Then
-            Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
-            Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.CraftItem, crop.gjs, count, 0, 0)
+            Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
+            Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.CraftItem, crop.gjs, count, 0, 0)
             If SceneRenderer.Finance.gcu >= manaCost AndAlso maxCount >= count Then
-                Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+                Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
                 For Each part As RecipeIngredient In ingredients
                     If part.gki = itemId Then
                         Dim material As FlagRecord = FindItem(part.gkj, True)
@@ -3107,7 +3107,7 @@ Public Class Hotel
                     End If
                     part = Nothing
                 Next
-                SceneRenderer.Finance.ddk(manaCost * 1)
+                SceneRenderer.Finance.UseEnergy(manaCost * 1)
                 AddItemStock(itemId, count)
             End If
         End If
@@ -3115,38 +3115,38 @@ Public Class Hotel
     Private Sub RefreshPantry()
         pantryItems.Clear()
         Dim maps As Collection = SceneRenderer.Cities.dwy()
-        Dim postings As Collection = SceneRenderer.Cities.dxd()
-        Dim equipmentList As Collection = SceneRenderer.Cities.dxe()
+        Dim postings As Collection = SceneRenderer.Cities.NpcCollection()
+        Dim equipmentList As Collection = SceneRenderer.Cities.EventCollection()
         Dim found As New Collection
-        If SceneRenderer.Finance.dgk(142) Then
+        If SceneRenderer.Finance.HasMilestone(142) Then
             For Each gear As Equipment In equipmentList
                 If gear.gkm = 1 Then
-                    Dim chance As Integer = CInt(Math.Ceiling(Math.Sqrt(SceneRenderer.Progress.dsp(TextCatalog.WorkerKind.Forager))))
+                    Dim chance As Integer = CInt(Math.Ceiling(Math.Sqrt(SceneRenderer.Progress.GetFactionMembers(TextCatalog.WorkerKind.Forager))))
                     If chance > 100 Then
                         chance = 100
                     End If
                     chance -= gear.gkn * 10
                     chance = 100
-                    If GraphicsHelper.vo(1, 100) <= chance Then
-                        GraphicsHelpers.AddOrIncrementCount(found, gear.gko, GraphicsHelper.vo(1, 4))
+                    If GraphicsHelper.RandomRange(1, 100) <= chance Then
+                        GraphicsHelpers.AddOrIncrementCount(found, gear.gko, GraphicsHelper.RandomRange(1, 4))
                     End If
                 End If
                 gear = Nothing
             Next
         End If
         For Each map As MapRecord In maps
-            If SceneRenderer.Finance.dhp(map.Id) Then
-                Dim level As Integer = SceneRenderer.Finance.dhn(map.Id)
+            If SceneRenderer.Finance.GetFriendFlag(map.Id) Then
+                Dim level As Integer = SceneRenderer.Finance.GetFriendship(map.Id)
                 For Each posting As Assignment In postings
                     If posting.gks = map.Id Then
                         For Each tool As Equipment In equipmentList
                             If tool.gkm = posting.gkp Then
                                 If level >= tool.gkn * 10 Then
-                                    GraphicsHelpers.AddOrIncrementCount(found, tool.gko, GraphicsHelper.vo(1, 3))
+                                    GraphicsHelpers.AddOrIncrementCount(found, tool.gko, GraphicsHelper.RandomRange(1, 3))
                                 End If
                                 Dim dropChance As Integer = 10 - tool.gkn * 2
                                 For attempt = 0 To level
-                                    If GraphicsHelper.vo(1, 100) <= dropChance Then
+                                    If GraphicsHelper.RandomRange(1, 100) <= dropChance Then
                                         GraphicsHelpers.AddOrIncrementCount(found, tool.gko, 1)
                                     End If
                                 Next
@@ -3208,14 +3208,14 @@ Public Class Hotel
             quantity = CInt(entry.uo(5))
             If GetPantryStock(itemId) >= quantity Then
                 totalCount += quantity
-                crop = SceneRenderer.Cities.dyk(itemId)
+                crop = SceneRenderer.Cities.FindDialog(itemId)
                 moneyCost += crop.gjr * 5 * quantity
             End If
         Next
-        manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.UsePantry, totalCount, 0, 0, 0)
+        manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.UsePantry, totalCount, 0, 0, 0)
         If SceneRenderer.Finance.gcu >= manaCost AndAlso SceneRenderer.Finance.gcs >= moneyCost Then
-            SceneRenderer.Finance.ddk(manaCost)
-            SceneRenderer.Finance.dde(moneyCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
+            SceneRenderer.Finance.SpendGold(moneyCost)
             For Each entry As ListItem In selection
                 Dim pantryId As Integer = CInt(entry.uo(0))
                 Dim usedCount As Integer = CInt(entry.uo(5))
@@ -3230,7 +3230,7 @@ Public Class Hotel
     Public Function IsItemEffectActive(ByVal itemId As Integer, Optional ByVal checkSideEffect As Boolean = False) As Boolean
         Dim active As Boolean = False
         Try
-            Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
+            Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
             If crop.gju > 0 OrElse crop.gjv > 0 OrElse crop.gjx > 0 Then
                 active = True
                 If checkSideEffect AndAlso crop.gju = 0 AndAlso crop.gjw <= SceneRenderer.Finance.gcv AndAlso Not crop.gjz Then
@@ -3258,21 +3258,21 @@ Public Class Hotel
             item.Agility -= 1
             item = Nothing
             SceneRenderer.Finance.gda = True
-            Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
+            Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
             If crop.gjv > 0 AndAlso crop.gjw > SceneRenderer.Finance.gcv AndAlso SceneRenderer.Finance(3) = 0 Then
-                SceneRenderer.Finance.ddn(crop.gjv)
+                SceneRenderer.Finance.AddMaxEnergy(crop.gjv)
                 If SceneRenderer.Finance.gcv > crop.gjw Then
                     SceneRenderer.Finance.gcv = crop.gjw
                 End If
             End If
             If crop.gju > 0 AndAlso SceneRenderer.Finance(2) = 0 Then
-                SceneRenderer.Finance.dhe(crop.gju)
+                SceneRenderer.Finance.AddEnergyCapped(crop.gju)
             End If
             If crop.gjx > 0 Then
                 If Not crop.gjz Then
-                    SceneRenderer.Finance.ddx(crop.gjx, crop.gjy)
+                    SceneRenderer.Finance.AddCondition(crop.gjx, crop.gjy)
                 Else
-                    SceneRenderer.Finance.ddy(crop.gjx, crop.gjy)
+                    SceneRenderer.Finance.ReduceCondition(crop.gjx, crop.gjy)
                 End If
             End If
             crop = Nothing
@@ -3281,10 +3281,10 @@ Public Class Hotel
     Public Function ActivateItem(ByVal itemId As Integer, ByVal count As Integer) As Collection
         Dim unlockedItems As New Collection
         Dim item As FlagRecord = FindItem(itemId, True)
-        Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
-        Dim manaCost As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.AgeItem, crop.gjs, count, 0, 0)
+        Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
+        Dim manaCost As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.AgeItem, crop.gjs, count, 0, 0)
         If SceneRenderer.Finance.gcu >= manaCost AndAlso GetItemStock(itemId) >= count Then
-            SceneRenderer.Finance.ddk(manaCost)
+            SceneRenderer.Finance.UseEnergy(manaCost)
             With item
                 .Intellect += count
                 .Agility -= count
@@ -3298,7 +3298,7 @@ Public Class Hotel
     End Function
     Private Function UnlockDerivedItems(ByVal itemId As Integer) As Collection
         Dim unlocked As New Collection
-        Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+        Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
         Dim candidates As New Collection
         Dim cropDefs As Collection
         For Each part As RecipeIngredient In ingredients
@@ -3309,7 +3309,7 @@ Public Class Hotel
         For Each entry As ListItem In candidates
             Dim candidateId As Integer = CInt(entry.uo(0))
             Dim ready As Boolean = AreMaterialsReady(candidateId)
-            Dim candidateCrop As CropInfo = SceneRenderer.Cities.dyk(candidateId)
+            Dim candidateCrop As CropInfo = SceneRenderer.Cities.FindDialog(candidateId)
             If ready Then
                 If candidateCrop.gka = 0 OrElse IsItemReady(candidateCrop.gka) Then
                     GraphicsHelpers.AddOrIncrementCount(unlocked, candidateId, 1)
@@ -3318,7 +3318,7 @@ Public Class Hotel
                 End If
             End If
         Next
-        cropDefs = SceneRenderer.Cities.dxk()
+        cropDefs = SceneRenderer.Cities.DialogCollection()
         For Each definition As CropInfo In cropDefs
             If definition.gka = itemId AndAlso AreMaterialsReady(definition.gjn) Then
                 AddItemStock(definition.gjn, 0)
@@ -3334,7 +3334,7 @@ Public Class Hotel
     End Function
     Private Function AreMaterialsReady(ByVal itemId As Integer) As Boolean
         Dim ready As Boolean = True
-        Dim ingredients As Collection = SceneRenderer.Cities.dxl()
+        Dim ingredients As Collection = SceneRenderer.Cities.TileCollection()
         For Each part As RecipeIngredient In ingredients
             If part.gki = itemId AndAlso Not IsItemReady(part.gkj) Then
                 ready = False
@@ -3346,7 +3346,7 @@ Public Class Hotel
     End Function
     Public Function GetItemName(ByVal itemId As Integer) As String
         Dim name As String = ""
-        name = SceneRenderer.Cities.dyk(itemId).gjo
+        name = SceneRenderer.Cities.FindDialog(itemId).gjo
         Return name
     End Function
     Public Function ListItemsForPlot(ByVal plotId As Integer) As ArrayList
@@ -3354,7 +3354,7 @@ Public Class Hotel
         Dim plot As ItemStatSet = FindGardenPlot(plotId, True)
         result = New ArrayList
         For Each item As FlagRecord In items
-            Dim crop As CropInfo = SceneRenderer.Cities.dyk(item.Strength)
+            Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(item.Strength)
             If item.IsHidden AndAlso crop.gjp AndAlso crop.gjs <= plot.FifthValue * 2 Then
                 Dim entry As New ListItem(10, False)
                 entry.ftd = CStr(item.Strength)
@@ -3400,7 +3400,7 @@ Public Class Hotel
     Public Function CountShownItems() As Integer
         Dim count As Integer = 0
         For Each item As FlagRecord In items
-            If item.IsHidden AndAlso SceneRenderer.Cities.dyk(item.Strength).gjp Then
+            If item.IsHidden AndAlso SceneRenderer.Cities.FindDialog(item.Strength).gjp Then
                 count += 1
             End If
             item = Nothing
@@ -3410,7 +3410,7 @@ Public Class Hotel
     Public Function HasShownItem() As Boolean
         Dim found As Boolean = False
         For Each item As FlagRecord In items
-            If item.IsHidden AndAlso SceneRenderer.Cities.dyk(item.Strength).gjp Then
+            If item.IsHidden AndAlso SceneRenderer.Cities.FindDialog(item.Strength).gjp Then
                 found = True
                 Exit For
             End If
@@ -3444,8 +3444,8 @@ Public Class Hotel
             Dim durabilityCost As Integer = 0
             If pay Then
                 GetUpgradeCost(part, tier, moneyCost, manaCost, durabilityCost, -1)
-                SceneRenderer.Finance.dde(moneyCost)
-                SceneRenderer.Finance.ddk(manaCost)
+                SceneRenderer.Finance.SpendGold(moneyCost)
+                SceneRenderer.Finance.UseEnergy(manaCost)
             End If
             Dim zone As CounterSet2 = FindZone(part, True)
             Select Case tier
@@ -3487,17 +3487,17 @@ Public Class Hotel
                         total += GetZoneStat(part, index) * tierWeights(index)
                     Next
                     moneyCost = partBase(part) * total + tierBase(tier) * total
-                    manaCost = SceneRenderer.Finance.dha(action, tier, total, 0, 0)
+                    manaCost = SceneRenderer.Finance.ComputeActionCost(action, tier, total, 0, 0)
                 Else
                     Dim growth As Double = Math.Pow(current + 1, 3 - (6 - part) / 10) * part
                     growth /= 3
                     moneyCost = CInt(partBase(part) * growth + partScale(part) * Math.Pow(4 - tier, 2) + tierBase(tier))
                     If moneyCost < 1000000 Then
-                        moneyCost = GraphicsHelper.vz(moneyCost, -2)
+                        moneyCost = GraphicsHelper.RoundDigits(moneyCost, -2)
                     Else
-                        moneyCost = GraphicsHelper.vz(moneyCost, -3)
+                        moneyCost = GraphicsHelper.RoundDigits(moneyCost, -3)
                     End If
-                    manaCost = SceneRenderer.Finance.dha(action, tier, current + 1, 0, 0)
+                    manaCost = SceneRenderer.Finance.ComputeActionCost(action, tier, current + 1, 0, 0)
                 End If
                 possible = True
             End If
@@ -3649,8 +3649,8 @@ Public Class Hotel
         Return available
     End Function
     Public Sub AssignStaff(ByVal staffId As Integer)
-        Dim manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.AssignStaff, CountAssignedStaff(), 0, 0, 0)
-        SceneRenderer.Finance.ddk(manaCost)
+        Dim manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.AssignStaff, CountAssignedStaff(), 0, 0, 0)
+        SceneRenderer.Finance.UseEnergy(manaCost)
         FindStaff(staffId, True).IsHidden = True
     End Sub
     Public Function IsAssigned(ByVal staffId As Integer) As Boolean
@@ -3732,7 +3732,7 @@ Public Class Hotel
     Public Function GetStaffName(ByVal staffId As Integer) As String
         Dim name As String
         If staffId > 0 Then
-            name = SceneRenderer.Cities.dyr(staffId).Name
+            name = SceneRenderer.Cities.FindBgm(staffId).Name
         Else
             name = ""
         End If
@@ -3761,10 +3761,10 @@ Public Class Hotel
         Dim trainedTotal As Integer = 0
         totalGain = 0
         Dim intensity As Double = Math.Sqrt(sessions) / 1.3 + GetRoomLevel(TextCatalog.BuildingWing.TrainingHall) / 2
-        If SceneRenderer.Progress.dtc(21) Then
+        If SceneRenderer.Progress.HasLandmark(21) Then
             intensity += 0.5
         End If
-        If SceneRenderer.Progress.dtf(15) Then
+        If SceneRenderer.Progress.HasFacility(15) Then
             intensity += 1
         End If
         If intensity < 1 Then
@@ -3773,7 +3773,7 @@ Public Class Hotel
         Dim manaCost As Integer
         For Each member As ExtendedInventory In staffMembers
             If member.IsDisabled Then
-                Dim profile As ProgressRecord2 = SceneRenderer.Cities.dyr(member.First)
+                Dim profile As ProgressRecord2 = SceneRenderer.Cities.FindBgm(member.First)
                 Dim aptitude As Integer = GetStaffAptitude(member.First, duty)
                 Dim experience As Double = 60 + aptitude * sessions * 4 * intensity
                 member.WriteSlot(duty, CInt(member.ReadSlot(duty) + experience))
@@ -3787,8 +3787,8 @@ Public Class Hotel
             End If
             member = Nothing
         Next
-        manaCost = SceneRenderer.Finance.dha(TextCatalog.ActionType.TrainStaff, sessions, trainedTotal, 0, 0)
-        SceneRenderer.Finance.ddk(manaCost)
+        manaCost = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.TrainStaff, sessions, trainedTotal, 0, 0)
+        SceneRenderer.Finance.UseEnergy(manaCost)
         Return summary
     End Function
     Private Function ApplyStaffLevelUps(ByVal staffId As Integer, ByVal duty As TextCatalog.DutyType) As Integer
@@ -3825,7 +3825,7 @@ Public Class Hotel
     End Function
     Private Function GetStaffAptitude(ByVal staffId As Integer, ByVal duty As Integer) As Integer
         Dim aptitude As Integer = 1
-        Dim upgrades As Collection = SceneRenderer.Cities.dxs()
+        Dim upgrades As Collection = SceneRenderer.Cities.TrapCollection()
         For Each entry As Upgrade In upgrades
             If entry.gku = staffId AndAlso entry.gkv = duty Then
                 aptitude = entry.gkw
@@ -3843,7 +3843,7 @@ Public Class Hotel
                     Dim manaCost As Integer = 0
                     Dim durabilityCost As Integer = 0
                     GetUpgradeCost(part, tier, moneyCost, manaCost, durabilityCost, level)
-                    GraphicsHelper.xg(SceneRenderer.Guilds.InnPartText(part) & " " & SceneRenderer.Guilds.ServiceTierText(tier) & " " & level, CStr(moneyCost), CStr(manaCost), CStr(durabilityCost), False, True)
+                    GraphicsHelper.Log(SceneRenderer.Guilds.InnPartText(part) & " " & SceneRenderer.Guilds.ServiceTierText(tier) & " " & level, CStr(moneyCost), CStr(manaCost), CStr(durabilityCost), False, True)
                 Next
             Next
         Next
@@ -3861,7 +3861,7 @@ Public Class Hotel
     End Sub
     Public Sub PrintRoomCostTable()
         For kind = 1 To 7
-            SceneRenderer.Cities.dyt(kind)
+            SceneRenderer.Cities.FindDoor(kind)
             For level = 1 To 4
                 GetRoomUpgradeCost(kind, level)
             Next
@@ -3870,7 +3870,7 @@ Public Class Hotel
     Public Sub ExpireItems()
         For Each item As FlagRecord In items
             If item.IsHidden Then
-                Dim crop As CropInfo = SceneRenderer.Cities.dyk(item.Strength)
+                Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(item.Strength)
                 If item.Intellect < crop.gjq Then
                     item.IsHidden = False
                 End If
@@ -3889,15 +3889,15 @@ Public Class Hotel
     End Function
     ''' <summary>錬金術すべて</summary>
     Public Sub RunAlchemyCheck()
-        Dim definitions As Collection = SceneRenderer.Cities.dxk()
+        Dim definitions As Collection = SceneRenderer.Cities.DialogCollection()
         For Each definition As CropInfo In definitions
             If CanCraftItem(definition.gjn) AndAlso Not IsItemCrafted(definition.gjn) Then
                 Dim itemId As Integer = definition.gjn
                 Dim ready As Boolean = AreMaterialsReady(itemId)
-                Dim crop As CropInfo = SceneRenderer.Cities.dyk(itemId)
+                Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
                 If ready Then
                     If crop.gka = 0 OrElse IsItemReady(crop.gka) Then
-                        GraphicsHelper.xg("CheckAlchemy " & GetItemName(definition.gjn), "", "", "", False, True)
+                        GraphicsHelper.Log("CheckAlchemy " & GetItemName(definition.gjn), "", "", "", False, True)
                         AddItemStock(itemId, 0)
                         FindItem(itemId, True).IsLocked = True
                     End If
@@ -3924,15 +3924,6 @@ Public Class Hotel
     Public Function dju(ByVal id As Integer, Optional ByVal required As Boolean = True) As FlagRecord
         Return FindItem(id, required)
     End Function
-    Public Function djx(ByVal id As Integer, Optional ByVal required As Boolean = True) As InventorySlots
-        Return FindInstallation(id, required)
-    End Function
-    Public Function djy(ByVal id As Integer, Optional ByVal required As Boolean = True) As ExtendedInventory
-        Return FindStaff(id, required)
-    End Function
-    Public Function djz(ByVal id As Integer, Optional ByVal required As Boolean = True) As CounterRecord
-        Return FindRecipe(id, required)
-    End Function
     Public Function dkz() As String
         Return Serialize()
     End Function
@@ -3942,122 +3933,8 @@ Public Class Hotel
     Public Sub dlb()
         StartNewGame()
     End Sub
-    Public Function dle() As Integer
-        Return CalculateStaffIncome()
-    End Function
-    Public Function dlg() As Integer
-        Return FindPeakDayDemand()
-    End Function
-    Public Sub dlh(ByVal report As Collection)
-        SimulateDay(report)
-    End Sub
-    Public Sub dli(ByVal report As Collection)
-        ProcessDailyEvents(report)
-    End Sub
-    Public Function dlr() As Integer
-        Return GetMaxZoneValue()
-    End Function
-    Public Function dls() As Integer
-        Return GetMinZoneCost()
-    End Function
-    Public Function dlu() As ArrayList
-        Return GetRangeOptions()
-    End Function
-    Public Function dlv(ByVal occupation As TextCatalog.Occupation, ByVal rankTier As TextCatalog.RankTier, ByVal gender As Integer) As Integer
-        Return GetCropYield(occupation, rankTier, gender)
-    End Function
-    Public Function dlw(ByVal occupation As TextCatalog.Occupation, ByVal rankTier As TextCatalog.RankTier) As Integer
-        Return SumCropYield(occupation, rankTier)
-    End Function
     Public Function dly(ByVal level As TextCatalog.PriceLevel) As Double
         Return GetScaleFactor(level)
-    End Function
-    Public Function dlz() As TextCatalog.InnReputation
-        Return GetHotelRank()
-    End Function
-    Public Function dmb() As Double
-        Return GetRankMultiplier()
-    End Function
-    Public Function dmc(ByVal score As Integer) As String
-        Return GetPriceTierName(score)
-    End Function
-    Public Function dmj() As Integer
-        Return GetGardenPlotCount()
-    End Function
-    Public Function dmk(ByVal kind As TextCatalog.BuildingWing) As Boolean
-        Return HasRoomKind(kind)
-    End Function
-    Public Function dmp(ByRef message As String) As Boolean
-        Return CanExpandGarden(message)
-    End Function
-    Public Function dmr(ByVal action As TextCatalog.ActionType) As ArrayList
-        Return ListGardenPlots(action)
-    End Function
-    Public Function dms(ByVal action As TextCatalog.ActionType) As Collection
-        Return GetBuildableRooms(action)
-    End Function
-    Public Sub dmt(ByVal plotId As Integer, ByVal facilityId As Integer)
-        BuildRoom(plotId, facilityId)
-    End Sub
-    Public Sub dmu(ByVal plotId As Integer)
-        UpgradeGardenPlot(plotId)
-    End Sub
-    Public Sub dmv(ByVal plotId As Integer, ByVal cropId As Integer)
-        PlantCrop(plotId, cropId)
-    End Sub
-    Public Function dmw(ByVal kind As TextCatalog.BuildingWing, ByVal level As Integer) As Integer
-        Return GetRoomUpgradeCost(kind, level)
-    End Function
-    Public Function dmx(ByVal cropId As Integer) As Integer
-        Return GetCropHarvestTime(cropId)
-    End Function
-    Public Function dmy(ByVal kind As TextCatalog.BuildingWing) As Integer
-        Return GetRoomLevel(kind)
-    End Function
-    Public Function dna(ByVal facilityId As Integer) As Boolean
-        Return IsInstalled(facilityId)
-    End Function
-    Public Sub dnc()
-        BuildFloor()
-    End Sub
-    Public Function dnd(ByRef message As String) As Boolean
-        Return CanBuildFloor(message)
-    End Function
-    Public Function dnn(ByVal floor As Integer) As Collection
-        Return GetCellsOnFloor(floor)
-    End Function
-    Public Function dno() As ArrayList
-        Return GetFacilityList()
-    End Function
-    Public Function dnp(ByVal floor As Integer, ByVal maxLevel As Integer, ByVal currentFacility As Integer, ByVal allowDining As Boolean, ByVal allowBath As Boolean) As Collection
-        Return GetFacilityOptions(floor, maxLevel, currentFacility, allowDining, allowBath)
-    End Function
-    Public Function dnq(Optional ByVal excludedFloor As Integer = 0) As Integer
-        Return SumFacilityCost(excludedFloor)
-    End Function
-    Public Function dnr(Optional ByVal excludedFloor As Integer = 0) As Integer
-        Return SumFacilityValue(excludedFloor)
-    End Function
-    Public Function dnt(ByVal facilityId As Integer, ByVal grade As Integer) As Integer
-        Return GetFacilityUse(facilityId, grade)
-    End Function
-    Public Function dnw() As Integer
-        Return SumFacilityCounts()
-    End Function
-    Public Function dnx() As Integer
-        Return SumRoomCost()
-    End Function
-    Public Function doa(ByVal recipeId As Integer) As Boolean
-        Return IsRecipeUnlocked(recipeId)
-    End Function
-    Public Function dob() As Integer
-        Return CountUnlockedRecipes()
-    End Function
-    Public Sub doc(ByVal ingredient As TextCatalog.Ingredient)
-        IncrementDecoration(ingredient)
-    End Sub
-    Public Function dod(ByVal ingredient As TextCatalog.Ingredient) As Integer
-        Return GetDecorationCount(ingredient)
     End Function
     Public Function dok(ByVal recipeId As Integer) As Integer
         Return GetRecipeStock(recipeId)
@@ -4065,125 +3942,14 @@ Public Class Hotel
     Public Function dok() As Integer
         Return GetTotalRecipeStock()
     End Function
-    Public Function dol() As ArrayList
-        Return ListRecipes()
-    End Function
-    Public Sub dom(ByVal day As Integer, ByVal slot As Integer, ByVal dishId As Integer)
-        SetLodgingLevel(day, slot, dishId)
-    End Sub
-    Public Function don() As Integer
-        Return GetKitchenCapacity()
-    End Function
     Public Function dor(ByVal day As Integer) As ArrayList
         Return GetLodgingsOnFloor(day)
     End Function
     Public Function dor(ByVal excluded() As Integer, ByVal slot As Integer, ByVal season As Integer) As ArrayList
         Return GetAvailableDishes(excluded, slot, season)
     End Function
-    Public Sub dos(ByVal itemId As Integer, Optional ByVal amount As Integer = 1)
-        AddItemStock(itemId, amount)
-    End Sub
-    Public Function dov(ByVal itemId As Integer) As Boolean
-        Return IsItemReady(itemId)
-    End Function
-    Public Function dow() As Integer
-        Return CountReadyItems()
-    End Function
-    Public Function dox() As ArrayList
-        Return ListAllItemDefs()
-    End Function
-    Public Function doy(ByVal action As TextCatalog.ActionType) As ArrayList
-        Return ListItemActions(action)
-    End Function
-    Public Function doz() As Boolean
-        Return HasActiveSideEffectItem()
-    End Function
-    Public Function dpa() As Boolean
-        Return CanCraftAny()
-    End Function
-    Public Function dpd(ByVal itemId As Integer) As Integer
-        Return GetItemStock(itemId)
-    End Function
-    Public Sub dpe(ByVal selection As ArrayList)
-        ApplyItemUsage(selection)
-    End Sub
-    Public Function dpf(ByVal itemId As Integer, ByVal count As Integer) As Integer
-        Return GetCraftCost(itemId, count)
-    End Function
-    Public Function dpg() As ArrayList
-        Return ListCraftableItems()
-    End Function
-    Public Function dpk() As ArrayList
-        Return ListPantryItems()
-    End Function
-    Public Function dpl(ByVal itemId As Integer) As Integer
-        Return GetPantryStock(itemId)
-    End Function
-    Public Sub dpm(ByVal selection As ArrayList)
-        UsePantryItems(selection)
-    End Sub
-    Public Sub dpp(ByVal itemId As Integer)
-        ApplyItemEffect(itemId)
-    End Sub
-    Public Function dpq(ByVal itemId As Integer, ByVal count As Integer) As Collection
-        Return ActivateItem(itemId, count)
-    End Function
     Public Function dps(ByVal itemId As Integer) As String
         Return GetItemName(itemId)
-    End Function
-    Public Function dpt(ByVal plotId As Integer) As ArrayList
-        Return ListItemsForPlot(plotId)
-    End Function
-    Public Function dpv() As Boolean
-        Return HasAnyItemStock()
-    End Function
-    Public Function dpy() As Boolean
-        Return HasShownItem()
-    End Function
-    Public Function dqd(ByVal part As TextCatalog.InnPart, ByVal tier As TextCatalog.ServiceTier, ByRef message As String) As Boolean
-        Return CanUpgradeZone(part, tier, message)
-    End Function
-    Public Function dqe(Optional ByVal part As TextCatalog.InnPart = 0, Optional ByVal tier As TextCatalog.ServiceTier = -1) As Integer
-        Return CalculateSecurityLevel(part, tier)
-    End Function
-    Public Function dqf() As ArrayList
-        Return ListAvailableStaff()
-    End Function
-    Public Function dqh(ByVal staffId As Integer) As Boolean
-        Return IsStaffAvailable(staffId)
-    End Function
-    Public Sub dqi(ByVal staffId As Integer)
-        AssignStaff(staffId)
-    End Sub
-    Public Function dqj(ByVal staffId As Integer) As Boolean
-        Return IsAssigned(staffId)
-    End Function
-    Public Function dqk() As ArrayList
-        Return ListStaffToReset()
-    End Function
-    Public Function dqm(ByVal duty As TextCatalog.DutyType) As Integer
-        Return GetStaffRoleLevel(duty)
-    End Function
-    Public Function dqo(ByVal staffId As Integer) As String
-        Return GetLeaderTitle(staffId)
-    End Function
-    Public Function dqp(ByVal duty As TextCatalog.DutyType) As Integer
-        Return SumStaffSkill(duty)
-    End Function
-    Public Function dqq(ByVal staffId As Integer, Optional ByVal doubleLeader As Boolean = True) As Integer
-        Return CalculateStaffOutput(staffId, doubleLeader)
-    End Function
-    Public Function dqr(ByVal staffId As Integer) As String
-        Return GetStaffName(staffId)
-    End Function
-    Public Function dqs() As Integer
-        Return CountAssignedStaff()
-    End Function
-    Public Function dqt() As Integer
-        Return GetMaxFoodSlots()
-    End Function
-    Public Function dqu(ByVal duty As TextCatalog.DutyType, ByVal sessions As Integer, ByRef totalGain As Integer) As String
-        Return ApplyStaffTraining(duty, sessions, totalGain)
     End Function
     ' Names the cooking screen and Town use
     Public Sub AddFertilizer(ByVal amount As Integer)

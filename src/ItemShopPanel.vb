@@ -62,7 +62,7 @@ Partial Public Class ItemShopPanel
             ''----------------------------------
             ''　選択コマンド名を描画
             ''----------------------------------
-            GraphicsHelper.ww(iGraphics, mTitle, Fonts.Meiryo18Bold, 1, mX_1, mY_1, mLeft, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(iGraphics, mTitle, Fonts.Meiryo18Bold, 1, mX_1, mY_1, mLeft, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
 
             Dim mX As Integer = 1040
@@ -91,7 +91,7 @@ Partial Public Class ItemShopPanel
             Next
 
             ''フレーム1枚目
-            GraphicsHelper.xa(iGraphics, SceneRenderer.Images.mv(""), mX, mY, mHeight, mWidth, 20, 20)
+            GraphicsHelper.xa(iGraphics, SceneRenderer.Images.GetBitmap(""), mX, mY, mHeight, mWidth, 20, 20)
 
             mX = mX + 15
             mY = mY + 5
@@ -160,10 +160,10 @@ Partial Public Class ItemShopPanel
 
         If pType = TextCatalog.ActionType.Buy Then
             ''アイテムリストを取得
-            pItemList = SceneRenderer.Facilities.dpk()
+            pItemList = SceneRenderer.Facilities.ListPantryItems()
         Else
             ''アイテムリストを取得
-            pItemList = SceneRenderer.Facilities.doy(pType)
+            pItemList = SceneRenderer.Facilities.ListItemActions(pType)
         End If
 
         If pItemList.Count > 0 Then
@@ -179,7 +179,7 @@ Partial Public Class ItemShopPanel
                 mIndex = mIndex + 1
 
                 Dim com As New ListItem(10, False)
-                Dim mItemCell As CropInfo = SceneRenderer.Cities.dyk(CInt(itemCell.uo(0)))
+                Dim mItemCell As CropInfo = SceneRenderer.Cities.FindDialog(CInt(itemCell.uo(0)))
                 Dim mItemPriceCell As FlagRecord = SceneRenderer.Facilities.dju(CInt(itemCell.uo(0)), True)
 
                 com.ftd = itemCell.uo(0)
@@ -201,7 +201,7 @@ Partial Public Class ItemShopPanel
             Dim mMessage As String = ""
             Select Case pType
                 Case TextCatalog.ActionType.Renkin
-                    If SceneRenderer.Facilities.dmk(TextCatalog.BuildingWing.Renkin) = False Then
+                    If SceneRenderer.Facilities.HasRoomKind(TextCatalog.BuildingWing.Renkin) = False Then
                         mMessage = "錬金棟がありません"
                     Else
                         mMessage = "錬金できるアイテムがありません"
@@ -211,7 +211,7 @@ Partial Public Class ItemShopPanel
                 Case TextCatalog.ActionType.Drug
                     mMessage = "服薬できるアイテムがありません"
                 Case TextCatalog.ActionType.Research
-                    If SceneRenderer.Facilities.dmk(TextCatalog.BuildingWing.Research) = False Then
+                    If SceneRenderer.Facilities.HasRoomKind(TextCatalog.BuildingWing.Research) = False Then
                         mMessage = "研究棟がありません"
                     Else
                         mMessage = "研究できるアイテムがありません"
@@ -297,7 +297,7 @@ Partial Public Class ItemShopPanel
 
                 ''ボタンに画像を描画
                 Using iGraphView As Graphics = Graphics.FromImage(.Image)
-                    iGraphView.DrawImage(SceneRenderer.Images.mv("front"), 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
+                    iGraphView.DrawImage(SceneRenderer.Images.GetBitmap("front"), 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
 
                     If (i Mod 2) = 1 Then
                         ''選択コマンド画像描画
@@ -339,7 +339,7 @@ Partial Public Class ItemShopPanel
 
             iGraphics.DrawImage(Me.Image, 0, 0, New Rectangle(PICTUREBUTTONLIST_LEFT, PICTUREBUTTONLIST_TOP, PICTUREBUTTONLIST_WIDTH, PICTUREBUTTONLIST_HEIGHT), GraphicsUnit.Pixel)
 
-            Call GraphicsHelper.xa(iGraphics, SceneRenderer.Images.mv(""), 0, 0, PICTUREBUTTONLIST_WIDTH, PICTUREBUTTONLIST_HEIGHT, 20, 20)
+            Call GraphicsHelper.xa(iGraphics, SceneRenderer.Images.GetBitmap(""), 0, 0, PICTUREBUTTONLIST_WIDTH, PICTUREBUTTONLIST_HEIGHT, 20, 20)
 
             If msgText1 <> "" Then
                 ''メッセージ1行目
@@ -389,7 +389,7 @@ Partial Public Class ItemShopPanel
         Call SceneRenderer.DrawIcon(iGraphics, "i" & idx.ToString("000"), tX, tY, 50)
 
         ''アイテムID、アイテムセルを取得
-        Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(idx)
+        Dim itemCell As CropInfo = SceneRenderer.Cities.FindDialog(idx)
         Dim mAlignItemList As ListItem = Me.GetAlignItemList(idx)
 
         GraphicsHelper.wx(iGraphics, itemCell.gjo, Fonts.Meiryo12, New RectangleF(tX + 50, tY + 15, tWidth - 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -438,9 +438,9 @@ Partial Public Class ItemShopPanel
             iText2 = iText2 & "/錬金 " & iTextNum
 
         ElseIf pType = TextCatalog.ActionType.Buy AndAlso IsNumeric(mAlignItemList.uo(5)) AndAlso CInt(mAlignItemList.uo(5)) > 0 Then
-            iText2 = SceneRenderer.Facilities.dpl(idx) & "/buy " & mAlignItemList.uo(5)
+            iText2 = SceneRenderer.Facilities.GetPantryStock(idx) & "/buy " & mAlignItemList.uo(5)
         ElseIf pType = TextCatalog.ActionType.Buy Then
-            iText2 = CStr(SceneRenderer.Facilities.dpl(idx))
+            iText2 = CStr(SceneRenderer.Facilities.GetPantryStock(idx))
         ElseIf pType = TextCatalog.ActionType.Research AndAlso IsNumeric(mAlignItemList.uo(5)) AndAlso CInt(mAlignItemList.uo(5)) > 0 Then
             iText2 = iText2 & "/研究 " & mAlignItemList.uo(5)
         End If
@@ -519,7 +519,7 @@ Partial Public Class ItemShopPanel
 
         ElseIf pType = TextCatalog.ActionType.Research Then
 
-            Dim heart As Integer = SceneRenderer.Finance.dha(Me.pType, itemCell.gjs, 0, 0, 0)
+            Dim heart As Integer = SceneRenderer.Finance.ComputeActionCost(Me.pType, itemCell.gjs, 0, 0, 0)
 
             Call SceneRenderer.DrawIconRegion(iGraphics, "heart", tX + mX_2, tY + mLeft - 0, 20, mYDef)
 
@@ -527,7 +527,7 @@ Partial Public Class ItemShopPanel
             Call GraphicsHelpers.DrawTextLines(iGraphics, CStr(heart), mFont, New RectangleF(tX + mX_2 + mYDef, tY + mLeft, mYWid, mHeight), Color.White, StringAlignment.Near, True)
         ElseIf pType = TextCatalog.ActionType.Renkin Then
 
-            Dim complete As Integer = SceneRenderer.Facilities.dpf(idx, 1)
+            Dim complete As Integer = SceneRenderer.Facilities.GetCraftCost(idx, 1)
 
             Call SceneRenderer.DrawIconRegion(iGraphics, "renkin", tX + mX_2, tY + mLeft - 0, 20, mYDef)
 
@@ -564,7 +564,7 @@ Partial Public Class ItemShopPanel
         Dim idx As Integer = MyBase.Menu.ItemAt(index)
 
         ''アイテムセルを取得
-        Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(idx)
+        Dim itemCell As CropInfo = SceneRenderer.Cities.FindDialog(idx)
         Dim mAlignItemList As ListItem = Me.GetAlignItemList(idx)
 
         Dim mReNum As Integer = 0
@@ -599,7 +599,7 @@ Partial Public Class ItemShopPanel
 
             Case TextCatalog.ActionType.Buy
 
-                If Me.ShowInput(itemCell.gjo & "をいくつ購入しますか", CInt(mAlignItemList.uo(4)), mReNum, "購入数", SceneRenderer.Facilities.dpd(idx), "所持数") = True Then
+                If Me.ShowInput(itemCell.gjo & "をいくつ購入しますか", CInt(mAlignItemList.uo(4)), mReNum, "購入数", SceneRenderer.Facilities.GetItemStock(idx), "所持数") = True Then
                     ''購入数を保存する
                     mAlignItemList.up(5, CStr(mReNum))
                     Menu.SetItem(index, idx)
@@ -647,7 +647,7 @@ Partial Public Class ItemShopPanel
 
             Case TextCatalog.ActionType.Sell
 
-                If Me.ShowInput(itemCell.gjo & "をいくつ売却しますか", SceneRenderer.Facilities.dpd(idx), mReNum, "売却数", 0, "") = True Then
+                If Me.ShowInput(itemCell.gjo & "をいくつ売却しますか", SceneRenderer.Facilities.GetItemStock(idx), mReNum, "売却数", 0, "") = True Then
                     ''売却数を保存する
                     mAlignItemList.up(4, CStr(mReNum))
                     Menu.SetItem(index, idx)
@@ -682,22 +682,22 @@ Partial Public Class ItemShopPanel
 
             Case TextCatalog.ActionType.Buy
 
-                SceneRenderer.Rooms.qa("お金")
+                SceneRenderer.Rooms.PlayByName("お金")
                 ''購入候補を確定
-                SceneRenderer.Facilities.dpm(pItemList)
+                SceneRenderer.Facilities.UsePantryItems(pItemList)
                 Call HideAndConfirm()
 
             Case TextCatalog.ActionType.Drug
 
-                SceneRenderer.Rooms.qa("other")
+                SceneRenderer.Rooms.PlayByName("other")
                 ''選択されたアイテムを服用
-                SceneRenderer.Facilities.dpp(pgSelectItemId)
+                SceneRenderer.Facilities.ApplyItemEffect(pgSelectItemId)
                 Call HideAndNotifyBack()
 
 
             Case TextCatalog.ActionType.Research
 
-                SceneRenderer.Rooms.qa("research")
+                SceneRenderer.Rooms.PlayByName("research")
                 Dim callback As New PaintCallback(AddressOf DisplayResearchResult)
 
                 ''　ダイアログを表示させてから研究結果を描画する
@@ -707,10 +707,10 @@ Partial Public Class ItemShopPanel
 
             Case TextCatalog.ActionType.Sell
 
-                SceneRenderer.Rooms.qa("お金")
+                SceneRenderer.Rooms.PlayByName("お金")
 
                 ''売却を確定
-                SceneRenderer.Facilities.dpe(pItemList)
+                SceneRenderer.Facilities.ApplyItemUsage(pItemList)
                 Call HideAndConfirm()
 
         End Select
@@ -733,9 +733,9 @@ Partial Public Class ItemShopPanel
 
                 ''--------------------------------------
                 ''　研究結果を取得
-                Dim mCollection As Collection = SceneRenderer.Facilities.dpq(Me.pgSelectItemId, Me.pgReNum)
+                Dim mCollection As Collection = SceneRenderer.Facilities.ActivateItem(Me.pgSelectItemId, Me.pgReNum)
                 Dim iSpecial As FlagRecord = SceneRenderer.Facilities.dju(Me.pgSelectItemId, True)
-                Dim iItemCell As CropInfo = SceneRenderer.Cities.dyk(Me.pgSelectItemId)
+                Dim iItemCell As CropInfo = SceneRenderer.Cities.FindDialog(Me.pgSelectItemId)
 
                 ''表示位置
                 Dim mX As Integer = 70
@@ -832,8 +832,8 @@ Partial Public Class ItemShopPanel
             Case TextCatalog.ActionType.Renkin
 
                 If pgSelectItemId > 0 AndAlso pgReNum > 0 Then
-                    Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(pgSelectItemId)
-                    Dim mana As Integer = SceneRenderer.Facilities.dpf(pgSelectItemId, pgReNum)
+                    Dim itemCell As CropInfo = SceneRenderer.Cities.FindDialog(pgSelectItemId)
+                    Dim mana As Integer = SceneRenderer.Facilities.GetCraftCost(pgSelectItemId, pgReNum)
                     Dim materials() As String = SceneRenderer.Facilities.GetMaterialConsumptionText(pgSelectItemId, pgReNum)
                     mText(0) = itemCell.gjo & "を" & pgReNum & "個錬金します"
                     mText(1) = "消費マナ" & mana
@@ -866,7 +866,7 @@ Partial Public Class ItemShopPanel
                 For Each mCell As ListItem In pItemList
                     If IsNumeric(mCell.uo(countColumn)) AndAlso CInt(mCell.uo(countColumn)) > 0 Then
                         Dim quantity As Integer = CInt(mCell.uo(countColumn))
-                        Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(CInt(mCell.uo(0)))
+                        Dim itemCell As CropInfo = SceneRenderer.Cities.FindDialog(CInt(mCell.uo(0)))
                         totalCount += quantity
                         If pType = TextCatalog.ActionType.Buy Then
                             totalMoney += itemCell.gjr * 5 * quantity
@@ -876,7 +876,7 @@ Partial Public Class ItemShopPanel
                     End If
                 Next
 
-                Dim mana As Integer = SceneRenderer.Finance.dha(pType, totalCount, 0, 0, 0)
+                Dim mana As Integer = SceneRenderer.Finance.ComputeActionCost(pType, totalCount, 0, 0, 0)
                 canExecute = totalCount > 0 AndAlso mana <= SceneRenderer.Finance.gcu
                 mText(2) = "消費マナ" & mana
                 If mana > SceneRenderer.Finance.gcu Then mText(2) &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
@@ -895,7 +895,7 @@ Partial Public Class ItemShopPanel
             Case TextCatalog.ActionType.Drug
 
                 If pgSelectItemId > 0 Then
-                    mText(0) = SceneRenderer.Cities.dyk(pgSelectItemId).gjo & "を服用します"
+                    mText(0) = SceneRenderer.Cities.FindDialog(pgSelectItemId).gjo & "を服用します"
                     mText(1) = "一日に一度服用できます"
                     mText(2) = "服用はマナを消費しません"
                     canExecute = True
@@ -906,8 +906,8 @@ Partial Public Class ItemShopPanel
             Case TextCatalog.ActionType.Research
 
                 If pgSelectItemId > 0 AndAlso pgReNum > 0 Then
-                    Dim itemCell As CropInfo = SceneRenderer.Cities.dyk(pgSelectItemId)
-                    Dim mana As Integer = SceneRenderer.Finance.dha(pType, itemCell.gjs, pgReNum, 0, 0)
+                    Dim itemCell As CropInfo = SceneRenderer.Cities.FindDialog(pgSelectItemId)
+                    Dim mana As Integer = SceneRenderer.Finance.ComputeActionCost(pType, itemCell.gjs, pgReNum, 0, 0)
                     mText(0) = itemCell.gjo & "を" & pgReNum & "個研究します"
                     mText(1) = "消費マナ" & mana
                     If mana > SceneRenderer.Finance.gcu Then
@@ -948,7 +948,7 @@ Partial Public Class ItemShopPanel
 
         ''---------------------------------------
         ''　ソート
-        Call GraphicsHelper.vj(pSortList, iCollection)
+        Call GraphicsHelper.SortItems(pSortList, iCollection)
 
         ''　新規itemlistを全リストのidから作成
         Dim itemList(pSortList.Count - 1) As Integer

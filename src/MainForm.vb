@@ -85,7 +85,7 @@ Partial Public Class MainForm
         ' non-32-bit screen reports that message first, even if a step also failed.
         If lbOK = True AndAlso System.Windows.Forms.Screen.PrimaryScreen.BitsPerPixel = 32 Then
 
-            SceneRenderer.Rooms.qa("city")
+            SceneRenderer.Rooms.PlayByName("city")
 
             'フェード開始
             fTitle.FadeIn()

@@ -27,7 +27,7 @@ Public Class MeetingRoom
 
             'タイトル表示
             title = SceneRenderer.Guilds.ActionTypeText(_mode)
-            GraphicsHelper.ww(g, title, Fonts.Meiryo18Bold, 1, x, y, wid, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(g, title, Fonts.Meiryo18Bold, 1, x, y, wid, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
             Select Case _mode
                 Case TextCatalog.ActionType.会合
                     '会合
@@ -39,7 +39,7 @@ Public Class MeetingRoom
                         With rec
                             x = 430 + 220 * (cnt \ 2)
                             y = 120 + (cnt Mod 2) * 140 + 60
-                            GraphicsHelper.wl(g, New Point(x, y), New Size(200, 120), Color.Black, 50)
+                            GraphicsHelper.FillTranslucent(g, New Point(x, y), New Size(200, 120), Color.Black, 50)
                             SceneRenderer.DrawIcon(g, "guild" & .Health, x + 80, y + 40, 40)
 
                             GraphicsHelper.wx(g, SceneRenderer.Guilds.WorkerKindText(.Health) & "ギルド", Fonts.Meiryo12, New RectangleF(x + 0, y + 10, 200, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
@@ -62,7 +62,7 @@ Public Class MeetingRoom
                     y = Menu.Top
                     Dim boxW As Integer = 1280 - x - 30
                     Dim boxH As Integer = 140
-                    GraphicsHelper.xa(g, SceneRenderer.Images.mv(1), x, y, boxW, boxH, 20, 20)
+                    GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(1), x, y, boxW, boxH, 20, 20)
                     Dim icons(5) As String
                     Dim labels(5) As String
                     Dim iconSizes(5) As Integer
@@ -104,25 +104,25 @@ Public Class MeetingRoom
         Next
         Select Case _mode
             Case TextCatalog.ActionType.会合
-                _entries = SceneRenderer.Progress.dsx
+                _entries = SceneRenderer.Progress.GetAllFactions
 
             Case TextCatalog.ActionType.other
-                Me._entries = SceneRenderer.Finance.dic()
+                Me._entries = SceneRenderer.Finance.GetQuestsReadyToShow()
                 SceneRenderer.Finance.gdd = True
                 _request = New ActionRequest
                 _items.Clear()
                 Dim rk As ListItem
                 For Each entry As ProposalEntry In _entries
-                    SceneRenderer.Cities.dyu(entry.gkx)
+                    SceneRenderer.Cities.FindChest(entry.gkx)
                     rk = New ListItem(10, False)
                     rk.ftd = entry.gkx
                     rk.ftd = entry.glc
-                    Dim costs As Integer() = SceneRenderer.Finance.dig(entry.gkx)
+                    Dim costs As Integer() = SceneRenderer.Finance.GetRewardParts(entry.gkx)
                     For j As Integer = 0 To costs.Count - 1
                         rk.ftd = costs(j)
                     Next
-                    rk.ftd = SceneRenderer.Finance.dif(entry.gkx)   'コスト
-                    rk.ftd = SceneRenderer.Finance.dij(entry.gkx)   '期間
+                    rk.ftd = SceneRenderer.Finance.ComputeTravelReward(entry.gkx)   'コスト
+                    rk.ftd = SceneRenderer.Finance.GetMissionDuration(entry.gkx)   '期間
                     _items.Add(rk)
                 Next
         End Select
@@ -211,7 +211,7 @@ Public Class MeetingRoom
                                      Optional ByVal line3 As String = "", Optional ByVal line4 As String = "", Optional ByVal line5 As String = "")
         Using g As Graphics = Graphics.FromImage(_statusBox.Image)
             g.DrawImage(Me.Image, 0, 0, New Rectangle(StatusLeft, StatusTop, StatusWidth, StatusHeight), GraphicsUnit.Pixel)
-            GraphicsHelper.xa(g, SceneRenderer.Images.mv(1), 0, 0, StatusWidth, StatusHeight, 20, 20)
+            GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(1), 0, 0, StatusWidth, StatusHeight, 20, 20)
             If line1 <> "" Then GraphicsHelper.wx(g, line1, Fonts.Meiryo14Regular, New RectangleF(25, 10, StatusWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
             If line2 <> "" Then GraphicsHelper.wx(g, line2, Fonts.Meiryo14Regular, New RectangleF(25, 30, StatusWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
             If line3 <> "" Then GraphicsHelper.wx(g, line3, Fonts.Meiryo14Regular, New RectangleF(25, 50, StatusWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -316,21 +316,21 @@ Public Class MeetingRoom
         'リスト項目のアイテムを描画する
         Select Case _mode
             Case TextCatalog.ActionType.other
-                Dim record As ProposalRecord = SceneRenderer.Cities.dyu(itemId)
+                Dim record As ProposalRecord = SceneRenderer.Cities.FindChest(itemId)
                 Dim plan As TextCatalog.TownPlan = CType(record.gme, TextCatalog.TownPlan)
                 Dim entry As ProposalEntry = CType(_entries(itemIndex - 1), ProposalEntry)
-                GraphicsHelper.wx(g, SceneRenderer.Finance.dia(itemId), Fonts.Meiryo12, New RectangleF(px + 10, py + 5, 280, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                GraphicsHelper.wx(g, SceneRenderer.Finance.GetQuestTitle(itemId), Fonts.Meiryo12, New RectangleF(px + 10, py + 5, 280, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
-                Dim rk As Integer() = SceneRenderer.Finance.dig(itemId)
+                Dim rk As Integer() = SceneRenderer.Finance.GetRewardParts(itemId)
                 For cnt2 As Integer = 0 To 3
                     SceneRenderer.DrawIconRegion(g, "guild" & cnt2, px + (cnt2 \ 2) * 80, py + 25 + (cnt2 Mod 2) * 25, 20, 40)
-                    If rk(cnt2) > SceneRenderer.Progress.dsr(cnt2) Then
+                    If rk(cnt2) > SceneRenderer.Progress.GetFactionInfluence(cnt2) Then
                         GraphicsHelper.wx(g, rk(cnt2), Fonts.Meiryo12, New RectangleF(px + 20 + (cnt2 \ 2) * 80, py + 30 + (cnt2 Mod 2) * 25, 60, 20), Color.Red, StringAlignment.Near, StringAlignment.Center, False)
                     Else
                         GraphicsHelper.wx(g, rk(cnt2), Fonts.Meiryo12, New RectangleF(px + 20 + (cnt2 \ 2) * 80, py + 30 + (cnt2 Mod 2) * 25, 60, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     End If
                 Next
-                Dim cost As Integer = SceneRenderer.Finance.dif(itemId)
+                Dim cost As Integer = SceneRenderer.Finance.ComputeTravelReward(itemId)
                 SceneRenderer.DrawIconRegion(g, "heart", px + 160, py + 25, 20, 30)
                 If SceneRenderer.Finance.gcu >= cost Then
                     GraphicsHelper.wx(g, cost, Fonts.Meiryo12, New RectangleF(px + 185, py + 30 + 0, 280, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -338,7 +338,7 @@ Public Class MeetingRoom
                     GraphicsHelper.wx(g, cost, Fonts.Meiryo12, New RectangleF(px + 185, py + 30 + 0, 280, 20), Color.Red, StringAlignment.Near, StringAlignment.Center, False)
                 End If
                 SceneRenderer.DrawIconRegion(g, "time", px + 160, py + 50, 20, 30)
-                Dim period As Integer = SceneRenderer.Finance.dij(itemId)
+                Dim period As Integer = SceneRenderer.Finance.GetMissionDuration(itemId)
                 GraphicsHelper.wx(g, period, Fonts.Meiryo12, New RectangleF(px + 185, py + 55 + 0, 280, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                 If entry.glc = True Then
@@ -347,7 +347,7 @@ Public Class MeetingRoom
 
                 Select Case plan
                     Case TextCatalog.TownPlan.guilds
-                        Dim counters As ExtendedCounters = SceneRenderer.Finance.dec(record.gmf, True)
+                        Dim counters As ExtendedCounters = SceneRenderer.Finance.FindProject(record.gmf, True)
                         If counters.ThirdCounter > 0 Then
                             SceneRenderer.DrawIconRegion(g, "sozai6", px + 280 - 50, py + 50, 20, 30)
                             GraphicsHelper.wx(g, counters.ThirdCounter, Fonts.Meiryo10, New RectangleF(px + 280 - 30, py + 50 + 5, pw, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -356,11 +356,11 @@ Public Class MeetingRoom
                         GraphicsHelper.wx(g, counters.SecondCounter, Fonts.Meiryo10, New RectangleF(px + 280 - 30, py + 5 + 25, pw, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                     Case TextCatalog.TownPlan.other
-                        If SceneRenderer.Finance.dhp(record.gmf) Then
+                        If SceneRenderer.Finance.GetFriendFlag(record.gmf) Then
                             SceneRenderer.DrawIconRegion(g, "sozai5", px + 280 - 50, py + 50, 20, 30)
                         End If
                         SceneRenderer.DrawIconRegion(g, "sozai4", px + 280 - 50, py + 25, 20, 30)
-                        GraphicsHelper.wx(g, SceneRenderer.Finance.dhn(record.gmf), Fonts.Meiryo10, New RectangleF(px + 280 - 30, py + 5 + 25, pw, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                        GraphicsHelper.wx(g, SceneRenderer.Finance.GetFriendship(record.gmf), Fonts.Meiryo10, New RectangleF(px + 280 - 30, py + 5 + 25, pw, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                 End Select
 
@@ -377,14 +377,14 @@ Public Class MeetingRoom
         Select Case current
             Case TextCatalog.ActionType.会合
                 '会合決定
-                SceneRenderer.Rooms.qa("会合")
-                Dim report As String = SceneRenderer.Progress.dsz
-                Dialog.cys(report, False, Nothing)
+                SceneRenderer.Rooms.PlayByName("会合")
+                Dim report As String = SceneRenderer.Progress.RunMeeting
+                Dialog.ShowDialog(report, False, Nothing)
 
             Case TextCatalog.ActionType.other
                 '提案
-                SceneRenderer.Rooms.qa("other")
-                SceneRenderer.Finance.dii(_selectedProposal)
+                SceneRenderer.Rooms.PlayByName("other")
+                SceneRenderer.Finance.StartMission(_selectedProposal)
         End Select
         'クリック待ち
         Me.HideAndConfirm()
@@ -418,8 +418,8 @@ Public Class MeetingRoom
                         End If
                     End With
                 Next
-                mana = SceneRenderer.Finance.dha(_mode, amounts(0), amounts(1), amounts(2), amounts(3))
-                fee = SceneRenderer.Progress.dsy
+                mana = SceneRenderer.Finance.ComputeActionCost(_mode, amounts(0), amounts(1), amounts(2), amounts(3))
+                fee = SceneRenderer.Progress.CalculateMeetingGold
                 msg = "会合費 金" & fee
                 sub1 = "消費マナ" & mana
                 If count > 0 AndAlso SceneRenderer.Finance.gcu >= mana AndAlso SceneRenderer.Finance.gcs >= fee Then
@@ -434,14 +434,14 @@ Public Class MeetingRoom
                 End If
 
             Case TextCatalog.ActionType.other
-                Dim costs As Integer() = SceneRenderer.Finance.dig(_selectedProposal)
+                Dim costs As Integer() = SceneRenderer.Finance.GetRewardParts(_selectedProposal)
                 Dim enough As Boolean = True
                 Dim total As Integer = 0
                 For cnt As Integer = 0 To 3
                     total += costs(cnt)
-                    If SceneRenderer.Progress.dsr(cnt) < costs(cnt) Then enough = False
+                    If SceneRenderer.Progress.GetFactionInfluence(cnt) < costs(cnt) Then enough = False
                 Next
-                mana = SceneRenderer.Finance.dha(_mode, total, SceneRenderer.Finance.dij(_selectedProposal), 0, 0)
+                mana = SceneRenderer.Finance.ComputeActionCost(_mode, total, SceneRenderer.Finance.GetMissionDuration(_selectedProposal), 0, 0)
                 msg = "消費マナ" & mana
                 sub1 = SceneRenderer.Guilds.WorkerKindText(0) & "ギルドへの影響力 " & costs(0)
                 sub2 = SceneRenderer.Guilds.WorkerKindText(1) & "ギルドへの影響力 " & costs(1)
@@ -454,10 +454,10 @@ Public Class MeetingRoom
                     If mana > SceneRenderer.Finance.gcu Then
                         msg &= " (不足" & mana - SceneRenderer.Finance.gcu & ")"
                     End If
-                    If SceneRenderer.Progress.dsr(0) < costs(0) Then sub1 &= " (不足" & costs(0) - (SceneRenderer.Progress.dsr(0)) & ")"
-                    If SceneRenderer.Progress.dsr(1) < costs(1) Then sub2 &= " (不足" & costs(1) - (SceneRenderer.Progress.dsr(1)) & ")"
-                    If SceneRenderer.Progress.dsr(2) < costs(2) Then sub3 &= " (不足" & costs(2) - (SceneRenderer.Progress.dsr(2)) & ")"
-                    If SceneRenderer.Progress.dsr(3) < costs(3) Then sub4 &= " (不足" & costs(3) - (SceneRenderer.Progress.dsr(3)) & ")"
+                    If SceneRenderer.Progress.GetFactionInfluence(0) < costs(0) Then sub1 &= " (不足" & costs(0) - (SceneRenderer.Progress.GetFactionInfluence(0)) & ")"
+                    If SceneRenderer.Progress.GetFactionInfluence(1) < costs(1) Then sub2 &= " (不足" & costs(1) - (SceneRenderer.Progress.GetFactionInfluence(1)) & ")"
+                    If SceneRenderer.Progress.GetFactionInfluence(2) < costs(2) Then sub3 &= " (不足" & costs(2) - (SceneRenderer.Progress.GetFactionInfluence(2)) & ")"
+                    If SceneRenderer.Progress.GetFactionInfluence(3) < costs(3) Then sub4 &= " (不足" & costs(3) - (SceneRenderer.Progress.GetFactionInfluence(3)) & ")"
                 End If
 
         End Select
@@ -484,7 +484,7 @@ Public Class MeetingRoom
         Dim pos As Integer
         req.yc(column)
         If index Mod 2 = 1 Then req.yc(column)
-        GraphicsHelper.vj(_items, req)
+        GraphicsHelper.SortItems(_items, req)
         Dim ids(_items.Count - 1) As Integer
         Dim cnt As Integer = 0
         Dim item As ListItem

@@ -180,12 +180,12 @@ Public Class MessageDialog
 
             ' Copies the part of the parent under the dialog into its image, so the box is drawn
             ' over the current screen.
-            Dim temp As Bitmap = GraphicsHelper.wv(pbox.Parent)
+            Dim temp As Bitmap = GraphicsHelper.CaptureImage(pbox.Parent)
             g.DrawImage(temp, 0, 0, New Rectangle(pPtX, pPtY, pWidth, pHeight), GraphicsUnit.Pixel)
             temp.Dispose()
 
             If pbcmd <> "" Then
-                g.DrawImage(SceneRenderer.Images.mv(pbcmd), 0, 0, New Rectangle(0, 0, pWidth, pHeight), GraphicsUnit.Pixel)
+                g.DrawImage(SceneRenderer.Images.GetBitmap(pbcmd), 0, 0, New Rectangle(0, 0, pWidth, pHeight), GraphicsUnit.Pixel)
             End If
             ' Text is inset by the margin on both sides. With 30/30 on 640x360 the area is
             ' 580x300.
@@ -256,10 +256,6 @@ Public Class MessageDialog
     End Property
 
     ' Names the callers use
-    Public Function cys(ByVal msgstr As String, Optional ByVal btn2disp As Boolean = False, Optional ByVal bcallback As PaintCallback = Nothing) As DialogResult
-        Return ShowDialog(msgstr, btn2disp, bcallback)
-    End Function
-
     Public ReadOnly Property gce As Integer
         Get
             Return DialogWidth

@@ -1,5 +1,5 @@
 ''' <summary>
-''' A record of the data file's twenty-fifth section (SaveManager.LoadCosts, collection dxv) as
+''' A record of the data file's twenty-fifth section (SaveManager.LoadCosts, collection CostCollection) as
 ''' CityState names it: one reward part of a plan. SaveManager creates these as CostRecord, which
 ''' inherits PlanRewardPart and supplies the values from its Value1 to Value3.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' A town plan the player can propose (FindChest = dyu): CityState keeps one ProposalEntry per
+''' A town plan the player can propose (SaveManager.FindChest): CityState keeps one ProposalEntry per
 ''' plan it holds.
 ''' Data file part 23 (SaveManager.LoadChests), one record a line, 8 columns separated by ',':
 ''' Id,Name,Value1,Flag,Value2,Value3,Value4,Value5

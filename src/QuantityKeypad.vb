@@ -94,8 +94,8 @@ Public Class QuantityKeypad
          .Location = New Point((numberSize.Width + 10) * ((i - 1) Mod 3), headerLocation.Y + headerSize.Height + 10 + (numberSize.Height + 10) * 2 - ((i - 1) \ 3) * 60),
          .CanvasSize = numberSize
          }
-            numberButtons(i).SetCheckedImage(SceneRenderer.Images.mv(imagePrefix & i))
-            numberButtons(i).SetHoverImage(SceneRenderer.Images.mv(imagePrefix & i & "on"))
+            numberButtons(i).SetCheckedImage(SceneRenderer.Images.GetBitmap(imagePrefix & i))
+            numberButtons(i).SetHoverImage(SceneRenderer.Images.GetBitmap(imagePrefix & i & "on"))
             ' The click handler reads the digit back from Tag.
             numberButtons(i).Tag = i
             AddHandler numberButtons(i).MouseClick, AddressOf NumberButton_MouseClick
@@ -113,8 +113,8 @@ Public Class QuantityKeypad
          .Location = New Point((numberSize.Width + 10) * 3, headerLocation.Y + headerSize.Height + 10 + (numberSize.Height + 10) * 2),
          .CanvasSize = numberSize
          }
-        numberButtons(0).SetCheckedImage(SceneRenderer.Images.mv(imagePrefix & "0"))
-        numberButtons(0).SetHoverImage(SceneRenderer.Images.mv(imagePrefix & "0on"))
+        numberButtons(0).SetCheckedImage(SceneRenderer.Images.GetBitmap(imagePrefix & "0"))
+        numberButtons(0).SetHoverImage(SceneRenderer.Images.GetBitmap(imagePrefix & "0on"))
         AddHandler numberButtons(0).MouseClick, AddressOf NumberButton_MouseClick
         numberButtons(0).Tag = 0
         numberButtons(0).BackColor = Color.Black
@@ -128,8 +128,8 @@ Public Class QuantityKeypad
          .Location = New Point((commandSize.Width + 20) * ((i - 0) Mod 4), headerLocation.Y + headerSize.Height + 50 + numberSize.Height * 3),
          .CanvasSize = commandSize
          }
-            commandButtons(i).SetCheckedImage(SceneRenderer.Images.mv(commandImages(i)))
-            commandButtons(i).SetHoverImage(SceneRenderer.Images.mv(commandImages(i) & "on"))
+            commandButtons(i).SetCheckedImage(SceneRenderer.Images.GetBitmap(commandImages(i)))
+            commandButtons(i).SetHoverImage(SceneRenderer.Images.GetBitmap(commandImages(i) & "on"))
             commandButtons(i).Tag = i
             commandButtons(i).BackColor = Color.Black
             commandButtons(i).ShadowSize = 100
@@ -196,7 +196,7 @@ Public Class QuantityKeypad
             g.DrawImage(calcPanel.Image, 0, 0, New Rectangle(valueDisplay.Left, valueDisplay.Top, messageSize.Width, messageSize.Height), GraphicsUnit.Pixel)
             If messageBackImage <> "" Then
                 ' The source rectangle is a fixed 400x50, scaled into the 300x50 box.
-                g.DrawImage(SceneRenderer.Images.mv(messageBackImage), New Rectangle(0, 0, messageSize.Width, messageSize.Height), New Rectangle(0, 0, 400, 50), GraphicsUnit.Pixel)
+                g.DrawImage(SceneRenderer.Images.GetBitmap(messageBackImage), New Rectangle(0, 0, messageSize.Width, messageSize.Height), New Rectangle(0, 0, 400, 50), GraphicsUnit.Pixel)
             End If
             GraphicsHelper.wx(g, valueLabel, Fonts.Meiryo16, New RectangleF(20, 0, messageSize.Width, messageSize.Height), Color.White, StringAlignment.Near, StringAlignment.Center, False)
             ' A value above maxValue is drawn red, and Confirm refuses it.
@@ -231,21 +231,21 @@ Public Class QuantityKeypad
         valueLabel = label
         currentValue = 0
 
-        ' The bitmap from GraphicsHelper.wv is cropped at (panelX, panelY), so the panel
+        ' The bitmap from GraphicsHelper.CaptureImage is cropped at (panelX, panelY), so the panel
         ' background matches what lies behind it. The bitmap is disposed once drawn.
         Using calc As Graphics = Graphics.FromImage(calcPanel.Image)
-            Dim background As Bitmap = GraphicsHelper.wv(calcPanel.Parent)
+            Dim background As Bitmap = GraphicsHelper.CaptureImage(calcPanel.Parent)
             calc.DrawImage(background, 0, 0, New Rectangle(panelX, panelY, totalWidth, panelHeight), GraphicsUnit.Pixel)
             background.Dispose()
             If messageBackImage <> "" Then
-                Dim frameImage As Bitmap = SceneRenderer.Images.mv(messageBackImage)
+                Dim frameImage As Bitmap = SceneRenderer.Images.GetBitmap(messageBackImage)
                 '上の枠
                 calc.DrawImage(frameImage, New Rectangle(headerLocation.X, headerLocation.Y, headerSize.Width, headerSize.Height), New Rectangle(0, 0, frameImage.Width, frameImage.Height), GraphicsUnit.Pixel)
                 '左の枠
-                calc.DrawImage(SceneRenderer.Images.mv(messageBackImage), New Rectangle(commandButtons(2).Left, headerLocation.Y + headerSize.Height + 10, messageSize.Width, messageSize.Height), New Rectangle(0, 0, frameImage.Width, frameImage.Height), GraphicsUnit.Pixel)
+                calc.DrawImage(SceneRenderer.Images.GetBitmap(messageBackImage), New Rectangle(commandButtons(2).Left, headerLocation.Y + headerSize.Height + 10, messageSize.Width, messageSize.Height), New Rectangle(0, 0, frameImage.Width, frameImage.Height), GraphicsUnit.Pixel)
                 '選択品
                 If itemName <> "" Then
-                    calc.DrawImage(SceneRenderer.Images.mv(messageBackImage), New Rectangle(commandButtons(2).Left, headerLocation.Y + headerSize.Height + 130, messageSize.Width, messageSize.Height), New Rectangle(0, 0, frameImage.Width, frameImage.Height), GraphicsUnit.Pixel)
+                    calc.DrawImage(SceneRenderer.Images.GetBitmap(messageBackImage), New Rectangle(commandButtons(2).Left, headerLocation.Y + headerSize.Height + 130, messageSize.Width, messageSize.Height), New Rectangle(0, 0, frameImage.Width, frameImage.Height), GraphicsUnit.Pixel)
                     GraphicsHelper.wx(calc, itemName, Fonts.Meiryo16, New RectangleF(commandButtons(2).Left + 20, headerLocation.Y + headerSize.Height + 130, messageSize.Width, messageSize.Height), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     GraphicsHelper.wx(calc, itemCount & "個", Fonts.Meiryo16, New RectangleF(commandButtons(2).Left + 20, headerLocation.Y + headerSize.Height + 130, messageSize.Width - 40, messageSize.Height), Color.White, StringAlignment.Far, StringAlignment.Center, False)
                 End If

@@ -35,7 +35,7 @@ Public Class ReportPanel
                 _guildRows += 1
         End Select
 
-        GraphicsHelper.ww(canvas, text, Fonts.MsUiGothic13, 0, px, x, sx, 22, textColor, Color.Aqua, StringAlignment.Near, StringAlignment.Near)
+        GraphicsHelper.DrawOutlinedText(canvas, text, Fonts.MsUiGothic13, 0, px, x, sx, 22, textColor, Color.Aqua, StringAlignment.Near, StringAlignment.Near)
 
     End Sub
 
@@ -170,7 +170,7 @@ Public Class ReportPanel
                     _guildRows += (3 + count)
             End Select
 
-            GraphicsHelper.xa(canvas, SceneRenderer.Images.mv(""), boxLeft, boxTop, boxWidth, boxHeight, 20, 20)
+            GraphicsHelper.xa(canvas, SceneRenderer.Images.GetBitmap(""), boxLeft, boxTop, boxWidth, boxHeight, 20, 20)
 
             Dim header As String = GetHeader(key)
             GraphicsHelper.wx(canvas, header, Fonts.Meiryo14Regular, New RectangleF(boxLeft, boxTop + 10, boxWidth, 25), Color.White, StringAlignment.Center, StringAlignment.Center, False)
@@ -230,7 +230,7 @@ Public Class ReportPanel
 
                 SceneRenderer.DrawIconSized(gr, "calcmsg", x0, y0, p0, 50)
                 Dim title As String = "業務報告"
-                GraphicsHelper.ww(gr, title, Fonts.Meiryo18Bold, 1, x0, y0, p0, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+                GraphicsHelper.DrawOutlinedText(gr, title, Fonts.Meiryo18Bold, 1, x0, y0, p0, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
                 If _solvent Then
                     DrawSection(gr, "guild", ReportCategory.Guild, 26, StringAlignment.Far, 120, 120)
@@ -250,7 +250,7 @@ Public Class ReportPanel
                     btn.Active = True
 
                     With gr
-                        GraphicsHelper.ww(gr, "資金不足で、宿屋は破産しました", Fonts.MsUiGothic26Bold, 0, 20, 120, 600, 30, Color.Red, Color.Aqua, StringAlignment.Near, StringAlignment.Near)
+                        GraphicsHelper.DrawOutlinedText(gr, "資金不足で、宿屋は破産しました", Fonts.MsUiGothic26Bold, 0, 20, 120, 600, 30, Color.Red, Color.Aqua, StringAlignment.Near, StringAlignment.Near)
                     End With
                 End If
 
@@ -279,16 +279,16 @@ Public Class ReportPanel
         Application.DoEvents()
 
         _solvent = False
-        SceneRenderer.Finance.dfx()
-        SceneRenderer.Facilities.dlh(_items)
-        SceneRenderer.Finance.dga(_items)
-        SceneRenderer.Progress.dsj(_items)
-        SceneRenderer.Facilities.dli(_items)
-        SceneRenderer.Progress.dsk(_items)
-        SceneRenderer.Finance.dgb(_items)
+        SceneRenderer.Finance.ResetDailyCounts()
+        SceneRenderer.Facilities.SimulateDay(_items)
+        SceneRenderer.Finance.AdvanceQuestsAndMissions(_items)
+        SceneRenderer.Progress.ApplyShopTurn(_items)
+        SceneRenderer.Facilities.ProcessDailyEvents(_items)
+        SceneRenderer.Progress.ApplyGuildTurn(_items)
+        SceneRenderer.Finance.AdvanceDay(_items)
 
-        If SceneRenderer.Finance.dfy() <= SceneRenderer.Finance.gcs Then
-            SceneRenderer.Finance.dde(SceneRenderer.Finance.dfy())
+        If SceneRenderer.Finance.SumDailyCounts() <= SceneRenderer.Finance.gcs Then
+            SceneRenderer.Finance.SpendGold(SceneRenderer.Finance.SumDailyCounts())
             _solvent = True
             BackButton.Visible = True
         End If
@@ -372,13 +372,13 @@ Public Class RoomPricePanel
 
                 SceneRenderer.DrawIconSized(gr, "calcmsg", x0, y0, p0, 50)
                 Dim title As String = SceneRenderer.Guilds.ActionTypeText(_actionType)
-                GraphicsHelper.ww(gr, title, Fonts.Meiryo18Bold, 1, x0, y0, p0, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+                GraphicsHelper.DrawOutlinedText(gr, title, Fonts.Meiryo18Bold, 1, x0, y0, p0, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
                 For row = 0 To 5
-                    GraphicsHelper.xa(gr, SceneRenderer.Images.mv(""), RowLeft, RowTop + row * 70, RowWidth, RowHeight, CornerSize, CornerSize)
-                    GraphicsHelper.ww(gr, SceneRenderer.Guilds.PriceLevelText(CType(row + 1, TextCatalog.PriceLevel)), Fonts.Meiryo16Bold, 1, RowLeft + 20, RowTop + row * 70, RowWidth, RowHeight, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+                    GraphicsHelper.xa(gr, SceneRenderer.Images.GetBitmap(""), RowLeft, RowTop + row * 70, RowWidth, RowHeight, CornerSize, CornerSize)
+                    GraphicsHelper.DrawOutlinedText(gr, SceneRenderer.Guilds.PriceLevelText(CType(row + 1, TextCatalog.PriceLevel)), Fonts.Meiryo16Bold, 1, RowLeft + 20, RowTop + row * 70, RowWidth, RowHeight, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
                     Dim strMsg As String = "宿泊料金を" & SceneRenderer.Facilities.dly(CType(row + 1, TextCatalog.PriceLevel)) & "倍にします"
-                    GraphicsHelper.ww(gr, strMsg, Fonts.Meiryo16Bold, 1, RowLeft + 120, RowTop + row * 70, RowWidth, RowHeight, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+                    GraphicsHelper.DrawOutlinedText(gr, strMsg, Fonts.Meiryo16Bold, 1, RowLeft + 120, RowTop + row * 70, RowWidth, RowHeight, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
                     '現在設定
                     If (row + 1) = SceneRenderer.Facilities.gdq Then SceneRenderer.DrawIconSized(gr, "star50", RowLeft - 50, RowTop + row * 70, RowHeight, RowHeight)
                 Next
@@ -408,9 +408,9 @@ Public Class RoomPricePanel
             Using gr As Graphics = Graphics.FromImage(_priceButtons(i).Image)
                 With _priceButtons(i)
                     gr.DrawImage(Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
-                    gr.DrawImage(image:=SceneRenderer.Images.mv("button"), x:=0, y:=0, srcRect:=New Rectangle(0, 0, .Width, .Height), srcUnit:=GraphicsUnit.Pixel)
+                    gr.DrawImage(image:=SceneRenderer.Images.GetBitmap("button"), x:=0, y:=0, srcRect:=New Rectangle(0, 0, .Width, .Height), srcUnit:=GraphicsUnit.Pixel)
 
-                    GraphicsHelper.ww(gr, "設定する", Fonts.Meiryo14BoldAlt, 1, 0, 0, 120, 50, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
+                    GraphicsHelper.DrawOutlinedText(gr, "設定する", Fonts.Meiryo14BoldAlt, 1, 0, 0, 120, 50, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
                     .Refresh()
                 End With
             End Using
@@ -454,7 +454,7 @@ Public Class RoomPricePanel
 
     Private Sub OnPriceButtonClick(sender As Object, e As MouseEventArgs)
         Dim level As Integer = CInt(DirectCast(sender, PictureBox).Tag)
-        SceneRenderer.Rooms.qa("other")
+        SceneRenderer.Rooms.PlayByName("other")
         SceneRenderer.Facilities.gdq = level
         Me.HideAndConfirm()
     End Sub
@@ -464,7 +464,7 @@ Public Class RoomPricePanel
         Using gr As Graphics = Graphics.FromImage(_messagePicture.Image)
             gr.DrawImage(Image, 0, 0, New Rectangle(240, 580, 800, 130), GraphicsUnit.Pixel)
 
-            GraphicsHelper.xa(gr, SceneRenderer.Images.mv(""), 0, 0, 800, 130, 20, 20)
+            GraphicsHelper.xa(gr, SceneRenderer.Images.GetBitmap(""), 0, 0, 800, 130, 20, 20)
 
             For i As Integer = 0 To System.Linq.Enumerable.Count(msg) - 1
                 If msg(i) <> "" Then GraphicsHelper.wx(gr, msg(i), Fonts.Meiryo14Regular, New RectangleF(25, 10 + i * 20, 790, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)

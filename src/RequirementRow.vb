@@ -1,5 +1,5 @@
 ''' <summary>
-''' A record of the data file's twentieth section (SaveManager.LoadSounds, collection dxq) as
+''' A record of the data file's twentieth section (SaveManager.LoadSounds, collection SoundCollection) as
 ''' CityState names it: one requirement row. SaveManager creates these as SoundRecord, which
 ''' inherits RequirementRow and supplies the values from its Id and Value1 to Value5.
 ''' </summary>

@@ -85,17 +85,17 @@ Public Class RoomRebuildPanel
 		Using g2 As Graphics = RenderBackground(False, 50)
 
 			'基礎枠と固定説明
-			g2.DrawImage(SceneRenderer.Images.mv("front"), 0, 0, New Rectangle(0, 0, 1280, 720), GraphicsUnit.Pixel)
+			g2.DrawImage(SceneRenderer.Images.GetBitmap("front"), 0, 0, New Rectangle(0, 0, 1280, 720), GraphicsUnit.Pixel)
 			Dim ttlw As Integer = 400
 			Dim ttlsx As Integer = (1280 - ttlw) \ 2
 			Dim ttlsy As Integer = 60
 			Dim grayCriaP As New Pen(Color.Black, 2)
 
 			SceneRenderer.DrawIconSized(g2, "calcmsg", ttlsx, ttlsy, ttlw, 50)
-			GraphicsHelper.ww(g2, _floor & "Fの改築", Fonts.Meiryo18, 1, ttlsx, ttlsy, ttlw, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+			GraphicsHelper.DrawOutlinedText(g2, _floor & "Fの改築", Fonts.Meiryo18, 1, ttlsx, ttlsy, ttlw, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
 			SceneRenderer.DrawIconSized(g2, "roombase", rbstx, rbsty, rbw, 450)
-			g2.DrawImage(SceneRenderer.Images.mv("廊下"), 590, 135, New Rectangle(0, 0, 100, 450), GraphicsUnit.Pixel)
+			g2.DrawImage(SceneRenderer.Images.GetBitmap("廊下"), 590, 135, New Rectangle(0, 0, 100, 450), GraphicsUnit.Pixel)
 			SceneRenderer.DrawIconSized(g2, "roombase", 690, 135, rbw, 450)
 
 			g2.DrawRectangle(grayCriaP, New Rectangle(rbstx, rbsty, rbw - rbstx + 690, 450))
@@ -134,7 +134,7 @@ Public Class RoomRebuildPanel
 			Dim starty As Integer = 135
 			Dim panelHeight As Integer = 170
 
-			GraphicsHelper.xa(g2, SceneRenderer.Images.mv(""), startx, starty, panelWidth, panelHeight, 20, 20)
+			GraphicsHelper.xa(g2, SceneRenderer.Images.GetBitmap(""), startx, starty, panelWidth, panelHeight, 20, 20)
 
 			Dim icons As String() = {"expense", "pay", "size", "ability0", "hummer"}
 			Dim captions As String() = {"基本宿泊費", "一日の維持費", "部屋のサイズ", "清掃コスト", "設置費"}
@@ -150,12 +150,12 @@ Public Class RoomRebuildPanel
 			panelWidth = 1280 - startx - 20
 			panelHeight = 170
 
-			GraphicsHelper.xa(g2, SceneRenderer.Images.mv(""), startx, starty, panelWidth, panelHeight, 20, 20)
+			GraphicsHelper.xa(g2, SceneRenderer.Images.GetBitmap(""), startx, starty, panelWidth, panelHeight, 20, 20)
 
 			Dim costNames As String() = {"従業員の清掃コスト", _floor & "Fの清掃コスト", "全体の清掃コスト", _floor & "Fの維持費", "全体の維持費"}
-			Dim otherCleaning As Integer = SceneRenderer.Facilities.dnq(_floor)
-			Dim otherUpkeep As Integer = SceneRenderer.Facilities.dnr(_floor)
-			Dim costValues As Integer() = {SceneRenderer.Facilities.dqp(TextCatalog.DutyType.Cleaning), expenses, expenses + otherCleaning, pays, pays + otherUpkeep}
+			Dim otherCleaning As Integer = SceneRenderer.Facilities.SumFacilityCost(_floor)
+			Dim otherUpkeep As Integer = SceneRenderer.Facilities.SumFacilityValue(_floor)
+			Dim costValues As Integer() = {SceneRenderer.Facilities.SumStaffSkill(TextCatalog.DutyType.Cleaning), expenses, expenses + otherCleaning, pays, pays + otherUpkeep}
 
 			For i As Integer = 0 To costNames.Count - 1
 				GraphicsHelper.wx(g2, costNames(i), Fonts.Meiryo12, New RectangleF(startx + 20, starty + 15 + (i * 30), panelWidth, 30), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -177,11 +177,11 @@ Public Class RoomRebuildPanel
 		llv = FindRoom(cloossre)
 		If llv.IsMember = False Then
 			'部屋の名前
-			GraphicsHelper.ww(g2, _floor & cloossre.ToString("00"), Fonts.Meiryo14BoldAlt, 0, stpx, stpy + 2, rbw, rbh, Color.Blue, Color.White, StringAlignment.Near, StringAlignment.Near)
+			GraphicsHelper.DrawOutlinedText(g2, _floor & cloossre.ToString("00"), Fonts.Meiryo14BoldAlt, 0, stpx, stpy + 2, rbw, rbh, Color.Blue, Color.White, StringAlignment.Near, StringAlignment.Near)
 
 			If llv.Gold > 0 Then
 				Dim asr As SummaryRecord = SceneRenderer.Cities.dxx(llv.Gold)
-				GraphicsHelper.ww(g2, asr.Title, Fonts.Meiryo14Regular, 0, stpx + 50, stpy + 2, rbw, rbh, Color.Blue, Color.Black, StringAlignment.Near, StringAlignment.Near)
+				GraphicsHelper.DrawOutlinedText(g2, asr.Title, Fonts.Meiryo14Regular, 0, stpx + 50, stpy + 2, rbw, rbh, Color.Blue, Color.Black, StringAlignment.Near, StringAlignment.Near)
 
 				Dim itmary As String() = {"expense", "pay", "size", "ability0"}
 				Dim itmvaluary As Integer() = {asr.Range, asr.Cost, asr.Level, asr.Defense}
@@ -204,7 +204,7 @@ Public Class RoomRebuildPanel
 
 			Else
 				'ロックされていなければ空き部屋と表示する
-				GraphicsHelper.ww(g2, "未設置", Fonts.Meiryo14BoldAlt, 0, stpx + 50, stpy + 2, rbw, rbh, Color.Black, Color.Red, StringAlignment.Near, StringAlignment.Near)
+				GraphicsHelper.DrawOutlinedText(g2, "未設置", Fonts.Meiryo14BoldAlt, 0, stpx + 50, stpy + 2, rbw, rbh, Color.Black, Color.Red, StringAlignment.Near, StringAlignment.Near)
 			End If
 
 		End If
@@ -251,7 +251,7 @@ Public Class RoomRebuildPanel
 		_floor = stFoor
 		_startRoom = 0
 
-		_roomSlots = SceneRenderer.Facilities.dnn(_floor)
+		_roomSlots = SceneRenderer.Facilities.GetCellsOnFloor(_floor)
 
 		Reset()
 		DrawScreen()
@@ -262,8 +262,8 @@ Public Class RoomRebuildPanel
 
 				g2.DrawImage(Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
 
-				g2.DrawImage(SceneRenderer.Images.mv("button"), 0, 0, New Rectangle(0, 0, 120, 50), GraphicsUnit.Pixel)
-				GraphicsHelper.ww(g2, "元に戻す", Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
+				g2.DrawImage(SceneRenderer.Images.GetBitmap("button"), 0, 0, New Rectangle(0, 0, 120, 50), GraphicsUnit.Pixel)
+				GraphicsHelper.DrawOutlinedText(g2, "元に戻す", Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
 
 			End Using
 
@@ -413,7 +413,7 @@ Public Class RoomRebuildPanel
 
 			Dim chk As Collection
 
-			chk = SceneRenderer.Facilities.dnp(_floor, gdup, llv.Gold, CanPlaceTheme(TextCatalog.RoomTheme.DiningHall, strtPP), CanPlaceTheme(TextCatalog.RoomTheme.Kitchen, strtPP))
+			chk = SceneRenderer.Facilities.GetFacilityOptions(_floor, gdup, llv.Gold, CanPlaceTheme(TextCatalog.RoomTheme.DiningHall, strtPP), CanPlaceTheme(TextCatalog.RoomTheme.Kitchen, strtPP))
 
 			If chk.Count > 0 Then
 				Dim rmsp As Integer() = New Integer(chk.Count - 1) {}
@@ -450,7 +450,7 @@ Public Class RoomRebuildPanel
 
 		Using g2 As Graphics = Graphics.FromImage(_messageBox.Image)
 			g2.DrawImage(Image, 0, 0, New Rectangle(smsgx, smsgy, smsgw, smsgh), GraphicsUnit.Pixel)
-			GraphicsHelper.xa(g2, SceneRenderer.Images.mv(""), 0, 0, smsgw, smsgh, 20, 20)
+			GraphicsHelper.xa(g2, SceneRenderer.Images.GetBitmap(""), 0, 0, smsgw, smsgh, 20, 20)
 
 			If uesone <> "" Then
 				GraphicsHelper.wx(g2, uesone, Fonts.Meiryo14Regular, New RectangleF(25, 10, smsgw - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -470,7 +470,7 @@ Public Class RoomRebuildPanel
 
 	Private Sub UpdateConfirm()
 
-		Dim sumexp As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.Rebuild, _floor, 0, 0, 0)
+		Dim sumexp As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.Rebuild, _floor, 0, 0, 0)
 		Dim sumpayup As Integer = 0
 		Dim bild As Integer = 0
 		Dim naibuhantei As Boolean = True
@@ -514,9 +514,9 @@ Public Class RoomRebuildPanel
 	End Sub
 
 	Private Sub Panel_ExecuteRequested() Handles MyBase.ExecuteRequested
-		Dim sumexp As Integer = SceneRenderer.Finance.dha(TextCatalog.ActionType.Rebuild, _floor, 0, 0, 0)
+		Dim sumexp As Integer = SceneRenderer.Finance.ComputeActionCost(TextCatalog.ActionType.Rebuild, _floor, 0, 0, 0)
 		Dim sumpayup As Integer = 0
-		SceneRenderer.Rooms.qa("建設")
+		SceneRenderer.Rooms.PlayByName("建設")
 		For Each itm As PlayerProfile In _roomSlots
 			If itm.Stamina <> itm.Gold Then
 				If itm.Gold > 0 Then
@@ -529,8 +529,8 @@ Public Class RoomRebuildPanel
 			itm = Nothing
 		Next
 
-		SceneRenderer.Finance.ddk(sumexp)
-		SceneRenderer.Finance.dde(sumpayup)
+		SceneRenderer.Finance.UseEnergy(sumexp)
+		SceneRenderer.Finance.SpendGold(sumpayup)
 		HideAndConfirm()
 
 	End Sub

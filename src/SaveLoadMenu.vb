@@ -34,7 +34,7 @@ Public Class SaveLoadMenu
     Private Function LoadOne(Index As String) As Boolean
         'データを読み込む
         Dim sPath As String = Application.StartupPath & "\Save\psbk_" & Index & ".sav"
-        Dim bFile() As Byte = SceneRenderer.Players.lj(sPath)
+        Dim bFile() As Byte = SceneRenderer.Players.ReadFileBytes(sPath)
         ' A file cut short at or before the end of its header has no body: nothing is loaded.
         If bFile.Length <= 480 Then Return False
         ' Each save file holds a 480-byte summary header followed by the encrypted body, so the
@@ -46,12 +46,12 @@ Public Class SaveLoadMenu
         ' The body must split into exactly three comma-separated parts; any other count leaves the
         ' current game state untouched.
         If UBound(sParts) = 2 Then
-            ' Finance, Facilities and Progress are restored in this order, and dgu runs only after
+            ' Finance, Facilities and Progress are restored in this order, and TouchTimer runs only after
             ' all three.
-            SceneRenderer.Finance.dfw(sParts(0))
+            SceneRenderer.Finance.LoadState(sParts(0))
             SceneRenderer.Facilities.dla(sParts(1))
             SceneRenderer.Progress.dsf(sParts(2))
-            SceneRenderer.Finance.dgu()
+            SceneRenderer.Finance.TouchTimer()
             Return True
         End If
         Return False
@@ -59,22 +59,22 @@ Public Class SaveLoadMenu
     Private Sub SaveOne(Index As String)
         'データを保存
         Dim sPath As String = Application.StartupPath & "\Save\psbk_" & Index & ".sav"
-        Dim bHead() As Byte = Encoding.Unicode.GetBytes(SceneRenderer.Finance.dgt())
+        Dim bHead() As Byte = Encoding.Unicode.GetBytes(SceneRenderer.Finance.BuildSaveKey())
         Dim sParts(2) As String
-        sParts(0) = SceneRenderer.Finance.dfv()
+        sParts(0) = SceneRenderer.Finance.SaveState()
         sParts(1) = SceneRenderer.Facilities.dkz()
         sParts(2) = SceneRenderer.Progress.dse()
         Dim sData As String = String.Join(",", sParts)
         Dim bData() As Byte = Encoding.Unicode.GetBytes(sData)
-        Dim bEnc() As Byte = GraphicsHelper.we(bData, "王国裏街道の宿場街")
+        Dim bEnc() As Byte = GraphicsHelper.Encrypt(bData, "王国裏街道の宿場街")
         ' The file length is 480 plus the encrypted length. For example, 1000 encrypted bytes give
         ' a 1480-byte file with the body at offset 480, and header bytes past the summary text
         ' stay zero.
         Dim bFile(480 + UBound(bEnc)) As Byte
         GraphicsHelper.MoveMemory(bFile(0), bHead(0), bHead.Length)
         GraphicsHelper.MoveMemory(bFile(480), bEnc(0), UBound(bEnc) + 1)
-        SceneRenderer.Players.ld(sPath)
-        SceneRenderer.Players.lc(sPath, bFile)
+        SceneRenderer.Players.DeleteFile(sPath)
+        SceneRenderer.Players.WriteFileBytes(sPath, bFile)
     End Sub
     ''' <summary>
     ''' Builds one list card. Column 0 is the numeric key used for grid order and lookup, column 1
@@ -94,8 +94,8 @@ Public Class SaveLoadMenu
                 sTitle = "100" & sTitle
                 .up(0, sTitle)
             End If
-            If SceneRenderer.Players.le(sPath) Then
-                Dim bHead() As Byte = SceneRenderer.Players.li(sPath, 480L)
+            If SceneRenderer.Players.FileExists(sPath) Then
+                Dim bHead() As Byte = SceneRenderer.Players.ReadFileBytesOfLength(sPath, 480L)
                 Dim sItems() As String = Encoding.Unicode.GetString(bHead, 0, bHead.Length).Split("\"c)
                 ' Only headers with 13 or 14 fields are shown, filling columns 2 to 14 or 15.
                 ' Column 2 set to "No DATA" is the empty-slot marker checked on click and on
@@ -165,7 +165,7 @@ Public Class SaveLoadMenu
         Dim bmpBase As Bitmap = New Bitmap(Base.Width, Base.Height)
         bmpBase.SetResolution(96.012, 96.012)
         Using newg As Graphics = Graphics.FromImage(bmpBase)
-            newg.DrawImage(SceneRenderer.Images.mv("front"), 0, 0, New Rectangle(0, 0, bmpBase.Width, bmpBase.Height), GraphicsUnit.Pixel)
+            newg.DrawImage(SceneRenderer.Images.GetBitmap("front"), 0, 0, New Rectangle(0, 0, bmpBase.Width, bmpBase.Height), GraphicsUnit.Pixel)
         End Using
         With Disp
             .Location = New Point(0, 0)
@@ -385,14 +385,14 @@ Public Class SaveLoadMenu
                 GraphicsHelper.wx(g, sText, Fonts.Meiryo12, New RectangleF(cX, cY + 0, 100, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                 ab.up(1, sText)
                 If ab.uo(2) <> "No DATA" Then
-                    GraphicsHelper.wx(g, SceneRenderer.Finance.dgv(ab.uo(6)), Fonts.Meiryo14Regular, New RectangleF(cX + 50, cY + 5, ncardW, 25), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                    GraphicsHelper.wx(g, SceneRenderer.Finance.FormatDate(ab.uo(6)), Fonts.Meiryo14Regular, New RectangleF(cX + 50, cY + 5, ncardW, 25), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     SceneRenderer.DrawIconRegion(g, "coin", cX, cY + 30, 20, 30)
                     sText = ab.uo(7)
                     GraphicsHelper.wx(g, sText, Fonts.Meiryo12, New RectangleF(cX + 20, cY + 30, ncardW, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     ab.up(7, sText)
                     SceneRenderer.DrawIconRegion(g, "heart", cX, cY + 50, 20, 30)
                     GraphicsHelper.wx(g, ab.uo(9) & "/" & ab.uo(10), Fonts.Meiryo12, New RectangleF(cX + 20, cY + 50, ncardW, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
-                    GraphicsHelper.wx(g, GraphicsHelper.xd(ab.uo(5), True), Fonts.Meiryo12, New RectangleF(cX, cY + cH - 40, ncardW, 20), Color.White, StringAlignment.Far, StringAlignment.Center, False)
+                    GraphicsHelper.wx(g, GraphicsHelper.FormatPlayTime(ab.uo(5), True), Fonts.Meiryo12, New RectangleF(cX, cY + cH - 40, ncardW, 20), Color.White, StringAlignment.Far, StringAlignment.Center, False)
                     sText = ab.uo(4)
                     GraphicsHelper.wx(g, sText, Fonts.Meiryo12, New RectangleF(cX, cY + cH - 20, ncardW, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
                     ab.up(4, sText)

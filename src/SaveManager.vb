@@ -1294,83 +1294,11 @@ Public Class SaveManager
     Public Function dwy() As Collection
         Return MonsterCollection()
     End Function
-    Public Function dwz() As Collection
-        Return SkillCollection()
-    End Function
-    Public Function dxd() As Collection
-        Return NpcCollection()
-    End Function
-    Public Function dxe() As Collection
-        Return EventCollection()
-    End Function
-    Public Function dxk() As Collection
-        Return DialogCollection()
-    End Function
-    Public Function dxl() As Collection
-        Return TileCollection()
-    End Function
-    Public Function dxn() As Collection
-        Return SceneCollection()
-    End Function
-    Public Function dxo() As Collection
-        Return FlagCollection()
-    End Function
-    Public Function dxp() As Collection
-        Return AnimationCollection()
-    End Function
-    Public Function dxq() As Collection
-        Return SoundCollection()
-    End Function
-    Public Function dxs() As Collection
-        Return TrapCollection()
-    End Function
-    Public Function dxt() As Collection
-        Return DoorCollection()
-    End Function
-    Public Function dxu() As Collection
-        Return ChestCollection()
-    End Function
-    Public Function dxv() As Collection
-        Return CostCollection()
-    End Function
-    Public Function dxw() As Collection
-        Return RankCollection()
-    End Function
     Public Function dxx(id As Integer) As SummaryRecord
         Return FindItem(id)
     End Function
-    Public Function dxy(id As Integer) As MapRecord
-        Return FindMonster(id)
-    End Function
     Public Function dyb(id As Integer) As TaggedRecord
         Return FindQuest(id)
-    End Function
-    Public Function dyd(id As Integer) As Assignment
-        Return FindNpc(id)
-    End Function
-    Public Function dyg(id As Integer) As LabelledCounter
-        Return FindArea(id)
-    End Function
-    Public Function dyi(id As Integer) As CharacterRecord
-        Return FindCharacter(id)
-    End Function
-    Public Function dyk(id As Integer) As CropInfo
-        Return FindDialog(id)
-    End Function
-    Public Function dyn(id As Integer) As DishData
-        Return FindScene(id)
-    End Function
-    Public Function dyr(id As Integer) As ProgressRecord2
-        Return FindBgm(id)
-    End Function
-    Public Function dyt(id As Integer) As FacilityInfo
-        Return FindDoor(id)
-    End Function
-    Public Function dyu(id As Integer) As ProposalRecord
-        Return FindChest(id)
-    End Function
-    Public Function dyy(id As Integer) As Integer
-        Return GetItemValue1(id)
     End Function
     ' The other callers' words: cities are the monster section, landmarks the shop section (Label),
     ' town facilities the area section (Title), stores the characters, cookware and research the

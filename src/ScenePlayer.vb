@@ -81,7 +81,7 @@ Public Class ScenePlayer
 
         ' Chooses between the named background and the bitmap filled through ImageRequested.
         If pkz_MouseDown = False Then
-            g.DrawImage(SceneRenderer.Images.mv(cmd), 0, 0, New Rectangle(0, 0, Disp.Width, Disp.Height), GraphicsUnit.Pixel)
+            g.DrawImage(SceneRenderer.Images.GetBitmap(cmd), 0, 0, New Rectangle(0, 0, Disp.Width, Disp.Height), GraphicsUnit.Pixel)
         Else
             g.DrawImage(kekkatitleimg, 0, 0, New Rectangle(0, 0, Disp.Width, Disp.Height), GraphicsUnit.Pixel)
         End If
@@ -91,7 +91,7 @@ Public Class ScenePlayer
 
     Private Sub KekkaTitle_Win(ByRef g As Graphics)
 
-        GraphicsHelper.wl(g, KekkaSS_title_Rect.Location, KekkaSS_title_Rect.Size, Color.Black, 50)
+        GraphicsHelper.FillTranslucent(g, KekkaSS_title_Rect.Location, KekkaSS_title_Rect.Size, Color.Black, 50)
 
     End Sub
 
@@ -102,12 +102,12 @@ Public Class ScenePlayer
         If zkID > 0 Then
             ' The portrait is drawn 150x150 at (4,524) for the default band. The name goes in the
             ' 30-pixel row below it, at y 678.
-            g.DrawImage(SceneRenderer.Images.mv(SceneRenderer.Calendar.fqg(zkID)), KekkaSS_title_Rect.Left + KekkaSS_titleimg_Rect.Left,
+            g.DrawImage(SceneRenderer.Images.GetBitmap(SceneRenderer.Calendar.GetNoteById(zkID)), KekkaSS_title_Rect.Left + KekkaSS_titleimg_Rect.Left,
                         KekkaSS_title_Rect.Top + KekkaSS_titleimg_Rect.Top,
                         New Rectangle(0, 0, KekkaSS_titleimg_Rect.Width, KekkaSS_titleimg_Rect.Height), GraphicsUnit.Pixel)
 
             'タイトル
-            GraphicsHelper.ww(g, SceneRenderer.Calendar.fqf(zkID), KekkaSS_Font, 1, KekkaSS_title_Rect.Left + KekkaSS_titleimg_Rect.Left,
+            GraphicsHelper.DrawOutlinedText(g, SceneRenderer.Calendar.GetNameById(zkID), KekkaSS_Font, 1, KekkaSS_title_Rect.Left + KekkaSS_titleimg_Rect.Left,
                KekkaSS_title_Rect.Top + KekkaSS_titleimg_Rect.Top + KekkaSS_titleimg_Rect.Height, KekkaSS_titleimg_Rect.Width, 30, Color.White, Color.Black,
                StringAlignment.Center, StringAlignment.Center)
         End If
@@ -155,7 +155,7 @@ Public Class ScenePlayer
         KekkaSS_SceneID = cmd2
 
         Using g As Graphics = Graphics.FromImage(Me.Disp.Image)
-            g.DrawImage(SceneRenderer.Images.mv(SceneRenderer.Calendar.fqi(cmd2)), 0, 0, New Rectangle(0, 0, Disp.Width, Disp.Height), GraphicsUnit.Pixel)
+            g.DrawImage(SceneRenderer.Images.GetBitmap(SceneRenderer.Calendar.GetTextById(cmd2)), 0, 0, New Rectangle(0, 0, Disp.Width, Disp.Height), GraphicsUnit.Pixel)
         End Using
 
         Disp.Refresh()
@@ -169,8 +169,8 @@ Public Class ScenePlayer
 
         Using g As Graphics = Graphics.FromImage(Disp.Image)
 
-            Dim bfor As Integer = SceneRenderer.Calendar.fqj(cmd2)
-            Dim bmd2 As String = SceneRenderer.Calendar.fqi(cmd2)
+            Dim bfor As Integer = SceneRenderer.Calendar.CountLevels(cmd2)
+            Dim bmd2 As String = SceneRenderer.Calendar.GetTextById(cmd2)
             Dim kq As LevelRecord
 
             ' Steps are numbered from 1. A count of 0 or less shows nothing but still hides Disp
@@ -179,7 +179,7 @@ Public Class ScenePlayer
 
                 kekkacyoufug = True
 
-                kq = SceneRenderer.Calendar.fqh(KekkaSS_SceneID, synm)
+                kq = SceneRenderer.Calendar.FindLevel(KekkaSS_SceneID, synm)
                 With kq
                     Dim hyouji As Boolean = True
                     ' A slash guarantees Split returns at least two parts, so spritename(1)
@@ -194,7 +194,7 @@ Public Class ScenePlayer
                                 pkz_MouseDown = False
                                 If spritename(1) = "init" Then
                                     ' "init" restores the scene's default background.
-                                    bmd2 = SceneRenderer.Calendar.fqi(cmd2)
+                                    bmd2 = SceneRenderer.Calendar.GetTextById(cmd2)
                                 Else
                                     bmd2 = spritename(1)
                                 End If

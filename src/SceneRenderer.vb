@@ -1,4 +1,4 @@
-' wx, ww and wl below are GraphicsHelper's drawing helpers, called without the class name.
+' wx, DrawOutlinedText and FillTranslucent below are GraphicsHelper's drawing helpers, called without the class name.
 Imports App.GraphicsHelper
 
 Module SceneRenderer
@@ -171,7 +171,7 @@ Module SceneRenderer
 
             End If
         Next
-        ww(canvas, CStr(floor) + "F", Fonts.Meiryo26Bold, 2, x + 10, y + 10, RoomImageWidth, RoomImageHeight, Color.Black, Color.White, StringAlignment.Near, StringAlignment.Near)
+        DrawOutlinedText(canvas, CStr(floor) + "F", Fonts.Meiryo26Bold, 2, x + 10, y + 10, RoomImageWidth, RoomImageHeight, Color.Black, Color.White, StringAlignment.Near, StringAlignment.Near)
     End Sub
     Public Sub DrawMap(ByRef canvas As Graphics)
         canvas.DrawImage(Images.GetBitmap("map"), 0, 0, New Rectangle(0, 0, 1280, 720), GraphicsUnit.Pixel)
@@ -185,7 +185,7 @@ Module SceneRenderer
                 ' plus 26), counted from 1. Column 3, row 2 puts the card at (420, 96).
                 Dim nodeX As Integer = MapNodeSpacingX + (node.ThirdAttribute - 1) * CardWidth + (node.ThirdAttribute - 1) * CardSpacingX
                 Dim nodeY As Integer = MapNodeSpacingY + (node.SecondAttribute - 1) * CardHeight + (node.SecondAttribute - 1) * CardSpacingY
-                wl(canvas, New Point(nodeX, nodeY), New Size(CardWidth, CardHeight), Color.White, 50)
+                FillTranslucent(canvas, New Point(nodeX, nodeY), New Size(CardWidth, CardHeight), Color.White, 50)
                 ' Nodes with the friend flag set get a white border, and node 0 always does. All
                 ' others get black.
                 If Finance.GetFriendFlag(index) OrElse index = 0 Then
@@ -193,7 +193,7 @@ Module SceneRenderer
                 Else
                     canvas.DrawRectangle(Pens.Black, New Rectangle(nodeX, nodeY, CardWidth, CardHeight))
                 End If
-                ww(canvas, node.Name, Fonts.Meiryo14BoldAlt, 1, nodeX, nodeY + 2, CardWidth, CardHeight, Color.Black, Color.Coral, StringAlignment.Center, StringAlignment.Center)
+                DrawOutlinedText(canvas, node.Name, Fonts.Meiryo14BoldAlt, 1, nodeX, nodeY + 2, CardWidth, CardHeight, Color.Black, Color.Coral, StringAlignment.Center, StringAlignment.Center)
                 Dim direction As TextCatalog.Direction = CType(node.FourthAttribute, TextCatalog.Direction)
                 Dim endX As Integer = 0
                 Dim endY As Integer = 0
@@ -260,7 +260,7 @@ Module SceneRenderer
                 ' they stay at the tile bottom.
                 If .SecondValue = 3 AndAlso .ThirdValue > 0 Then
                     y = y + 40
-                    wl(canvas, New Point(x, y), New Size(SmallIconSize, SmallIconSize), Color.Black, 50)
+                    FillTranslucent(canvas, New Point(x, y), New Size(SmallIconSize, SmallIconSize), Color.Black, 50)
                     canvas.DrawRectangle(Pens.Black, New Rectangle(x, y, SmallIconSize, SmallIconSize))
                     ' Item ids are padded to three digits, so 7 gives "i007".
                     DrawIcon(canvas, "i" + plot.ThirdValue.ToString("000"), x, y, SmallIconSize)
@@ -341,7 +341,7 @@ Module SceneRenderer
             Dim shop As TitledCounter = Cities.FindShop(building.SecondValue)
             ' The shop's Label serves both as image key and as caption.
             canvas.DrawImage(Images.GetBitmap(shop.Label), x, y, New Rectangle(0, 0, TileSize, TileSize), GraphicsUnit.Pixel)
-            ww(canvas, shop.Label, Fonts.Meiryo18Bold, 1, x, y + TileSize - 20, TileSize, 20, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
+            DrawOutlinedText(canvas, shop.Label, Fonts.Meiryo18Bold, 1, x, y + TileSize - 20, TileSize, 20, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
             index += 1
         Next
     End Sub
@@ -383,7 +383,7 @@ Module SceneRenderer
             With lot
                 Dim x As Integer = 240 + (index Mod 3) * 330
                 Dim y As Integer = 50 + (index \ 3) * 145
-                wl(canvas, New Point(x, y), New Size(320, 135), Color.Black, 50)
+                FillTranslucent(canvas, New Point(x, y), New Size(320, 135), Color.Black, 50)
                 ' Image keys combine two lot stats each, so SecondStat 2 and ThirdStat 1 give
                 ' "storetile2_1". The store image is drawn after the tile so it lies on top, and
                 ' both rise 50 px above the row box.
@@ -540,8 +540,5 @@ Module SceneRenderer
         entry.up(6, note)
         entry.up(7, CStr(n))
         reports.Add(entry)
-    End Sub
-    Public Sub pp(ByVal reports As Collection, ByVal key As String, ByVal text As String, ByVal isRow As Boolean, ByVal color As String, ByVal n As Integer, ByVal value As String, ByVal note As String)
-        AddReport(reports, key, text, isRow, color, n, value, note)
     End Sub
 End Module

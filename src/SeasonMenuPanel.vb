@@ -111,17 +111,17 @@ Public Class SeasonMenuPanel
 
 			Call SceneRenderer.DrawIconSized(bgp, "calcmsg", wx, wy, wd, 50)
 			name = _seasonNames(_season) & "のメニュ"
-			Call GraphicsHelper.ww(bgp, name, Fonts.Meiryo18Bold, 1, wx, wy, wd, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+			Call GraphicsHelper.DrawOutlinedText(bgp, name, Fonts.Meiryo18Bold, 1, wx, wy, wd, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
-			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.mv(""), 20, wy, 120, 50, 20, 20)
-			Call GraphicsHelper.ww(bgp, "呼び出す", Fonts.Meiryo18Bold, 1, 20, wy, 120, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
-			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.mv(""), 160, wy, 120, 50, 20, 20)
-			Call GraphicsHelper.ww(bgp, "保存", Fonts.Meiryo18Bold, 1, 160, wy, 120, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.GetBitmap(""), 20, wy, 120, 50, 20, 20)
+			Call GraphicsHelper.DrawOutlinedText(bgp, "呼び出す", Fonts.Meiryo18Bold, 1, 20, wy, 120, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.GetBitmap(""), 160, wy, 120, 50, 20, 20)
+			Call GraphicsHelper.DrawOutlinedText(bgp, "保存", Fonts.Meiryo18Bold, 1, 160, wy, 120, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
-			For i = 0 To SceneRenderer.Facilities.don - 1
+			For i = 0 To SceneRenderer.Facilities.GetKitchenCapacity - 1
 				wx = 300 + (CellWidth + 20) * (i Mod 5)
 				wy = 120 + (CellHeight + 20) * (i \ 5)
-				Call GraphicsHelper.wl(bgp, New Point(wx, wy), New Size(CellWidth, CellHeight), Color.Black, 50)
+				Call GraphicsHelper.FillTranslucent(bgp, New Point(wx, wy), New Size(CellWidth, CellHeight), Color.Black, 50)
 				Call DrawDish(bgp, wx, wy, _menu(i))
 
 				bgp.DrawRectangle(Pens.White, wx, wy, CellWidth, CellHeight)
@@ -131,7 +131,7 @@ Public Class SeasonMenuPanel
 			wx = 400
 			wy = 260
 			gap = 40
-			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.mv(""), 20, wx, wy, 240, 20, 20)
+			Call GraphicsHelper.xa(bgp, SceneRenderer.Images.GetBitmap(""), 20, wx, wy, 240, 20, 20)
 			For i = 1 To 4
 				Call SceneRenderer.DrawIconRegion(bgp, "season" & i, gap + (i - 1) * 20, wx + 10, 20, 40)
 			Next
@@ -147,9 +147,9 @@ Public Class SeasonMenuPanel
 
 			caps = {"合計材料費", "合計料理コスト", "従業員料理コスト"}
 			Dim total(caps.Count - 1) As Integer
-			For i = 0 To SceneRenderer.Facilities.don - 1
+			For i = 0 To SceneRenderer.Facilities.GetKitchenCapacity - 1
 				If _menu(i) > 0 Then
-					With SceneRenderer.Cities.dyn(_menu(i))
+					With SceneRenderer.Cities.FindScene(_menu(i))
 						total(0) += .git
 						total(1) += .giu
 					End With
@@ -157,7 +157,7 @@ Public Class SeasonMenuPanel
 			Next
 
 			wx += 30 + (ct * values.Count) + 20
-			total(2) = SceneRenderer.Facilities.dqp(TextCatalog.DutyType.従業員)
+			total(2) = SceneRenderer.Facilities.SumStaffSkill(TextCatalog.DutyType.従業員)
 			For i = 0 To caps.Count - 1
 				Call GraphicsHelper.wx(bgp, caps(i), Fonts.Meiryo12, New RectangleF(gap, wx + (i * 20), wy, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 				Call GraphicsHelper.wx(bgp, total(i), Fonts.Meiryo12, New RectangleF(gap, wx + (i * 20), wy - 40, 20), Color.White, StringAlignment.Far, StringAlignment.Center, False)
@@ -221,7 +221,7 @@ Public Class SeasonMenuPanel
 		Me._itemsPerColumn = 0
 		Me._hoverSlot = 0
 
-		Me._season = SceneRenderer.Finance.dgx
+		Me._season = SceneRenderer.Finance.GetSeasonIndex
 
 		Call LoadMenu()
 
@@ -375,7 +375,7 @@ Public Class SeasonMenuPanel
 		With Me._messagePanel
 			Using bgp As Graphics = Graphics.FromImage(.Image)
 				bgp.DrawImage(MyBase.Image, 0, 0, New Rectangle(MessageLeft, MessageTop, MessageWidth, MessageHeight), GraphicsUnit.Pixel)
-				Call GraphicsHelper.xa(bgp, SceneRenderer.Images.mv(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
+				Call GraphicsHelper.xa(bgp, SceneRenderer.Images.GetBitmap(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
 				If exp1 <> "" Then
 					Call GraphicsHelper.wx(bgp, exp1, Fonts.Meiryo14Regular, New RectangleF(25, 10, MessageWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 				End If
@@ -409,7 +409,7 @@ Public Class SeasonMenuPanel
 
 		Dim name As String
 		If dishid > 0 AndAlso dishid < 1000 Then
-			d = SceneRenderer.Cities.dyn(dishid)
+			d = SceneRenderer.Cities.FindScene(dishid)
 
 			Call SceneRenderer.DrawIcon(bgp, "c" & dishid.ToString("000"), x, y + 10, 50)
 			Call GraphicsHelper.wx(bgp, d.gir, Fonts.Meiryo12, New RectangleF(x + 0, y + 2, CellWidth, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
@@ -438,7 +438,7 @@ Public Class SeasonMenuPanel
 	Private Sub LoadMenu()
 		Me._menuEntries = SceneRenderer.Facilities.dor(_season)
 
-		For i As Integer = 0 To SceneRenderer.Facilities.don - 1
+		For i As Integer = 0 To SceneRenderer.Facilities.GetKitchenCapacity - 1
 
 			For Each bt As StatSet In Me._menuEntries
 				If bt.SecondValue = _season AndAlso bt.ThirdValue = i + 1 Then
@@ -501,14 +501,14 @@ Public Class SeasonMenuPanel
 
 			If flag Then
 				'set commit
-				For i As Integer = 0 To SceneRenderer.Facilities.don - 1
-					SceneRenderer.Facilities.dom(id, i + 1, Me._menu(i))
+				For i As Integer = 0 To SceneRenderer.Facilities.GetKitchenCapacity - 1
+					SceneRenderer.Facilities.SetLodgingLevel(id, i + 1, Me._menu(i))
 				Next
 
-				SceneRenderer.Rooms.qa("other")
+				SceneRenderer.Rooms.PlayByName("other")
 
 				Call DisableControlsExceptTag("msg")
-				Call Dialog.cys(_seasonNames(id) & "のメニュに登録しました", False, Nothing)
+				Call Dialog.ShowDialog(_seasonNames(id) & "のメニュに登録しました", False, Nothing)
 			End If
 
 			'set msg
@@ -519,7 +519,7 @@ Public Class SeasonMenuPanel
 		Else
 			'no commit
 			Call DisableControlsExceptTag("msg")
-			Call Dialog.cys("", False, Nothing)
+			Call Dialog.ShowDialog("", False, Nothing)
 
 			Call EnableControls()
 		End If
@@ -539,7 +539,7 @@ Public Class SeasonMenuPanel
 				Dim idx As Integer
 				idx = 0
 				Dim bmp As Bitmap
-				bmp = GraphicsHelper.wv(Me)
+				bmp = GraphicsHelper.CaptureImage(Me)
 				Dim id As Integer
 				For Each temp In list
 					id = CInt(temp.uo(0))
@@ -549,8 +549,8 @@ Public Class SeasonMenuPanel
 					Dim rt As New ListItem(10, False)
 					rt.ftd = id
 					If id < 1000 Then
-						Dim d As DishData = SceneRenderer.Cities.dyn(id)
-						Dim d2 As CounterRecord = SceneRenderer.Facilities.djz(id, True)
+						Dim d As DishData = SceneRenderer.Cities.FindScene(id)
+						Dim d2 As CounterRecord = SceneRenderer.Facilities.FindRecipe(id, True)
 
 						rt.ftd = d.gis	'coin
 						rt.ftd = d.git	'pay
@@ -620,7 +620,7 @@ Public Class SeasonMenuPanel
 				bmp.Dispose()
 
 			Else
-				Call Dialog.cys("", False, Nothing)
+				Call Dialog.ShowDialog("", False, Nothing)
 			End If
 		ElseIf _isOpen Then
 			'一覧編集
@@ -655,7 +655,7 @@ Public Class SeasonMenuPanel
 		Next
 
 		'any product ?
-		If hovr > SceneRenderer.Facilities.don Then
+		If hovr > SceneRenderer.Facilities.GetKitchenCapacity Then
 			hovr = 0
 		End If
 
@@ -714,7 +714,7 @@ Public Class SeasonMenuPanel
 			sort.yc(sortType)
 		End If
 
-		Call GraphicsHelper.vj(Me._shownList, sort)
+		Call GraphicsHelper.SortItems(Me._shownList, sort)
 
 		Dim ji() As Integer
 		ReDim ji(Me._shownList.Count - 1)

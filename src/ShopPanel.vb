@@ -30,25 +30,25 @@ Partial Public Class ShopPanel
         Using g As Graphics = RenderBackground(True, 0)
             SceneRenderer.DrawIconSized(g, "calcmsg", titleLeft, titleTop, titleWidth, 50)
             Dim title As String = SceneRenderer.Guilds.ActionTypeText(currentMode)
-            GraphicsHelper.ww(g, title, Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(g, title, Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
             Select Case currentMode
                 Case TextCatalog.ActionType.店舗屋台購入, TextCatalog.ActionType.店舗売却
                     For Each store As ExtendedStatSet In storeList
                         With store
                             x = 250 + 200 * (index Mod 4)
                             y = 120 + (index \ 4) * 140
-                            GraphicsHelper.wl(g, New Point(x, y), New Size(180, 120), Color.Black, 50)
-                            Dim Text As String = SceneRenderer.Progress.dto(store)
+                            GraphicsHelper.FillTranslucent(g, New Point(x, y), New Size(180, 120), Color.Black, 50)
+                            Dim Text As String = SceneRenderer.Progress.FormatLotAddress(store)
                             GraphicsHelper.wx(g, Text, Fonts.Meiryo12, New RectangleF(x, y, 120, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                             '画像
                             Dim tileName As String = "storetile" & .SecondStat & "_" & .ThirdStat
                             Dim storeImageName As String = "store" & .FourthStat & "_" & .FifthStat
-                            g.DrawImage(SceneRenderer.Images.mv(tileName), x, y - 0, New Rectangle(0, 0, 100, 100), GraphicsUnit.Pixel)
-                            g.DrawImage(SceneRenderer.Images.mv(storeImageName), x, y - 0, New Rectangle(0, 0, 100, 100), GraphicsUnit.Pixel)
+                            g.DrawImage(SceneRenderer.Images.GetBitmap(tileName), x, y - 0, New Rectangle(0, 0, 100, 100), GraphicsUnit.Pixel)
+                            g.DrawImage(SceneRenderer.Images.GetBitmap(storeImageName), x, y - 0, New Rectangle(0, 0, 100, 100), GraphicsUnit.Pixel)
 
                             Dim isSale As Boolean = False : If currentMode = TextCatalog.ActionType.店舗売却 Then isSale = True
-                            Dim price As Integer = SceneRenderer.Progress.dtn(store, isSale)
+                            Dim price As Integer = SceneRenderer.Progress.CalculateLotCost(store, isSale)
                             SceneRenderer.DrawIcon(g, "pay", x, y + 20, 30)
                             GraphicsHelper.wx(g, price, Fonts.Meiryo12, New RectangleF(x + 30, y + 25, 150, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
@@ -83,7 +83,7 @@ Partial Public Class ShopPanel
                             End Select
                         Next
                     Next
-                    GraphicsHelper.xa(g, SceneRenderer.Images.mv(""), infoLeft, 120, Left, infoHeight, 20, 20)
+                    GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(""), infoLeft, 120, Left, infoHeight, 20, 20)
                     For row As Integer = 0 To rowCount - 1
                         SceneRenderer.DrawIconRegion(g, iconNames(row), infoLeft + 20, 130 + row * 20, 20, 30)
                         GraphicsHelper.wx(g, labels(row), Fonts.Meiryo12, New RectangleF(infoLeft + 40, 130 + row * 20, Left, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -114,9 +114,9 @@ Partial Public Class ShopPanel
         selectedStoreId = 0 : reservedIndex1 = 0 : reservedIndex2 = 0 : hoverIndex = 0
         Select Case currentMode
             Case TextCatalog.ActionType.店舗屋台購入
-                storeList = SceneRenderer.Progress.dtj
+                storeList = SceneRenderer.Progress.GetVacantLotsList
             Case TextCatalog.ActionType.店舗売却
-                storeList = SceneRenderer.Progress.dtk
+                storeList = SceneRenderer.Progress.GetUnassignedLots
         End Select
         ImageName = SceneRenderer.GetCityImageName()
         ResetScreen()
@@ -142,7 +142,7 @@ Partial Public Class ShopPanel
             'Image
             g.DrawImage(Me.Image, 0, 0, New Rectangle(MessageLeft, MessageTop, MessageWidth, MessageHeight), GraphicsUnit.Pixel)
             '枠
-            GraphicsHelper.xa(g, SceneRenderer.Images.mv(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
+            GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
             If line1 <> "" Then
                 GraphicsHelper.wx(g, line1, Fonts.Meiryo14Regular, New RectangleF(25, 10, MessageWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
             End If
@@ -166,7 +166,7 @@ Partial Public Class ShopPanel
             'Image
             g.DrawImage(Me.Image, 0, 0, New Rectangle(MessageLeft, MessageTop, MessageWidth, MessageHeight), GraphicsUnit.Pixel)
             '枠
-            GraphicsHelper.xa(g, SceneRenderer.Images.mv(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
+            GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(""), 0, 0, MessageWidth, MessageHeight, 20, 20)
             For lineIndex As Integer = 0 To lines.Count - 1
                 If lines(lineIndex) <> "" Then
                     GraphicsHelper.wx(g, lines(lineIndex), Fonts.Meiryo14Regular, New RectangleF(25, 10 + lineIndex * 20, MessageWidth - 10, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -208,11 +208,11 @@ Partial Public Class ShopPanel
     Private Sub ShopPanel_ExecuteRequested() Handles MyBase.ExecuteRequested
         Select Case currentMode
             Case TextCatalog.ActionType.店舗屋台購入
-                SceneRenderer.Rooms.qa("お金")
-                SceneRenderer.Progress.dtl(selectedStoreId)
+                SceneRenderer.Rooms.PlayByName("お金")
+                SceneRenderer.Progress.MoveLot(selectedStoreId)
             Case TextCatalog.ActionType.店舗売却
-                SceneRenderer.Rooms.qa("お金")
-                SceneRenderer.Progress.dtm(selectedStoreId)
+                SceneRenderer.Rooms.PlayByName("お金")
+                SceneRenderer.Progress.DemolishLot(selectedStoreId)
         End Select
         HideAndConfirm()
     End Sub
@@ -232,9 +232,9 @@ Partial Public Class ShopPanel
         Next
         If store IsNot Nothing Then
             Dim isSale As Boolean = (currentMode = TextCatalog.ActionType.店舗売却)
-            Dim price As Integer = SceneRenderer.Progress.dtn(store, isSale)
-            Dim mana As Integer = SceneRenderer.Finance.dha(currentMode, SceneRenderer.Progress.LotCount(), 0, 0, 0)
-            Dim line1 As String = SceneRenderer.Progress.dto(store)
+            Dim price As Integer = SceneRenderer.Progress.CalculateLotCost(store, isSale)
+            Dim mana As Integer = SceneRenderer.Finance.ComputeActionCost(currentMode, SceneRenderer.Progress.LotCount(), 0, 0, 0)
+            Dim line1 As String = SceneRenderer.Progress.FormatLotAddress(store)
             Dim line2 As String
             Dim line3 As String = "消費マナ" & mana
             Dim line4 As String = ""

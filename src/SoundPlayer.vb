@@ -166,10 +166,6 @@ Public Class SoundPlayer
         End Set
     End Property
 
-    Public Sub qa(ByVal fn As String)
-        Me.PlayByName(fn)
-    End Sub
-
     Public Sub PlaySound(ByVal fn As String)
         Me.PlayByName(fn)
     End Sub

@@ -202,10 +202,10 @@ Module GraphicsHelpers
                     Select Case .ftj.ToLower()
                         Case "image"
                             Dim imageWidth As Integer = 0
-                            If SceneRenderer.Images.mt(.vb(0)) Then
+                            If SceneRenderer.Images.ContainsKey(.vb(0)) Then
                                 Dim mode As Integer = .vc()
                                 If mode = 1 Then
-                                    imageWidth = SceneRenderer.Images.mv(.vb(0)).Width
+                                    imageWidth = SceneRenderer.Images.GetBitmap(.vb(0)).Width
                                 Else
                                     imageWidth = .vd()
                                 End If
@@ -264,14 +264,14 @@ Module GraphicsHelpers
                             Select Case .ftj.ToLower()
                                 Case "image"
                                     Dim segmentWidth As Integer = 0
-                                    If SceneRenderer.Images.mt(.vb(0)) Then
+                                    If SceneRenderer.Images.ContainsKey(.vb(0)) Then
                                         ' The widths chosen here must match the sizes the
                                         ' drawing branches below use, case by case, or
                                         ' alignment offsets will not match what is drawn. A
                                         ' case added below needs its width here too.
                                         Select Case .vc()
                                             Case 1
-                                                segmentWidth = SceneRenderer.Images.mv(.vb(0)).Width
+                                                segmentWidth = SceneRenderer.Images.GetBitmap(.vb(0)).Width
                                             Case 2
                                                 segmentWidth = CInt(.vb(1))
                                             Case 3
@@ -330,13 +330,13 @@ Module GraphicsHelpers
                                     Dim segmentColor As Color = System.Drawing.ColorTranslator.FromHtml("0x" & item.ftl)
                                     TextRenderer.DrawText(g, item.ftk, textFont, New Point(CInt((bounds.Left + offsetX)), top), segmentColor, TextFormatFlags.NoPadding)
                                 Case "image"
-                                    If SceneRenderer.Images.mt(item.vb(0)) Then
+                                    If SceneRenderer.Images.ContainsKey(item.vb(0)) Then
                                         Dim drawWidth As Integer = 0
                                         Dim drawHeight As Integer = 0
                                         Dim sourceX As Integer = 0
                                         Dim sourceY As Integer = 0
                                         Dim sourceRect As Rectangle
-                                        Dim picture As Bitmap = SceneRenderer.Images.mv(item.vb(0))
+                                        Dim picture As Bitmap = SceneRenderer.Images.GetBitmap(item.vb(0))
                                         Select Case item.vc()
                                             Case 1
                                                 sourceRect = New Rectangle(0, 0, picture.Width, picture.Height)

@@ -62,11 +62,11 @@ Public Class StaffPanel
                                         New RectangleF(gx2 + 50, 120 + i * 70, 200, 50), Color.White,
                                         StringAlignment.Near, StringAlignment.Center, False)
 
-                        Dim ntmsg As String = Facilities.dqr(_leaders(i))
+                        Dim ntmsg As String = Facilities.GetStaffName(_leaders(i))
                         If ntmsg = "" Then
                             ntmsg = "未設定"
                         Else
-                            Dim nb = Facilities.djy(_leaders(i), True)
+                            Dim nb = Facilities.FindStaff(_leaders(i), True)
                             ntmsg &= " " & nb(i) & " → " & (nb(i) * 2)
                         End If
 
@@ -74,15 +74,15 @@ Public Class StaffPanel
                                         New RectangleF(gx2 + 200, 120 + i * 70, 500, 50), Color.White,
                                         StringAlignment.Near, StringAlignment.Center, False)
 
-                        oldValues(i) = Facilities.dqp(i)
+                        oldValues(i) = Facilities.SumStaffSkill(i)
                     Next
 
                     '合計値
                     GraphicsHelper.xa(dh, Images.GetBitmap("枠透明大"), 20, 120, 270, 180, 20, 20) '枠
                     Dim newValues(oldValues.Count - 1) As Integer
                     Dim newgold As Integer = 0
-                    For Each item As ExtendedInventory In Facilities.dqk()
-                        Dim wage = Facilities.dqq(item.First, False)
+                    For Each item As ExtendedInventory In Facilities.ListStaffToReset()
+                        Dim wage = Facilities.CalculateStaffOutput(item.First, False)
                         Dim isLeader As Boolean = False
                         For i = 0 To Guilds.DutyTypeMax()
                             newValues(i) += item(i)
@@ -110,17 +110,17 @@ Public Class StaffPanel
                                   StringAlignment.Near, StringAlignment.Center, False)
                     Next
 
-                    GraphicsHelper.wx(dh, "給料 " & Facilities.dle() & " → " & newgold, Fonts.Meiryo12,
+                    GraphicsHelper.wx(dh, "給料 " & Facilities.CalculateStaffIncome() & " → " & newgold, Fonts.Meiryo12,
                                   New RectangleF(40, 240 + 35, 250, 20), Color.White,
                                   StringAlignment.Near, StringAlignment.Center, False)
 
 
                     Dim allowance(4) As String
-                    allowance(4) = Facilities.dqe(InnPart.易リーダー, ServiceTier.給料)
-                    allowance(0) = Facilities.dnx()
-                    allowance(3) = Facilities.dlg()
-                    allowance(2) = Facilities.dls() * 2
-                    allowance(1) = Facilities.dlr()
+                    allowance(4) = Facilities.CalculateSecurityLevel(InnPart.易リーダー, ServiceTier.給料)
+                    allowance(0) = Facilities.SumRoomCost()
+                    allowance(3) = Facilities.FindPeakDayDemand()
+                    allowance(2) = Facilities.GetMinZoneCost() * 2
+                    allowance(1) = Facilities.GetMaxZoneValue()
                     For i = 0 To Guilds.DutyTypeMax()
                         GraphicsHelper.wx(dh, allowance(i), Fonts.Meiryo12,
                                    New Rectangle(170, 120 + i * 25 + 35, 100, 20), Color.White,
@@ -142,22 +142,22 @@ Public Class StaffPanel
 
                         With item
                             '項目枠
-                            GraphicsHelper.wl(dh, New Point(dwx, dwy), New Size(CellWidth, CellHeight), Color.Black, 50)
+                            GraphicsHelper.FillTranslucent(dh, New Point(dwx, dwy), New Size(CellWidth, CellHeight), Color.Black, 50)
                             '顔画像と名前枠
-                            GraphicsHelper.wl(dh, New Point(dwx, dwy), New Size(50, 50), Color.White, 50)
+                            GraphicsHelper.FillTranslucent(dh, New Point(dwx, dwy), New Size(50, 50), Color.White, 50)
 
                             dh.DrawImage(Images.GetBitmap("st" & .First.ToString("00")),
                                      New Rectangle(dwx, dwy, 50, 50),
                                      New Rectangle(0, 0, 150, 150), GraphicsUnit.Pixel)
 
-                            GraphicsHelper.wx(dh, Facilities.dqr(.First), Fonts.Meiryo12,
+                            GraphicsHelper.wx(dh, Facilities.GetStaffName(.First), Fonts.Meiryo12,
                                           New RectangleF(dwx + 50, dwy + 2, 100, 20), Color.White,
                                           StringAlignment.Near, StringAlignment.Center, False)
 
                             dh.DrawImage(Images.GetBitmap("coin"),
                                       New Rectangle(dwx + 50, dwy + 30, 20, 20),
                                       New Rectangle(0, 0, 30, 30), GraphicsUnit.Pixel)
-                            GraphicsHelper.wx(dh, Facilities.dqq(.First, True), Fonts.Meiryo12,
+                            GraphicsHelper.wx(dh, Facilities.CalculateStaffOutput(.First, True), Fonts.Meiryo12,
                                           New RectangleF(dwx + 70, dwy + 30 + 2, 80, 20), Color.White,
                                           StringAlignment.Near, StringAlignment.Center, False)
                             '能力
@@ -168,7 +168,7 @@ Public Class StaffPanel
                                               New RectangleF(dwx + 30 + ((i3 Mod 3) * ieny), dwy + 50 + 5 + ((i3 \ 3) * 30), ieny - 30, 20), Color.White,
                                               StringAlignment.Near, StringAlignment.Center, False)
                             Next
-                            GraphicsHelper.wx(dh, Facilities.dqo(.First), Fonts.Meiryo12,
+                            GraphicsHelper.wx(dh, Facilities.GetLeaderTitle(.First), Fonts.Meiryo12,
                                           New RectangleF(dwx + 10, dwy + 50 + 60, 120, 20), Color.White,
                                           StringAlignment.Near, StringAlignment.Center, False)
 
@@ -198,7 +198,7 @@ Public Class StaffPanel
                     For i = Guilds.DutyTypeMin() To Guilds.DutyTypeMax()
 
                         Dim aty As DutyType = i
-                        Dim twk As String = Facilities.dqp(i)
+                        Dim twk As String = Facilities.SumStaffSkill(i)
 
                         GraphicsHelper.wx(dh, Guilds.DutyTypeText(i), Fonts.Meiryo12,
                                    New RectangleF(x1 + 10, y2 + i * 20 + 10, 80, 20), Color.White,
@@ -209,19 +209,19 @@ Public Class StaffPanel
                                    StringAlignment.Far, StringAlignment.Center, False)
 
                         Select Case aty
-                            Case DutyType.戦力 : GraphicsHelper.wx(dh, Facilities.dqe(InnPart.易リーダー, ServiceTier.給料), Fonts.Meiryo12,
+                            Case DutyType.戦力 : GraphicsHelper.wx(dh, Facilities.CalculateSecurityLevel(InnPart.易リーダー, ServiceTier.給料), Fonts.Meiryo12,
                                    New RectangleF(x1 + 160, y2 + i * 20 + 10, 100, 20), Color.White,
                                    StringAlignment.Far, StringAlignment.Center, False)
-                            Case DutyType.生産 : GraphicsHelper.wx(dh, Facilities.dnx(), Fonts.Meiryo12,
+                            Case DutyType.生産 : GraphicsHelper.wx(dh, Facilities.SumRoomCost(), Fonts.Meiryo12,
                                    New RectangleF(x1 + 160, y2 + i * 20 + 10, 100, 20), Color.White,
                                    StringAlignment.Far, StringAlignment.Center, False)
-                            Case DutyType.訓練 : GraphicsHelper.wx(dh, Facilities.dlg(), Fonts.Meiryo12,
+                            Case DutyType.訓練 : GraphicsHelper.wx(dh, Facilities.FindPeakDayDemand(), Fonts.Meiryo12,
                                    New RectangleF(x1 + 160, y2 + i * 20 + 10, 100, 20), Color.White,
                                    StringAlignment.Far, StringAlignment.Center, False)
-                            Case DutyType.雑務 : GraphicsHelper.wx(dh, Facilities.dls() * 2, Fonts.Meiryo12,
+                            Case DutyType.雑務 : GraphicsHelper.wx(dh, Facilities.GetMinZoneCost() * 2, Fonts.Meiryo12,
                                    New RectangleF(x1 + 160, y2 + i * 20 + 10, 100, 20), Color.White,
                                    StringAlignment.Far, StringAlignment.Center, False)
-                            Case DutyType.給料 : GraphicsHelper.wx(dh, Facilities.dlr(), Fonts.Meiryo12,
+                            Case DutyType.給料 : GraphicsHelper.wx(dh, Facilities.GetMaxZoneValue(), Fonts.Meiryo12,
                                    New RectangleF(x1 + 160, y2 + i * 20 + 10, 100, 20), Color.White,
                                    StringAlignment.Far, StringAlignment.Center, False)
                             Case Else : GraphicsHelper.wx(dh, "高いほど効果的", Fonts.Meiryo12,
@@ -235,7 +235,7 @@ Public Class StaffPanel
                     GraphicsHelper.wx(dh, "給料 ", Fonts.Meiryo12,
                                                   New RectangleF(x1 + 10, y2 + 100 + 10, 250, 20), Color.White,
                                                   StringAlignment.Near, StringAlignment.Center, False)
-                    GraphicsHelper.wx(dh, Facilities.dle(), Fonts.Meiryo12,
+                    GraphicsHelper.wx(dh, Facilities.CalculateStaffIncome(), Fonts.Meiryo12,
                                                   New RectangleF(x1 + 80, y2 + 100 + 10, 80, 20), Color.White,
                                                   StringAlignment.Far, StringAlignment.Center, False)
 
@@ -253,22 +253,22 @@ Public Class StaffPanel
 
                         With item
                             '項目枠
-                            GraphicsHelper.wl(dh, New Point(dwx, dwy), New Size(CellWidth, CellHeight), Color.Black, 50)
+                            GraphicsHelper.FillTranslucent(dh, New Point(dwx, dwy), New Size(CellWidth, CellHeight), Color.Black, 50)
                             '顔画像と名前枠
-                            GraphicsHelper.wl(dh, New Point(dwx, dwy), New Size(50, 50), Color.White, 50)
+                            GraphicsHelper.FillTranslucent(dh, New Point(dwx, dwy), New Size(50, 50), Color.White, 50)
 
                             dh.DrawImage(Images.GetBitmap("st" & .First.ToString("00")),
                                      New Rectangle(dwx, dwy, 50, 50),
                                      New Rectangle(0, 0, 150, 150), GraphicsUnit.Pixel)
 
-                            GraphicsHelper.wx(dh, Facilities.dqr(.First), Fonts.Meiryo12,
+                            GraphicsHelper.wx(dh, Facilities.GetStaffName(.First), Fonts.Meiryo12,
                                           New RectangleF(dwx + 50, dwy + 2, 100, 20), Color.White,
                                           StringAlignment.Near, StringAlignment.Center, False)
 
                             dh.DrawImage(Images.GetBitmap("coin"),
                                       New Rectangle(dwx + 50, dwy + 30, 20, 20),
                                       New Rectangle(0, 0, 30, 30), GraphicsUnit.Pixel)
-                            GraphicsHelper.wx(dh, Facilities.dqq(.First, True), Fonts.Meiryo12,
+                            GraphicsHelper.wx(dh, Facilities.CalculateStaffOutput(.First, True), Fonts.Meiryo12,
                                           New RectangleF(dwx + 70, dwy + 30 + 2, 80, 20), Color.White,
                                           StringAlignment.Near, StringAlignment.Center, False)
                             '能力
@@ -288,7 +288,7 @@ Public Class StaffPanel
                     Next
             End Select
 
-            GraphicsHelper.ww(dh, gtmsg, Fonts.Meiryo18Bold, 1, gx, gy, gap, 50,
+            GraphicsHelper.DrawOutlinedText(dh, gtmsg, Fonts.Meiryo18Bold, 1, gx, gy, gap, 50,
                           Color.White, Color.Gold,
                           StringAlignment.Center, StringAlignment.Center)
 
@@ -321,10 +321,10 @@ Public Class StaffPanel
         If IsNothing(_items) = False Then _items.Clear()
         Select Case _action
             Case ActionType.仲間指導
-                _items = Facilities.dqk() '指導出来る項目
+                _items = Facilities.ListStaffToReset() '指導出来る項目
                 RedrawScreen()
             Case ActionType.仲間雇用
-                _items = Facilities.dqf() '雇入れ出来る項目
+                _items = Facilities.ListAvailableStaff() '雇入れ出来る項目
                 RedrawScreen()
         End Select
 
@@ -338,7 +338,7 @@ Public Class StaffPanel
                 .ItemHeight = 130
                 'リーダーに以前指定された人物を選択しなおす
                 For i = 0 To _leaders.Count - 1
-                    _leaders(i) = Facilities.dqm(i)
+                    _leaders(i) = Facilities.GetStaffRoleLevel(i)
                 Next
                 RedrawScreen()
                 For i2 = 0 To _leaders.Count - 1
@@ -486,7 +486,7 @@ Public Class StaffPanel
 
         'リーダーに任命、選択した人を任命する
         _selected = i
-        _items = Facilities.dqk()
+        _items = Facilities.ListStaffToReset()
         Dim noneItem As ExtendedInventory
         'リーダー解任の為デフォルトの項目追加
         If _leaders(i) > 0 Then
@@ -512,17 +512,17 @@ Public Class StaffPanel
     Private Sub Menu_ItemDraw(ByRef gr As Graphics, index As Integer, itemId As Integer, selected As Boolean, x As Integer, y As Integer, width As Integer, height As Integer) Handles MyBase.ItemDraw
         Select Case _action
             Case ActionType.リーダー任命
-                GraphicsHelper.wl(gr, New Point(x, y), New Size(width, height), Color.Black, 50)
+                GraphicsHelper.FillTranslucent(gr, New Point(x, y), New Size(width, height), Color.Black, 50)
 
                 'リーダー顔グラ表示枠
-                GraphicsHelper.wl(gr, New Point(x, y), New Size(50, 50), Color.White, 50)
+                GraphicsHelper.FillTranslucent(gr, New Point(x, y), New Size(50, 50), Color.White, 50)
 
                 If itemId > 0 Then
                     gr.DrawImage(Images.GetBitmap("st" & itemId.ToString("00")),
                                      New Rectangle(x, y, 50, 50),
                                      New Rectangle(0, 0, 150, 150), GraphicsUnit.Pixel)
 
-                    GraphicsHelper.wx(gr, Facilities.dqr(itemId), Fonts.Meiryo12,
+                    GraphicsHelper.wx(gr, Facilities.GetStaffName(itemId), Fonts.Meiryo12,
                                     New RectangleF(x + 50, y + 2, 100, 20),
                                     Color.White,
                                     StringAlignment.Near,
@@ -531,7 +531,7 @@ Public Class StaffPanel
                     gr.DrawImage(Images.GetBitmap("coin"),
                                     New Rectangle(x + 50, y + 30, 20, 20),
                                     New Rectangle(0, 0, 30, 30), GraphicsUnit.Pixel)
-                    Dim igw As Integer = Facilities.dqq(itemId, True)
+                    Dim igw As Integer = Facilities.CalculateStaffOutput(itemId, True)
                     Dim lmsg As String = ""
                     For i4 = Guilds.DutyTypeMin() To Guilds.DutyTypeMax()
                         If _leaders(i4) = itemId Then
@@ -548,7 +548,7 @@ Public Class StaffPanel
                                     StringAlignment.Near,
                                     StringAlignment.Center, False)
 
-                    Dim df As ExtendedInventory = Facilities.djy(itemId, True)
+                    Dim df As ExtendedInventory = Facilities.FindStaff(itemId, True)
 
                     Dim ieny As Integer = 70
                     For i3 = 0 To 4
@@ -694,10 +694,10 @@ Public Class StaffPanel
         Dim bljudge As Boolean = True
         Select Case _action
             Case ActionType.リーダー任命
-                Dim im2 As Integer = Finance.dha(_action, Facilities.dqs(), 0, 0, 0)
+                Dim im2 As Integer = Finance.ComputeActionCost(_action, Facilities.CountAssignedStaff(), 0, 0, 0)
                 Dim newlead As Boolean = False
                 For i = Guilds.DutyTypeMin() To Guilds.DutyTypeMax()
-                    If Facilities.dqm(i) <> _leaders(i) Then
+                    If Facilities.GetStaffRoleLevel(i) <> _leaders(i) Then
                         newlead = True
                         Exit For
                     End If
@@ -714,12 +714,12 @@ Public Class StaffPanel
                     End If
                 End If
             Case ActionType.仲間雇用
-                Dim im2 As Integer = Finance.dha(_action, Facilities.dqs(), 0, 0, 0)
+                Dim im2 As Integer = Finance.ComputeActionCost(_action, Facilities.CountAssignedStaff(), 0, 0, 0)
                 cfmsg = "雇用する人物を選択してください"
                 ccmsg = "消費マナ" & im2
 
                 Dim biemp As Boolean = False '空き枠がある？
-                If Facilities.dqs() < Facilities.dqt() Then
+                If Facilities.CountAssignedStaff() < Facilities.GetMaxFoodSlots() Then
                     biemp = True
                 End If
                 If Finance.gcu >= im2 AndAlso biemp Then
@@ -729,7 +729,7 @@ Public Class StaffPanel
                 End If
 
                 If biemp = False Then
-                    If Facilities.dmk(BuildingWing.宿_従業員寮) = False Then
+                    If Facilities.HasRoomKind(BuildingWing.宿_従業員寮) = False Then
                         cbmsg = "裏庭に従業員寮を設置してください"
                     Else
                         cbmsg = "従業員寮に入れないので、強化してください"
@@ -744,7 +744,7 @@ Public Class StaffPanel
                         ts += item(_selected)
                     End If
                 Next
-                Dim im2 As Integer = Finance.dha(_action, tk, ts, 0, 0)
+                Dim im2 As Integer = Finance.ComputeActionCost(_action, tk, ts, 0, 0)
 
                 cfmsg = tk & "人に指導、合計" & Guilds.DutyTypeText(_selected) & "能力 " & ts
 
@@ -772,22 +772,22 @@ Public Class StaffPanel
     Private Sub StaffPanel_ExecuteRequested() Handles MyBase.ExecuteRequested
         Select Case _action
             Case ActionType.リーダー任命
-                Rooms.qa("other")
+                Rooms.PlayByName("other")
                 '選択したものをリーダーにする
                 For i = 0 To _leaders.Count - 1
                     Facilities(i) = _leaders(i)
                 Next
-                Finance.ddk(Finance.dha(_action, Facilities.dqs(), 0, 0, 0))
+                Finance.UseEnergy(Finance.ComputeActionCost(_action, Facilities.CountAssignedStaff(), 0, 0, 0))
             Case ActionType.仲間雇用
-                Rooms.qa("other")
-                Facilities.dqi(_selected)
+                Rooms.PlayByName("other")
+                Facilities.AssignStaff(_selected)
             Case ActionType.仲間指導
-                Rooms.qa("指導")
+                Rooms.PlayByName("指導")
 
-                _trainingResult = Facilities.dqu(_selected, _selectedCount, _trainingGain)
+                _trainingResult = Facilities.ApplyStaffTraining(_selected, _selectedCount, _trainingGain)
                 Dim pl As New PaintCallback(AddressOf DrawTrainingResult)
 
-                Dialog.cys("", False, pl)
+                Dialog.ShowDialog("", False, pl)
         End Select
         HideAndConfirm()
     End Sub

@@ -131,8 +131,8 @@ Public Class SubMenuPanel : Inherits ScreenPanel
                     g.DrawImage(bmp, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
                     bmp.Dispose()
 
-                    If _titleKey <> "" Then GraphicsHelper.xa(g, SceneRenderer.Images.mv(_titleKey), 0, 0, .Width, .Height, _itemTextPadding, _itemTextPadding)
-                    GraphicsHelper.ww(g, Message, Fonts.Meiryo16, 1, 0, 0, .Width, .Height, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+                    If _titleKey <> "" Then GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(_titleKey), 0, 0, .Width, .Height, _itemTextPadding, _itemTextPadding)
+                    GraphicsHelper.DrawOutlinedText(g, Message, Fonts.Meiryo16, 1, 0, 0, .Width, .Height, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
                 End Using
                 ' Drawing into Image does not repaint the control by itself.
                 .Refresh()

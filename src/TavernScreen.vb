@@ -94,7 +94,7 @@ Public Class TavernScreen 'メインフォーム
 
             Using gr As Graphics = Graphics.FromImage(arSystem(f).Image)
                 gr.DrawImage(Disp.Image, 0, 0, New Rectangle(arSystem(f).Left, arSystem(f).Top, 50, 50), GraphicsUnit.Pixel)
-                gr.DrawImage(SceneRenderer.Images.mv("view" & (f + 1)), 0, 0, New Rectangle(0, 0, 50, 50), GraphicsUnit.Pixel)
+                gr.DrawImage(SceneRenderer.Images.GetBitmap("view" & (f + 1)), 0, 0, New Rectangle(0, 0, 50, 50), GraphicsUnit.Pixel)
             End Using
             arSystem(f).Refresh()
 
@@ -109,7 +109,7 @@ Public Class TavernScreen 'メインフォーム
 
     Private Sub mainScene(scene As Integer) 'シーン(字幕ウィンドウのみ)
         flaginput = True
-        SceneRenderer.Finance.dgj(scene)
+        SceneRenderer.Finance.AddMilestone(scene)
         Call fScene.ShowScene(scene)
         flaginput = False
     End Sub
@@ -123,8 +123,8 @@ Public Class TavernScreen 'メインフォーム
             Dim img As PictureBox = arEvent(f)
             Using gr As Graphics = Graphics.FromImage(img.Image)
                 gr.DrawImage(Disp.Image, 0, 0, New Rectangle(img.Left, img.Top, 200, 50), GraphicsUnit.Pixel)
-                gr.DrawImage(SceneRenderer.Images.mv("MainMenu1"), 0, 0, New Rectangle(0, 0, 200, 50), GraphicsUnit.Pixel)
-                Call GraphicsHelper.ww(gr, sm(f), Fonts.Meiryo20Bold, 2, 2, 0, img.Width - 20, img.Height, Color.Gold, Color.Black, StringAlignment.Center, StringAlignment.Center)
+                gr.DrawImage(SceneRenderer.Images.GetBitmap("MainMenu1"), 0, 0, New Rectangle(0, 0, 200, 50), GraphicsUnit.Pixel)
+                Call GraphicsHelper.DrawOutlinedText(gr, sm(f), Fonts.Meiryo20Bold, 2, 2, 0, img.Width - 20, img.Height, Color.Gold, Color.Black, StringAlignment.Center, StringAlignment.Center)
             End Using
             img.Refresh()
             img = Nothing
@@ -133,7 +133,7 @@ Public Class TavernScreen 'メインフォーム
 
     Private Sub gauge()
         SceneRenderer.Facilities.dlb()
-        SceneRenderer.Progress.dsg()
+        SceneRenderer.Progress.InitializeFactions()
         Call SceneRenderer.Finance.dgs()
     End Sub
 #End Region
@@ -158,7 +158,7 @@ Public Class TavernScreen 'メインフォーム
         If smv.ShowDialog("", True, Nothing) = DialogResult.OK Then
             Call mainScene(1)
         Else
-            Call SceneRenderer.Finance.dgj(1)
+            Call SceneRenderer.Finance.AddMilestone(1)
         End If
         Disp.Enabled = True
 
@@ -316,8 +316,8 @@ Public Class TavernScreen 'メインフォーム
             End If
             Dim NextScene As Boolean = False
             If smv.ShowDialog(msg, True, Nothing) = DialogResult.OK Then
-                SceneRenderer.Rooms.qa("rest")
-                SceneRenderer.Finance.dhf()
+                SceneRenderer.Rooms.PlayByName("rest")
+                SceneRenderer.Finance.RestoreEnergy()
                 NextScene = True
             End If
             Call enableEx()
@@ -369,7 +369,7 @@ Public Class TavernScreen 'メインフォーム
                 o.Enabled = False
             End If
         Next
-        SceneRenderer.Finance.dhc(CType(t, TextCatalog.MenuCategory), contmoon)
+        SceneRenderer.Finance.BuildActions(CType(t, TextCatalog.MenuCategory), contmoon)
         If contmoon.Count > 0 Then
             slt = CType(t, TextCatalog.MenuCategory)
             Dim msg(contmoon.Count - 1) As Integer
@@ -398,7 +398,7 @@ Public Class TavernScreen 'メインフォーム
         Dim s As ListItem = contmoon.Item(id)
         Dim mustmove As Boolean = False   '再表示どうか
         Dim nextscene As Boolean = False  'シーンが変わるかどうか
-        Dim skbak As String = SceneRenderer.Finance.dhb(CType(s.uo(0), TextCatalog.ActionType))
+        Dim skbak As String = SceneRenderer.Finance.GetBlockReason(CType(s.uo(0), TextCatalog.ActionType))
         If skbak <> "" Then
             smv.ShowDialog(skbak, False, Nothing)
             enableEx()
@@ -411,10 +411,10 @@ Public Class TavernScreen 'メインフォーム
                         Call fRebuild.ShowFloor(CInt(s.uo(0)) - 100)
                     Case 1
                         Dim err As String = ""
-                        If SceneRenderer.Facilities.dnd(err) Then
+                        If SceneRenderer.Facilities.CanBuildFloor(err) Then
                             If smv.ShowDialog(err, True, Nothing) = DialogResult.OK Then
-                                SceneRenderer.Rooms.qa("建設")
-                                SceneRenderer.Facilities.dnc()
+                                SceneRenderer.Rooms.PlayByName("建設")
+                                SceneRenderer.Facilities.BuildFloor()
                                 nextscene = True
                             End If
                         Else
@@ -445,8 +445,8 @@ Public Class TavernScreen 'メインフォーム
                             msg = msg & vbCrLf & "中毒のためマナは回復しません"
                         End If
                         If smv.ShowDialog(msg, True, Nothing) = DialogResult.OK Then
-                            SceneRenderer.Rooms.qa("rest")
-                            SceneRenderer.Finance.dhf()
+                            SceneRenderer.Rooms.PlayByName("rest")
+                            SceneRenderer.Finance.RestoreEnergy()
                             nextscene = True
                         End If
                     Case 30
@@ -459,9 +459,9 @@ Public Class TavernScreen 'メインフォーム
                         Call fItem.ShowMode(act)
                     Case 2
                         Dim err As String = ""
-                        If SceneRenderer.Facilities.dmp(err) Then
+                        If SceneRenderer.Facilities.CanExpandGarden(err) Then
                             If smv.ShowDialog(err, True, Nothing) = DialogResult.OK Then
-                                SceneRenderer.Rooms.qa("お金")
+                                SceneRenderer.Rooms.PlayByName("お金")
                                 SceneRenderer.Facilities.dmh()
                                 nextscene = True
                             End If
@@ -505,8 +505,8 @@ Public Class TavernScreen 'メインフォーム
 
         Dim s As ListItem = contmoon.Item(id)
 
-        g.DrawImage(SceneRenderer.Images.mv("MainMenu"), left, top, New Rectangle(0, 0, 200, 50), GraphicsUnit.Pixel)
-        Call GraphicsHelper.ww(g, s.uo(1), Fonts.Meiryo16Bold, 2, left, top + 0, width - 20, height, Color.Blue, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+        g.DrawImage(SceneRenderer.Images.GetBitmap("MainMenu"), left, top, New Rectangle(0, 0, 200, 50), GraphicsUnit.Pixel)
+        Call GraphicsHelper.DrawOutlinedText(g, s.uo(1), Fonts.Meiryo16Bold, 2, left, top + 0, width - 20, height, Color.Blue, Color.Gold, StringAlignment.Center, StringAlignment.Center)
     End Sub
 
     Private Sub Disp_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Disp.MouseClick
@@ -651,7 +651,7 @@ Public Class TavernScreen 'メインフォーム
 
     Private Sub updateMes() Handles fResult.CancelRequested
         If SceneRenderer.Finance.gct < SceneRenderer.Cities.dvw() Then
-            Dim c As Collection = SceneRenderer.Finance.dgl()
+            Dim c As Collection = SceneRenderer.Finance.GetAvailableHires()
             If c.Count > 0 Then
                 For Each a As Integer In c
                     Call mainScene(a)

@@ -39,10 +39,10 @@ Partial Public Class ThumbnailPanel
     Private Sub OnPictureBoxMouseClick(sender As Object, e As MouseEventArgs)
         Dim tier As Integer = CInt(DirectCast(sender, PictureBox).Tag)
         Dim tx = ""
-        If SceneRenderer.ImageResolver.dqd(_currentPart, CType(tier, TextCatalog.ServiceTier), tx) Then
+        If SceneRenderer.ImageResolver.CanUpgradeZone(_currentPart, CType(tier, TextCatalog.ServiceTier), tx) Then
             ' tx is CanUpgradeZone's question: on yes the tier is raised and paid, and the turn ends.
             If ShowDialog(tx, True, Nothing) = DialogResult.OK Then
-                SceneRenderer.Rooms.qa("建設")
+                SceneRenderer.Rooms.PlayByName("建設")
                 SceneRenderer.Facilities.UpgradeZone(_currentPart, CType(tier, TextCatalog.ServiceTier))
                 HideAndConfirm()
             End If
@@ -72,7 +72,7 @@ Partial Public Class ThumbnailPanel
 
         Using g As Graphics = RenderBackground(True, 0)
             SceneRenderer.DrawIconSized(g, "calcmsg", titleLeft, titleTop, titleWidth, 50)
-            GraphicsHelper.ww(g, SceneRenderer.Guilds.InnPartText(_currentPart) & "の改装", Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(g, SceneRenderer.Guilds.InnPartText(_currentPart) & "の改装", Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
             For index = 0 To _pictureBoxes.Count - 1
                 Dim tier As TextCatalog.ServiceTier = CType(index + 1, TextCatalog.ServiceTier)
@@ -93,8 +93,8 @@ Partial Public Class ThumbnailPanel
                     costText = "これ以上強化できません"
                 End If
 
-                GraphicsHelper.xa(g, SceneRenderer.Images.mv(""), RowLeft, top, RowWidth, 80, 20, 20)
-                GraphicsHelper.ww(g, SceneRenderer.Guilds.ServiceTierText(tier) & "　" & level, Fonts.Meiryo16, 1, RowLeft + 20, top + 5, RowWidth - 40, 35, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
+                GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(""), RowLeft, top, RowWidth, 80, 20, 20)
+                GraphicsHelper.DrawOutlinedText(g, SceneRenderer.Guilds.ServiceTierText(tier) & "　" & level, Fonts.Meiryo16, 1, RowLeft + 20, top + 5, RowWidth - 40, 35, Color.White, Color.Gold, StringAlignment.Near, StringAlignment.Center)
                 GraphicsHelper.wx(g, costText, Fonts.Meiryo12, New RectangleF(RowLeft + 20, top + 45, RowWidth - 40, 20), costColor, StringAlignment.Near, StringAlignment.Center, False)
             Next
 
@@ -111,7 +111,7 @@ Partial Public Class ThumbnailPanel
                 Using g As Graphics = Graphics.FromImage(.Image)
                     g.DrawImage(Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
                     SceneRenderer.DrawIconSized(g, buttonName, 0, 0, 120, 50)
-                    GraphicsHelper.ww(g, "強化する", Fonts.Meiryo16Bold, 1, 0, 0, .Width, .Height, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
+                    GraphicsHelper.DrawOutlinedText(g, "強化する", Fonts.Meiryo16Bold, 1, 0, 0, .Width, .Height, Color.Black, Color.Pink, StringAlignment.Center, StringAlignment.Center)
                 End Using
                 .Refresh()
                 .Visible = True

@@ -2477,110 +2477,17 @@ Public Class Town
 
     ' Names the callers use: the short names follow declaration order (Get and Set of Fame and
     ' Population count as methods, New does not), so FindLot = dro ... RemoveResearch = dut.
-    Public Function drp(ByVal id As Integer, Optional ByVal strict As Boolean = True) As SkillSet
-        Return FindGuild(id, strict)
-    End Function
-    Public Sub drw(ByVal amount As Integer)
-        AddFame(amount)
-    End Sub
-    Public Sub dsa(ByVal amount As Integer)
-        AddPopulation(amount)
-    End Sub
     Public Function dse() As String
         Return Serialize()
     End Function
     Public Sub dsf(ByVal data As String)
         Deserialize(data)
     End Sub
-    Public Sub dsg()
-        InitializeFactions()
-    End Sub
-    Public Sub dsj(ByVal reports As Collection)
-        ApplyShopTurn(reports)
-    End Sub
-    Public Sub dsk(ByVal reports As Collection)
-        ApplyGuildTurn(reports)
-    End Sub
     Public Function dsm(ByVal kind As TextCatalog.TownStat, Optional ByVal flag As Boolean = False) As Integer
         Return CountFacilitiesOfKind(kind, flag)
     End Function
-    Public Function dsp(ByVal kind As TextCatalog.WorkerKind) As Integer
-        Return GetFactionMembers(kind)
-    End Function
-    Public Function dsq() As Integer
-        Return TotalMembers()
-    End Function
-    Public Function dsr(ByVal kind As TextCatalog.WorkerKind) As Integer
-        Return GetFactionInfluence(kind)
-    End Function
-    Public Function dst(ByVal kind As TextCatalog.WorkerKind) As Integer
-        Return GetFactionMaxInfluence(kind)
-    End Function
-    Public Sub dsw(ByVal kind As TextCatalog.WorkerKind, ByVal amount As Integer)
-        IncreaseFactionReserve(kind, amount)
-    End Sub
-    Public Function dsx() As ArrayList
-        Return GetAllFactions()
-    End Function
-    Public Function dsy() As Integer
-        Return CalculateMeetingGold()
-    End Function
-    Public Function dsz() As String
-        Return RunMeeting()
-    End Function
-    Public Sub dtb(ByVal id As Integer)
-        AddLandmark(id)
-    End Sub
-    Public Function dtc(ByVal id As Integer) As Boolean
-        Return HasLandmark(id)
-    End Function
-    Public Sub dte(ByVal id As Integer)
-        AddFacility(id)
-    End Sub
-    Public Function dtf(ByVal id As Integer) As Boolean
-        Return HasFacility(id)
-    End Function
-    Public Function dtj() As ArrayList
-        Return GetVacantLotsList()
-    End Function
-    Public Function dtk() As ArrayList
-        Return GetUnassignedLots()
-    End Function
-    Public Sub dtl(ByVal id As Integer)
-        MoveLot(id)
-    End Sub
-    Public Sub dtm(ByVal id As Integer)
-        DemolishLot(id)
-    End Sub
-    Public Function dtn(ByVal lot As ExtendedStatSet, Optional ByVal halve As Boolean = False) As Integer
-        Return CalculateLotCost(lot, halve)
-    End Function
-    Public Function dto(ByVal lot As ExtendedStatSet) As String
-        Return FormatLotAddress(lot)
-    End Function
-    Public Function dtw(ByVal required As Integer) As Boolean
-        Return HasEnoughGuilds(required)
-    End Function
-    Public Function dtx(ByVal level As Integer) As Boolean
-        Return HasGuildAtLevel(level)
-    End Function
-    Public Function dub() As ArrayList
-        Return GetShopEntries()
-    End Function
-    Public Function dud(ByVal level As Integer) As Integer
-        Return GetRentForLevel(level)
-    End Function
     Public Function due() As Integer
         Return CountOccupiedLots()
-    End Function
-    Public Function dui(ByVal effect As TextCatalog.TownEffect) As Integer
-        Return SumFacilityBonus(effect)
-    End Function
-    Public Sub duk(ByVal id As Integer)
-        AddResearch(id)
-    End Sub
-    Public Function dul(ByVal id As Integer) As Boolean
-        Return IsResearchUnlocked(id)
     End Function
     Public Function dum(ByVal id As Integer) As Boolean
         Return IsResearchCompleted(id)

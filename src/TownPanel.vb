@@ -133,7 +133,7 @@ Partial Public Class TownPanel
         Using g As Graphics = Graphics.FromImage(Me._messageBox.Image)
             g.DrawImage(Me.Image, 0, 0, New Rectangle(MessageLeft, MessageTop, MessageWidth, MessageHeight), GraphicsUnit.Pixel)
 
-            GraphicsHelper.xa(g, SceneRenderer.Images.mv(""), 0, 0, MessageWidth, MessageHeight, Margin, Margin)
+            GraphicsHelper.xa(g, SceneRenderer.Images.GetBitmap(""), 0, 0, MessageWidth, MessageHeight, Margin, Margin)
 
             For i As Integer = 0 To lines.Count - 1
                 If lines(i) <> "" Then
@@ -201,7 +201,7 @@ Partial Public Class TownPanel
                 '  部屋
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Facilities.dno()
+                Me._items = SceneRenderer.Facilities.GetFacilityList()
 
                 myInfomation.Rows = 3
                 myInfomation.Columns = 4
@@ -214,7 +214,7 @@ Partial Public Class TownPanel
                 '  料理
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Facilities.dol()
+                Me._items = SceneRenderer.Facilities.ListRecipes()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 5
@@ -227,7 +227,7 @@ Partial Public Class TownPanel
                 '  宿泊客
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Facilities.dlu()
+                Me._items = SceneRenderer.Facilities.GetRangeOptions()
 
                 myInfomation.Rows = 5
                 myInfomation.Columns = 2
@@ -240,7 +240,7 @@ Partial Public Class TownPanel
                 '  アイテム
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Facilities.dox()
+                Me._items = SceneRenderer.Facilities.ListAllItemDefs()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 5
@@ -253,7 +253,7 @@ Partial Public Class TownPanel
                 '  錬金
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Facilities.dpg()
+                Me._items = SceneRenderer.Facilities.ListCraftableItems()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 5
@@ -266,7 +266,7 @@ Partial Public Class TownPanel
                 '  店
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Progress.dub()
+                Me._items = SceneRenderer.Progress.GetShopEntries()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 4
@@ -279,7 +279,7 @@ Partial Public Class TownPanel
                 '  都市
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Finance.dht()
+                Me._items = SceneRenderer.Finance.GetItemList()
 
                 myInfomation.Rows = 6
                 myInfomation.Columns = 5
@@ -292,7 +292,7 @@ Partial Public Class TownPanel
                 '  エリア
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Finance.diq()
+                Me._items = SceneRenderer.Finance.GetCommodityList()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 4
@@ -305,7 +305,7 @@ Partial Public Class TownPanel
                 '  提案
                 '  ------------------------------------------------------------
 
-                Me._items = SceneRenderer.Finance.dhz()
+                Me._items = SceneRenderer.Finance.GetActiveQuestList()
 
                 myInfomation.Rows = 4
                 myInfomation.Columns = 5
@@ -365,9 +365,9 @@ Partial Public Class TownPanel
                                         SceneRenderer.Guilds.RatingText(SceneRenderer.Finance.gcx),
                                         SceneRenderer.Guilds.RatingText(SceneRenderer.Finance.gdg),
                                         CStr(SceneRenderer.Finance.gcy * 3),
-                                        SceneRenderer.Guilds.InnReputationText(SceneRenderer.Facilities.dlz()),
+                                        SceneRenderer.Guilds.InnReputationText(SceneRenderer.Facilities.GetHotelRank()),
                                         SceneRenderer.Facilities.gdp,
-                                        SceneRenderer.Facilities.dmc(SceneRenderer.Facilities.gds) & "(" & SceneRenderer.Facilities.gds - 1000 & ")",
+                                        SceneRenderer.Facilities.GetPriceTierName(SceneRenderer.Facilities.gds) & "(" & SceneRenderer.Facilities.gds - 1000 & ")",
                                         SceneRenderer.Facilities.gdn}
 
                     For j = 0 To myStrList1.Count - 1
@@ -375,7 +375,7 @@ Partial Public Class TownPanel
                         GraphicsHelper.wx(canvas, myStrList2(j), Fonts.Meiryo12, New RectangleF(x + 5, y + 5 + j * rowHeight, labelWidth, rowHeight), Color.White, StringAlignment.Far, StringAlignment.Center, False)
                     Next
 
-                    Dim myLineList As SlotRecord = SceneRenderer.Finance.dgo(TextCatalog.RecordPeriod.frs, 0)
+                    Dim myLineList As SlotRecord = SceneRenderer.Finance.FindZoneByType(TextCatalog.RecordPeriod.frs, 0)
 
                     Dim myLineName As String = "一日のベスト"
 
@@ -396,7 +396,7 @@ Partial Public Class TownPanel
 
                     '  ----------------------------------------------------------
 
-                    Dim mySeasonLineList As SlotRecord = SceneRenderer.Finance.dgo(TextCatalog.RecordPeriod.frt, 0)
+                    Dim mySeasonLineList As SlotRecord = SceneRenderer.Finance.FindZoneByType(TextCatalog.RecordPeriod.frt, 0)
 
                     Dim myYearLineName As String = "季節のベスト"
 
@@ -411,7 +411,7 @@ Partial Public Class TownPanel
 
                     '  ----------------------------------------------------------
 
-                    Dim myYearLineList As SlotRecord = SceneRenderer.Finance.dgo(TextCatalog.RecordPeriod.frx, 0)
+                    Dim myYearLineList As SlotRecord = SceneRenderer.Finance.FindZoneByType(TextCatalog.RecordPeriod.frx, 0)
 
                     Dim myTotalLineName As String = "総合計"
 
@@ -476,7 +476,7 @@ Partial Public Class TownPanel
 
                         '  ----------------------------------------------------------
 
-                        Dim myLineList As SlotRecord = SceneRenderer.Finance.dgo(mySeasonType, j)
+                        Dim myLineList As SlotRecord = SceneRenderer.Finance.FindZoneByType(mySeasonType, j)
 
                         For k = SceneRenderer.Guilds.ReportItemMin() To SceneRenderer.Guilds.ReportItemMax()
                             GraphicsHelper.wx(canvas, myLineList(k), Fonts.Meiryo12, New RectangleF(x + myNameWidth + 5 + 20 * rt + mySeasonWidth * (rt - 1), myX + k * rowHeight, mySeasonWidth, rowHeight), Color.White, StringAlignment.Far, StringAlignment.Center, False)
@@ -493,9 +493,9 @@ Partial Public Class TownPanel
 
                 GraphicsHelper.wx(canvas, "No." & itemId, Fonts.Meiryo11, New RectangleF(x + 50, y + 0, width - 50, 16), Color.White, StringAlignment.Far, StringAlignment.Center, False)
 
-                If SceneRenderer.Facilities.dna(itemId) Then
+                If SceneRenderer.Facilities.IsInstalled(itemId) Then
                     Dim myRoomData = SceneRenderer.Cities.dxx(itemId)
-                    Dim myGuest = SceneRenderer.Facilities.djx(itemId, True)
+                    Dim myGuest = SceneRenderer.Facilities.FindInstallation(itemId, True)
 
                     GraphicsHelper.wx(canvas, myRoomData.Title, Fonts.Meiryo12, New RectangleF(x + 2, y + 2, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
@@ -513,7 +513,7 @@ Partial Public Class TownPanel
                         '  ------------------------------------------------------------
 
                         For j = 0 To 4
-                            canvas.DrawImage(SceneRenderer.Images.mv("不満リスト"), x + (j Mod 3) * 100, y + 95 + (j \ 3) * 20, New Rectangle(0, j * 20, 20, 20), GraphicsUnit.Pixel)
+                            canvas.DrawImage(SceneRenderer.Images.GetBitmap("不満リスト"), x + (j Mod 3) * 100, y + 95 + (j \ 3) * 20, New Rectangle(0, j * 20, 20, 20), GraphicsUnit.Pixel)
                             GraphicsHelper.wx(canvas, myGuest(j), Fonts.Meiryo12, New RectangleF(x + 20 + (j Mod 3) * 100, y + 95 + (j \ 3) * 20 + 2, 70, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                         Next
                     End If
@@ -537,7 +537,7 @@ Partial Public Class TownPanel
                         End If
 
                         GraphicsHelper.wx(canvas, SceneRenderer.Guilds.GenderText(q) & SceneRenderer.Guilds.RankTierText(j) & "客", Fonts.Meiryo11, New RectangleF(x + 20, y + rowY, 100, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
-                        GraphicsHelper.wx(canvas, SceneRenderer.Facilities.dlv(itemId, j, q) & "人", Fonts.Meiryo11, New RectangleF(x + width - 100, y + rowY, 100, 20), Color.White, StringAlignment.Far, StringAlignment.Center, False)
+                        GraphicsHelper.wx(canvas, SceneRenderer.Facilities.GetCropYield(itemId, j, q) & "人", Fonts.Meiryo11, New RectangleF(x + width - 100, y + rowY, 100, 20), Color.White, StringAlignment.Far, StringAlignment.Center, False)
                     Next
                 Next
 
@@ -546,11 +546,11 @@ Partial Public Class TownPanel
                 '  料理
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Cities.dyn(itemId)
+                Dim myData = SceneRenderer.Cities.FindScene(itemId)
 
                 GraphicsHelper.wx(canvas, "No." & myData.gjf, Fonts.Meiryo11, New RectangleF(x + 0, y + 2, width - 50, 16), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
-                If SceneRenderer.Facilities.doa(itemId) Then
+                If SceneRenderer.Facilities.IsRecipeUnlocked(itemId) Then
                     SceneRenderer.DrawIcon(canvas, "c" & itemId.ToString("000"), x + 0, y + 10, 50)
 
                     GraphicsHelper.wx(canvas, myData.gir, Fonts.Meiryo12, New RectangleF(x + 65, y + 2, 180, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
@@ -579,7 +579,7 @@ Partial Public Class TownPanel
                 '  アイテム
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Cities.dyk(itemId)
+                Dim myData = SceneRenderer.Cities.FindDialog(itemId)
 
                 GraphicsHelper.wx(canvas, "No." & myData.gkb, Fonts.Meiryo11, New RectangleF(x + 5, y + 0, width - 50, 16), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
@@ -588,7 +588,7 @@ Partial Public Class TownPanel
                 If myData2.Strength > 0 Then
                     SceneRenderer.DrawIcon(canvas, "i" & itemId.ToString("000"), x + 0, y + 10, 50)
 
-                    If SceneRenderer.Facilities.dov(itemId) Then
+                    If SceneRenderer.Facilities.IsItemReady(itemId) Then
                         GraphicsHelper.wx(canvas, myData.gjo, Fonts.Meiryo12, New RectangleF(x + 50, y + 15, width - 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     Else
                         GraphicsHelper.wx(canvas, myData.gjo, Fonts.Meiryo12, New RectangleF(x + 50, y + 15, width - 50, 20), Color.Yellow, StringAlignment.Near, StringAlignment.Center, False)
@@ -659,14 +659,14 @@ Partial Public Class TownPanel
                 '  錬金
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Cities.dyk(itemId)
+                Dim myData = SceneRenderer.Cities.FindDialog(itemId)
 
                 GraphicsHelper.wx(canvas, "No." & myData.gkb, Fonts.Meiryo11, New RectangleF(x + 50, y + 1, width - 50, 16), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                 If SceneRenderer.Facilities.dju(itemId, True).Strength > 0 Then
                     SceneRenderer.DrawIcon(canvas, "i" & itemId.ToString("000"), x + 0, y + 0, 50)
 
-                    If SceneRenderer.Facilities.dov(itemId) Then
+                    If SceneRenderer.Facilities.IsItemReady(itemId) Then
                         GraphicsHelper.wx(canvas, myData.gjo, Fonts.Meiryo12, New RectangleF(x + 50, y + 15, width - 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                     Else
                         GraphicsHelper.wx(canvas, myData.gjo, Fonts.Meiryo12, New RectangleF(x + 50, y + 15, width - 50, 20), Color.Yellow, StringAlignment.Near, StringAlignment.Center, False)
@@ -676,12 +676,12 @@ Partial Public Class TownPanel
                         SceneRenderer.DrawIcon(canvas, "star", x + 50 + (c - 1) * 15, y + 35, 15)
                     Next
 
-                    Dim myDataList = SceneRenderer.Cities.dxl()
+                    Dim myDataList = SceneRenderer.Cities.TileCollection()
                     Dim myY = 0
 
                     For Each myData2 As RecipeIngredient In myDataList
                         If myData2.gki = itemId Then
-                            GraphicsHelper.wx(canvas, SceneRenderer.Facilities.dps(myData2.gkj) & " * " & myData2.gkk & "(" & SceneRenderer.Facilities.dpd(myData2.gkj) & ")", Fonts.Meiryo12, New RectangleF(x + 10, y + 50 + myY * 20, width - 0, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                            GraphicsHelper.wx(canvas, SceneRenderer.Facilities.dps(myData2.gkj) & " * " & myData2.gkk & "(" & SceneRenderer.Facilities.GetItemStock(myData2.gkj) & ")", Fonts.Meiryo12, New RectangleF(x + 10, y + 50 + myY * 20, width - 0, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
                             myY += 1
                         End If
@@ -693,9 +693,9 @@ Partial Public Class TownPanel
                 '  店
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Progress.drp(itemId, True)
+                Dim myData = SceneRenderer.Progress.FindGuild(itemId, True)
 
-                Dim myData2 = SceneRenderer.Cities.dyi(itemId)
+                Dim myData2 = SceneRenderer.Cities.FindCharacter(itemId)
 
                 GraphicsHelper.wx(canvas, "No." & myData2.FourteenthAttribute, Fonts.Meiryo11, New RectangleF(x + 50, y + 0, width - 50, 16), Color.White, StringAlignment.Far, StringAlignment.Center, False)
 
@@ -722,7 +722,7 @@ Partial Public Class TownPanel
                     Dim myY2 As Integer = 0
 
                     Dim myStrList2() As String = {"lv", "exp", "time"}
-                    Dim myValueList2() As Integer = {myData.SecondValue, myData.ThirdValue, SceneRenderer.Progress.dud(myData.SecondValue)}
+                    Dim myValueList2() As Integer = {myData.SecondValue, myData.ThirdValue, SceneRenderer.Progress.GetRentForLevel(myData.SecondValue)}
 
                     For j = 0 To myStrList2.Count - 1
                         SceneRenderer.DrawIconRegion(canvas, myStrList2(j), (j Mod 4) * (width \ 4) + x, y + 45, 20, 30)
@@ -765,10 +765,10 @@ Partial Public Class TownPanel
                 '  都市
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Finance.deb(itemId, True)
+                Dim myData = SceneRenderer.Finance.FindFriend(itemId, True)
 
                 If myData.Quantity > 0 Then
-                    Dim myData2 = SceneRenderer.Cities.dxy(itemId)
+                    Dim myData2 = SceneRenderer.Cities.FindMonster(itemId)
 
                     GraphicsHelper.wx(canvas, myData2.Name, Fonts.Meiryo14Regular, New RectangleF(x + 0, y + 2, width, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
 
@@ -779,7 +779,7 @@ Partial Public Class TownPanel
                     SceneRenderer.DrawIconRegion(canvas, "sozai4", x + 20, y + 20, 20, 30)
                     GraphicsHelper.wx(canvas, myData.Level, Fonts.Meiryo12, New RectangleF(x + 40, y + 2 + 20, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
-                    Dim myDataList = SceneRenderer.Cities.dwz()
+                    Dim myDataList = SceneRenderer.Cities.SkillCollection()
 
                     For Each myData3 As CitySpecialty In myDataList
                         If myData3.CityId = itemId Then
@@ -793,10 +793,10 @@ Partial Public Class TownPanel
                 '  エリア
                 '  ------------------------------------------------------------
 
-                Dim myData = SceneRenderer.Finance.dec(itemId, True)
+                Dim myData = SceneRenderer.Finance.FindProject(itemId, True)
 
                 If myData.FirstCounter > 0 Then
-                    Dim myData2 = SceneRenderer.Cities.dyd(itemId)
+                    Dim myData2 = SceneRenderer.Cities.FindNpc(itemId)
 
                     GraphicsHelper.wx(canvas, myData2.gkq, Fonts.Meiryo14Regular, New RectangleF(x + 0, y + 2, width, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
                     SceneRenderer.DrawIconRegion(canvas, "sozai6", x + 0, y + 20, 20, 30)
@@ -804,17 +804,17 @@ Partial Public Class TownPanel
                     SceneRenderer.DrawIconRegion(canvas, "sozai3", x + 60, y + 20, 20, 30)
                     GraphicsHelper.wx(canvas, myData.SecondCounter, Fonts.Meiryo12, New RectangleF(x + 80, y + 2 + 20, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
-                    Dim myDataList = SceneRenderer.Cities.dxe()
+                    Dim myDataList = SceneRenderer.Cities.EventCollection()
                     Dim myX = 0
 
                     For Each myData3 As Equipment In myDataList
                         If myData3.gkm = itemId Then
-                            Dim myValue As Integer = SceneRenderer.Finance.dis(itemId, myData3.gko)
+                            Dim myValue As Integer = SceneRenderer.Finance.GetTravelValue(itemId, myData3.gko)
 
                             If myValue > 0 Then
                                 SceneRenderer.DrawIconRegion(canvas, "sozai1", x + 0, y + 40 + myX * 20, 20, 30)
 
-                                If SceneRenderer.Facilities.dov(myData3.gko) Then
+                                If SceneRenderer.Facilities.IsItemReady(myData3.gko) Then
                                     GraphicsHelper.wx(canvas, SceneRenderer.Facilities.dps(myData3.gko), Fonts.Meiryo12, New RectangleF(x + 20, y + 2 + 40 + myX * 20, width, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
                                 Else
                                     GraphicsHelper.wx(canvas, SceneRenderer.Facilities.dps(myData3.gko), Fonts.Meiryo12, New RectangleF(x + 20, y + 2 + 40 + myX * 20, width, 20), Color.Yellow, StringAlignment.Near, StringAlignment.Center, False)
@@ -836,11 +836,11 @@ Partial Public Class TownPanel
                 '  ------------------------------------------------------------
 
                 Dim myData = SceneRenderer.Finance.ded(itemId, True)
-                Dim myData2 = SceneRenderer.Cities.dyu(itemId)
+                Dim myData2 = SceneRenderer.Cities.FindChest(itemId)
 
-                GraphicsHelper.wx(canvas, SceneRenderer.Finance.dia(itemId), Fonts.Meiryo12, New RectangleF(x + 0, y + 5, width, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
+                GraphicsHelper.wx(canvas, SceneRenderer.Finance.GetQuestTitle(itemId), Fonts.Meiryo12, New RectangleF(x + 0, y + 5, width, 20), Color.White, StringAlignment.Center, StringAlignment.Center, False)
                 SceneRenderer.DrawIconRegion(canvas, "time", x + 20, y + 25, 20, 30)
-                GraphicsHelper.wx(canvas, SceneRenderer.Finance.dib(itemId), Fonts.Meiryo12, New RectangleF(x + 42, y + 26, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
+                GraphicsHelper.wx(canvas, SceneRenderer.Finance.GetQuestProgress(itemId), Fonts.Meiryo12, New RectangleF(x + 42, y + 26, 50, 20), Color.White, StringAlignment.Near, StringAlignment.Center, False)
 
         End Select
     End Sub
@@ -866,7 +866,7 @@ Partial Public Class TownPanel
 
         Using g As Graphics = RenderBackground(True, 0)
             SceneRenderer.DrawIconSized(g, "calcmsg", titleLeft, titleTop, titleWidth, 50)
-            GraphicsHelper.ww(g, SceneRenderer.Guilds.ActionTypeText(TextCatalog.ActionType.Info), Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+            GraphicsHelper.DrawOutlinedText(g, SceneRenderer.Guilds.ActionTypeText(TextCatalog.ActionType.Info), Fonts.Meiryo18Bold, 1, titleLeft, titleTop, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
             SceneRenderer.DrawStatusBar(g)
         End Using
@@ -877,8 +877,8 @@ Partial Public Class TownPanel
             With Me._pageButtons(i)
                 Using g As Graphics = Graphics.FromImage(.Image)
                     g.DrawImage(Me.Image, 0, 0, New Rectangle(.Left, .Top, .Width, .Height), GraphicsUnit.Pixel)
-                    g.DrawImage(SceneRenderer.Images.mv("button"), 0, 0, New Rectangle(0, 0, ButtonWidth, 50), GraphicsUnit.Pixel)
-                    GraphicsHelper.ww(g, Me._pageNames(i), Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
+                    g.DrawImage(SceneRenderer.Images.GetBitmap("button"), 0, 0, New Rectangle(0, 0, ButtonWidth, 50), GraphicsUnit.Pixel)
+                    GraphicsHelper.DrawOutlinedText(g, Me._pageNames(i), Fonts.Meiryo14Regular, 1, 0, 0, .Width, .Height, Color.Black, Color.Blue, StringAlignment.Center, StringAlignment.Center)
                 End Using
                 .Refresh()
                 .Visible = True

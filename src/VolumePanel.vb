@@ -19,12 +19,12 @@ Partial Public Class VolumePanel
 			SceneRenderer.DrawIconSized(g, "calcmsg", titleX, titleY, titleWidth, 50)
 
 			Dim title As String = "設定"
-			GraphicsHelper.ww(g, title, Fonts.Meiryo18Bold, 1, titleX, titleY, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
+			GraphicsHelper.DrawOutlinedText(g, title, Fonts.Meiryo18Bold, 1, titleX, titleY, titleWidth, 50, Color.White, Color.Gold, StringAlignment.Center, StringAlignment.Center)
 
 			' Caption rows sit at offsetY + 50 and offsetY + 100, matching the slider rows set up
 			' in the constructor, so both sets of offsets must change together.
-			GraphicsHelper.ww(g, "BGM", Fonts.Meiryo14Regular, 1, offsetX, offsetY + 50, 50, 25, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
-			GraphicsHelper.ww(g, "SE", Fonts.Meiryo14Regular, 1, offsetX, offsetY + 100, 50, 25, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
+			GraphicsHelper.DrawOutlinedText(g, "BGM", Fonts.Meiryo14Regular, 1, offsetX, offsetY + 50, 50, 25, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
+			GraphicsHelper.DrawOutlinedText(g, "SE", Fonts.Meiryo14Regular, 1, offsetX, offsetY + 100, 50, 25, Color.White, Color.Black, StringAlignment.Center, StringAlignment.Center)
 		End Using
 
 		RefreshButtons()
@@ -133,7 +133,7 @@ Partial Public Class VolumePanel
 		SceneRenderer.Rooms.fso = value
 	End Sub
 	Private Sub PlayTestSound() Handles cPlay.Click
-		SceneRenderer.Rooms.qa("お金")
+		SceneRenderer.Rooms.PlayByName("お金")
 	End Sub
 
 End Class

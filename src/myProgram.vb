@@ -198,26 +198,6 @@ Public Class FileHelper
     End Sub
 
     ' Names the callers use
-    Public Sub lc(ByVal xiPath As String, ByVal xiBytes As Byte())
-        WriteFileBytes(xiPath, xiBytes)
-    End Sub
-
-    Public Sub ld(ByVal xiPath As String)
-        DeleteFile(xiPath)
-    End Sub
-
-    Public Function le(ByVal xiPath As String) As Boolean
-        Return FileExists(xiPath)
-    End Function
-
-    Public Function li(ByVal xiPath As String, ByVal xiFileLength As Long) As Byte()
-        Return ReadFileBytesOfLength(xiPath, xiFileLength)
-    End Function
-
-    Public Function lj(ByVal xiPath As String) As Byte()
-        Return ReadFileBytes(xiPath)
-    End Function
-
 End Class
 
 ''' <summary>
@@ -673,14 +653,6 @@ Public Class BitmapCache
     End Sub
 
     ' Names the callers use
-    Public Function mt(ByVal xiName As String) As Boolean
-        Return ContainsKey(xiName)
-    End Function
-
-    Public Function mv(ByVal xiName As String) As Bitmap
-        Return GetBitmap(xiName)
-    End Function
-
     Public Function GetImage(ByVal xiName As String) As Bitmap
         Return GetBitmap(xiName)
     End Function

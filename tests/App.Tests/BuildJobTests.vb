@@ -10,8 +10,8 @@ Public Class BuildJobTests
     Private Shared Sub NewGame()
         If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
         TestGame.NewGame()
-        F.dgj(33)
-        F.dgj(16)
+        F.AddMilestone(33)
+        F.AddMilestone(16)
     End Sub
 
     ''' <summary>改築→1F, a click on the room at (x, y), then this design (1000 = 解体) from the designs offered.</summary>
@@ -27,7 +27,7 @@ Public Class BuildJobTests
     <Fact>
     Public Sub RebuildingARoomPaysItsPriceAndManaThenEndsTheDay()
         NewGame()
-        Dim price = SceneRenderer.Cities.dxx(1).Power, mana = F.dha(TextCatalog.ActionType.Rebuild, 1), gold = F.gcs, energy = F.gcu
+        Dim price = SceneRenderer.Cities.dxx(1).Power, mana = F.ComputeActionCost(TextCatalog.ActionType.Rebuild, 1), gold = F.gcs, energy = F.gcu
         Dim screen = Rebuild(840, 200, 1, 1)   ' room 106, empty
         Assert.Equal({gold - price, energy - mana}, Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10)))
         Assert.Equal(1, H.FindCellAt(1, 6).Stamina)
@@ -37,7 +37,7 @@ Public Class BuildJobTests
     <Fact>
     Public Sub ARebuildWithoutTheManaOrTheDiningHallCannotRun()
         NewGame()
-        F.Energy = F.dha(TextCatalog.ActionType.Rebuild, 1) - 1
+        F.Energy = F.ComputeActionCost(TextCatalog.ActionType.Rebuild, 1) - 1
         Dim screen = Rebuild(440, 290, 1000, 1000, 1)   ' room 102: 解体 or a plain room
         Assert.False(Panel("ExecuteButton", screen).Enabled)
         F.Energy = 30
@@ -51,14 +51,14 @@ Public Class BuildJobTests
     <Fact>
     Public Sub AddingAFloorAsksThenPaysAndEndsTheDayOrSaysWhyNot()
         NewGame()
-        Dim mana = F.dha(TextCatalog.ActionType.BuildFloor, 1), gold = F.gcs, energy = F.gcu, why = ""
+        Dim mana = F.ComputeActionCost(TextCatalog.ActionType.BuildFloor, 1), gold = F.gcs, energy = F.gcu, why = ""
         TestGame.Answer(DialogResult.OK)
         Assert.Equal({gold - 1 * 1 * 5000, energy - mana}, Settled(Sub() Choose(0, 1)))
-        Assert.Equal({2, 10}, {H.gdm, H.dnn(2).Count})
+        Assert.Equal({2, 10}, {H.gdm, H.GetCellsOnFloor(2).Count})
         BackToMain()
-        F.Energy = F.dha(TextCatalog.ActionType.BuildFloor, 2) - 1
+        F.Energy = F.ComputeActionCost(TextCatalog.ActionType.BuildFloor, 2) - 1
         gold = F.gcs
-        Assert.False(H.dnd(why))
+        Assert.False(H.CanBuildFloor(why))
         Assert.Contains("マナが足りません", why)
         Assert.Null(Settled(Sub() Choose(0, 1)))
         Assert.Equal({2, gold}, {H.gdm, F.gcs})
@@ -83,7 +83,7 @@ Public Class BuildJobTests
         NewGame()
         Choose(1, 8)
         Dim screen = Panel("fRenovation"), tiers = CType(TestGame.Field(screen, "_pictureBoxes"), PictureBox()), why = ""
-        Assert.False(H.dqd(TextCatalog.InnPart.Backyard, TextCatalog.ServiceTier.Lower, why))
+        Assert.False(H.CanUpgradeZone(TextCatalog.InnPart.Backyard, TextCatalog.ServiceTier.Lower, why))
         Assert.Contains("耐久が足りません", why)
         TestGame.Answer(DialogResult.OK, DialogResult.Cancel)
         Assert.Null(Settled(Sub()
@@ -100,16 +100,16 @@ Public Class BuildJobTests
     <Fact>
     Public Sub ExpandingTheBackyardAsksThenPaysAndEndsTheDayOrSaysWhyNot()
         NewGame()
-        Dim plots = H.dmj(), mana = F.dha(TextCatalog.ActionType.ExpandGarden, plots), gold = F.gcs, energy = F.gcu
+        Dim plots = H.GetGardenPlotCount(), mana = F.ComputeActionCost(TextCatalog.ActionType.ExpandGarden, plots), gold = F.gcs, energy = F.gcu
         Dim price = CInt((plots + 1) ^ 2 * 500 + SceneRenderer.GetCityLevel() ^ 2 * 1000)
         TestGame.Answer(DialogResult.OK)
         Assert.Equal({gold - price, energy - mana}, Settled(Sub() Choose(2, 2)))
-        Assert.Equal(plots + 1, H.dmj())
+        Assert.Equal(plots + 1, H.GetGardenPlotCount())
         BackToMain()
         F.Gold = 0
         TestGame.Answer(DialogResult.OK)
         Assert.Null(Settled(Sub() Choose(2, 2)))
-        Assert.Equal({plots + 1, 0}, {H.dmj(), F.gcs})
+        Assert.Equal({plots + 1, 0}, {H.GetGardenPlotCount(), F.gcs})
         AssertMainScreen()
     End Sub
 

@@ -6,11 +6,11 @@ Public Class HotelTests
         Dim hotel As Hotel = SceneRenderer.Facilities, finance As CityState = SceneRenderer.Finance
         Dim message = ""
         Dim energy = finance.Energy, gold = finance.Gold
-        Assert.True(hotel.dnd(message))
-        hotel.dnc()
+        Assert.True(hotel.CanBuildFloor(message))
+        hotel.BuildFloor()
         Assert.Equal(2, hotel.gdm)
-        Assert.Equal(10, hotel.dnn(2).Count)
-        Assert.Equal(energy - finance.dha(TextCatalog.ActionType.BuildFloor, 1), finance.Energy)
+        Assert.Equal(10, hotel.GetCellsOnFloor(2).Count)
+        Assert.Equal(energy - finance.ComputeActionCost(TextCatalog.ActionType.BuildFloor, 1), finance.Energy)
         Assert.Equal(gold - 5000, finance.Gold)
     End Sub
 
@@ -19,20 +19,20 @@ Public Class HotelTests
         TestGame.NewGame()
         Dim hotel As Hotel = SceneRenderer.Facilities, finance As CityState = SceneRenderer.Finance
         Dim message = ""
-        finance.Energy = finance.dha(TextCatalog.ActionType.BuildFloor, 1) - 1
+        finance.Energy = finance.ComputeActionCost(TextCatalog.ActionType.BuildFloor, 1) - 1
         finance.Gold = 4999
-        Assert.False(hotel.dnd(message))
+        Assert.False(hotel.CanBuildFloor(message))
         Assert.Contains("マナが足りません", message)
         Assert.Contains("お金が足りません", message)
         finance.Energy = 1000
         finance.Gold = 1000000
-        hotel.dnc()
-        Assert.True(hotel.dnd(message))
-        hotel.dnc()
+        hotel.BuildFloor()
+        Assert.True(hotel.CanBuildFloor(message))
+        hotel.BuildFloor()
         Assert.Equal(3, hotel.gdm)
-        Assert.False(hotel.dnd(message))
+        Assert.False(hotel.CanBuildFloor(message))
         finance.Rank = 2
-        Assert.True(hotel.dnd(message))
+        Assert.True(hotel.CanBuildFloor(message))
     End Sub
 
     <Fact>
@@ -51,7 +51,7 @@ Public Class HotelTests
         gold = finance.Gold
         RunDay()
         Dim guests = 0, fees = 0
-        For Each cell As PlayerProfile In hotel.dnn(1)
+        For Each cell As PlayerProfile In hotel.GetCellsOnFloor(1)
             If cell.Rank > 0 Then
                 guests += 1
                 fees += CInt(SceneRenderer.Cities.dxx(cell.Stamina).Range * 0.5)
@@ -82,12 +82,12 @@ Public Class HotelTests
 
     ''' <summary>The inn's part of the day's end, as ReportPanel.RunDailySettlement starts it.</summary>
     Private Sub RunDay()
-        SceneRenderer.Finance.dfx()
-        SceneRenderer.Facilities.dlh(New Collection)
+        SceneRenderer.Finance.ResetDailyCounts()
+        SceneRenderer.Facilities.SimulateDay(New Collection)
     End Sub
 
     Private Function Today(ByVal item As TextCatalog.ReportItem) As Integer
-        Return SceneRenderer.Finance.dgo(TextCatalog.RecordPeriod.記録集計, 0)(item)
+        Return SceneRenderer.Finance.FindZoneByType(TextCatalog.RecordPeriod.記録集計, 0)(item)
     End Function
 
 End Class

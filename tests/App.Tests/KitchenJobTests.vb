@@ -22,7 +22,7 @@ Public Class KitchenJobTests
         If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
         TestGame.NewGame()
         For Each scene In {16, 142, 144}
-            F.dgj(scene)
+            F.AddMilestone(scene)
         Next
         For i = 1 To plots
             F.Gold += 100000
@@ -43,7 +43,7 @@ Public Class KitchenJobTests
         Dim screen = Choose(2, 33, "fBackyard")
         Click(screen, 280, 180)
         Pick(screen, "HandleSelectionChanged", 3, 1, 3)
-        Assert.Equal({8000 - 1500, 30 - F.dha(TextCatalog.ActionType.Install, 3)}, Settled(screen))
+        Assert.Equal({8000 - 1500, 30 - F.ComputeActionCost(TextCatalog.ActionType.Install, 3)}, Settled(screen))
         Assert.Equal({3, 0, 1}, {Plot(1).SecondValue, Plot(2).SecondValue, Plot(1).FifthValue})
         BackToMain()
     End Sub
@@ -51,11 +51,11 @@ Public Class KitchenJobTests
     <Fact>
     Public Sub UpgradingABuildingRaisesItsLevelForItsPriceThenEndsTheDay()
         NewGame(2)
-        H.dmt(1, 1)
-        H.dmt(2, 3)
+        H.BuildRoom(1, 1)
+        H.BuildRoom(2, 3)
         F.Gold = 50000
         F.Energy = 100
-        Dim price = H.dmw(TextCatalog.BuildingWing.Farm, 1), mana = F.dha(TextCatalog.ActionType.Upgrade, 3, 1)
+        Dim price = H.GetRoomUpgradeCost(TextCatalog.BuildingWing.Farm, 1), mana = F.ComputeActionCost(TextCatalog.ActionType.Upgrade, 3, 1)
         Dim screen = Choose(2, 34, "fBackyard")
         Click(screen, 460, 180)
         Assert.Equal({50000 - price, 100 - mana}, Settled(screen))
@@ -66,9 +66,9 @@ Public Class KitchenJobTests
     <Fact>
     Public Sub PlantingAKnownCropUsesFertilizerAndManaThenEndsTheDay()
         NewGame(1)
-        H.dmt(1, 3)
+        H.BuildRoom(1, 3)
         For Each item In {1, 2, 4}
-            H.dos(item)
+            H.AddItemStock(item)
             H.dju(item).IsHidden = True
         Next
         H.AddFertilizer(5)
@@ -77,7 +77,7 @@ Public Class KitchenJobTests
         Click(screen, 280, 180)
         Pick(screen, "HandleSelectionChanged", 2, 1, 2)
         Assert.Equal(0, CType(TestGame.Field(screen, "Menu"), SelectableGrid).IndexOfItem(4))
-        Assert.Equal(30 - F.dha(TextCatalog.ActionType.Cultivate, 2), Settled(screen)(1))
+        Assert.Equal(30 - F.ComputeActionCost(TextCatalog.ActionType.Cultivate, 2), Settled(screen)(1))
         ' 3 + 3 * level days to grow, one of them gone with this day's end.
         Assert.Equal({2, 3 + 2 * 3 - 1, 5 - 2}, {Plot(1).ThirdValue, Plot(1).FourthValue, H.gdn})
         BackToMain()
@@ -86,27 +86,27 @@ Public Class KitchenJobTests
     <Fact>
     Public Sub DevelopingADishFromTheChosenIngredientsFindsANewOneThenEndsTheDay()
         NewGame()
-        H.doc(TextCatalog.Ingredient.米)
+        H.IncrementDecoration(TextCatalog.Ingredient.米)
         F.Energy = 30
-        Dim gold = F.gcs, mana = F.dha(TextCatalog.ActionType.Development, 1, 1)
+        Dim gold = F.gcs, mana = F.ComputeActionCost(TextCatalog.ActionType.Development, 1, 1)
         Dim screen = Choose(4, 12, "fCook")
         Assert.Equal(2, CType(TestGame.Field(screen, "_items"), ArrayList).Count)
         Click(screen, 320, 130)
         TestGame.Answer(DialogResult.OK)
         Assert.Equal({gold - 60, 30 - mana}, Settled(screen))
         ' Wheat alone at level 1 meets the needs of dishes 1 to 4 only.
-        Assert.Equal(2, H.dob())
-        Assert.Single({1, 2, 3, 4}.Where(Function(d) H.doa(d)))
+        Assert.Equal(2, H.CountUnlockedRecipes())
+        Assert.Single({1, 2, 3, 4}.Where(Function(d) H.IsRecipeUnlocked(d)))
         BackToMain()
     End Sub
 
     <Fact>
     Public Sub BuyingCookwarePaysItsPriceAndManaThenEndsTheDay()
         NewGame()
-        SceneRenderer.Progress.duk(2)
-        SceneRenderer.Progress.duk(4)
+        SceneRenderer.Progress.AddResearch(2)
+        SceneRenderer.Progress.AddResearch(4)
         F.Energy = 30
-        Dim gold = F.gcs, mana = F.dha(TextCatalog.ActionType.CookwarePurchase, 0)
+        Dim gold = F.gcs, mana = F.ComputeActionCost(TextCatalog.ActionType.CookwarePurchase, 0)
         Dim screen = Choose(4, 16, "fCook")
         Assert.Equal(2, CType(TestGame.Field(screen, "_items"), ArrayList).Count)
         Click(screen, 120, 130)
@@ -142,8 +142,8 @@ Public Class KitchenJobTests
     <Fact>
     Public Sub WithoutGoldManaOrFertilizerTheJobCannotRunAndNothingChanges()
         NewGame(2)
-        H.dmt(1, 3)
-        H.dos(1)
+        H.BuildRoom(1, 3)
+        H.AddItemStock(1)
         H.dju(1).IsHidden = True
         F.Gold = 1000
         F.Energy = 4
@@ -164,7 +164,7 @@ Public Class KitchenJobTests
         Click(screen, 320, 130)
         Assert.False(Panel("ExecuteButton", screen).Enabled)
         Assert.Null(Settled(screen))
-        Assert.Equal({0, 0, 1, 1000, 4}, {Plot(1).ThirdValue, Plot(2).SecondValue, H.dob(), F.gcs, F.gcu})
+        Assert.Equal({0, 0, 1, 1000, 4}, {Plot(1).ThirdValue, Plot(2).SecondValue, H.CountUnlockedRecipes(), F.gcs, F.gcu})
         Click(Panel("BackButton", screen), 10, 10)
         Assert.True(Panel("Disp").Visible AndAlso Panel("Disp").Enabled)
     End Sub

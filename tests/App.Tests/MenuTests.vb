@@ -9,7 +9,7 @@ Public Class MenuTests
 
     Private Shared Function Offered(ByVal menu As Integer) As List(Of ListItem)
         Dim list As New Microsoft.VisualBasic.Collection
-        SceneRenderer.Finance.dhc(CType(menu, TextCatalog.MenuCategory), list)
+        SceneRenderer.Finance.BuildActions(CType(menu, TextCatalog.MenuCategory), list)
         Return list.Cast(Of ListItem)().ToList()
     End Function
 
@@ -17,7 +17,7 @@ Public Class MenuTests
     Public Sub EveryDispatchedActionIsOfferedUnderItsMenuWithItsLabel()
         TestGame.NewGame()
         For Each scene In {33, 16, 10, 35}
-            SceneRenderer.Finance.dgj(scene)
+            SceneRenderer.Finance.AddMilestone(scene)
         Next
         Dim labels = CType(TestGame.Field(TestGame.Main, "sm"), String())
         Dim floors = SceneRenderer.Facilities.gdm

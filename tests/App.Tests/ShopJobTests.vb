@@ -19,7 +19,7 @@ Public Class ShopJobTests
     Private Shared Sub NewGame()
         If Panel("fResult").Visible Then CloseReport()
         TestGame.NewGame()
-        F.dgj(10)
+        F.AddMilestone(10)
         F.Gold = 100000
         F.Energy = 500
         F.MaxEnergy = 500
@@ -29,7 +29,7 @@ Public Class ShopJobTests
     Private Shared Sub Build(ParamArray halls As Integer())
         For Each hall In halls
             SceneRenderer.Facilities.dmh()
-            SceneRenderer.Facilities.BuildRoom(SceneRenderer.Facilities.dmj(), hall)
+            SceneRenderer.Facilities.BuildRoom(SceneRenderer.Facilities.GetGardenPlotCount(), hall)
         Next
     End Sub
 
@@ -46,15 +46,15 @@ Public Class ShopJobTests
     <Fact>
     Public Sub BuyingALotPaysItsPriceAndManaThenEndsTheDay()
         NewGame()
-        Dim town = SceneRenderer.Progress, lot = CType(town.dtj()(1), ExtendedStatSet)
-        Dim address = town.dto(lot), price = town.dtn(lot), mana = F.dha(TextCatalog.ActionType.ShopPurchase, 0)
-        Dim gold = F.gcs, energy = F.gcu, offered = town.dtj().Count
+        Dim town = SceneRenderer.Progress, lot = CType(town.GetVacantLotsList()(1), ExtendedStatSet)
+        Dim address = town.FormatLotAddress(lot), price = town.CalculateLotCost(lot), mana = F.ComputeActionCost(TextCatalog.ActionType.ShopPurchase, 0)
+        Dim gold = F.gcs, energy = F.gcu, offered = town.GetVacantLotsList().Count
         Choose(3, 11)
         Dim shop = Panel("fStore")
         Click(shop, 460, 130)
         Assert.Equal({gold - price, energy - mana}, Settled(shop))
-        Assert.Equal(address, town.dto(CType(town.GetLots()(1), ExtendedStatSet)))
-        Assert.Equal(offered - 1, town.dtj().Count)
+        Assert.Equal(address, town.FormatLotAddress(CType(town.GetLots()(1), ExtendedStatSet)))
+        Assert.Equal(offered - 1, town.GetVacantLotsList().Count)
         BackToMain()
     End Sub
 
@@ -62,10 +62,10 @@ Public Class ShopJobTests
     Public Sub SellingALotBringsHalfItsPrice()
         NewGame()
         Dim town = SceneRenderer.Progress
-        town.dtl(1)
-        town.dtl(2)
+        town.MoveLot(1)
+        town.MoveLot(2)
         Dim lot = CType(town.GetLots()(2), ExtendedStatSet)
-        Dim gold = F.gcs + town.dtn(lot, True), energy = F.gcu - F.dha(TextCatalog.ActionType.ShopSale, 2)
+        Dim gold = F.gcs + town.CalculateLotCost(lot, True), energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.ShopSale, 2)
         Choose(3, 37)
         Dim shop = Panel("fStore")
         Click(shop, 460, 130)
@@ -78,15 +78,15 @@ Public Class ShopJobTests
     Public Sub ContractingAStorePutsItOnTheOwnedLotForItsPeriod()
         NewGame()
         Dim town = SceneRenderer.Progress
-        town.dtl(1)
+        town.MoveLot(1)
         town.AddGuild(1)
         town.AddGuild(2)
         Dim store = SceneRenderer.Cities.GetStore(2), lot = CType(town.GetLots()(1), ExtendedStatSet)
-        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Contract, store.EighthAttribute, store.SeventhAttribute)
+        Dim gold = F.gcs, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Contract, store.EighthAttribute, store.SeventhAttribute)
         Choose(3, 31)
         Dim contract = Panel("fContract"), grid = CType(TestGame.Field(contract, "plBase"), SelectableGrid)
         Run(contract, "plBase_ItemClicked", grid.IndexOfItem(2), True)
-        Assert.Equal({gold, energy, 2, town.dud(0)}, Settled(contract, Function() {lot.SixthStat, lot.SeventhStat}))
+        Assert.Equal({gold, energy, 2, town.GetRentForLevel(0)}, Settled(contract, Function() {lot.SixthStat, lot.SeventhStat}))
         Assert.Equal({1}, town.GetApplicantStores().Cast(Of SkillSet)().Select(Function(g) g.FirstValue))
         BackToMain()
     End Sub
@@ -95,12 +95,12 @@ Public Class ShopJobTests
     Public Sub GuidanceSpendsTheStoresExperienceOnItsAbilities()
         NewGame()
         Dim town = SceneRenderer.Progress
-        town.dtl(1)
+        town.MoveLot(1)
         town.AddGuild(3)
         town.ContractStore(1, 3)
-        Dim guild = town.drp(3), store = SceneRenderer.Cities.GetStore(3)
+        Dim guild = town.FindGuild(3), store = SceneRenderer.Cities.GetStore(3)
         guild.ThirdValue = 7
-        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute)
+        Dim gold = F.gcs, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute)
         Choose(3, 9)
         Dim contract = Panel("fContract"), grid = CType(TestGame.Field(contract, "plBase"), SelectableGrid)
         Run(contract, "plBase_ItemClicked", grid.IndexOfItem(3), True)
@@ -110,7 +110,7 @@ Public Class ShopJobTests
         Click(Panel("cInit", guidance), 10, 10)   ' 元に戻す: nothing left to carry out
         Assert.False(Panel("ExecuteButton", guidance).Enabled)
         Assert.Null(Settled(guidance))
-        Assert.Equal(energy + F.dha(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute), F.gcu)
+        Assert.Equal(energy + F.ComputeActionCost(TextCatalog.ActionType.Guidance, store.EighthAttribute, store.SeventhAttribute), F.gcu)
         Click(buttons(4), 10, 10)
         Click(buttons(4), 10, 10)
         Click(buttons(4), 10, 10)
@@ -123,12 +123,12 @@ Public Class ShopJobTests
     Public Sub SellingItemsBringsTheirPrice()
         NewGame()
         Dim hotel = SceneRenderer.Facilities
-        hotel.dos(1, 5)
-        hotel.dos(4, 3)
-        Dim gold = F.gcs + 3 * SceneRenderer.Cities.dyk(1).gjr, energy = F.gcu - F.dha(TextCatalog.ActionType.Sell, 3)
+        hotel.AddItemStock(1, 5)
+        hotel.AddItemStock(4, 3)
+        Dim gold = F.gcs + 3 * SceneRenderer.Cities.FindDialog(1).gjr, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Sell, 3)
         Choose(5, 17)
         Dim shop = Pick(1, 3)
-        Assert.Equal({gold, energy, 2, 3}, Settled(shop, Function() {hotel.dpd(1), hotel.dpd(4)}))
+        Assert.Equal({gold, energy, 2, 3}, Settled(shop, Function() {hotel.GetItemStock(1), hotel.GetItemStock(4)}))
         BackToMain()
     End Sub
 
@@ -137,12 +137,12 @@ Public Class ShopJobTests
         NewGame()
         Dim hotel = SceneRenderer.Facilities
         Build(1)
-        hotel.dos(1, 5)
-        hotel.dos(4, 3)
-        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Research, 1, 2)
+        hotel.AddItemStock(1, 5)
+        hotel.AddItemStock(4, 3)
+        Dim gold = F.gcs, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Research, 1, 2)
         Choose(5, 18)
         Dim shop = Pick(1, 2)
-        Assert.Equal({gold, energy, 3, 2}, Settled(shop, Function() {hotel.dpd(1), hotel.dju(1).Intellect}))
+        Assert.Equal({gold, energy, 3, 2}, Settled(shop, Function() {hotel.GetItemStock(1), hotel.dju(1).Intellect}))
         BackToMain()
     End Sub
 
@@ -160,15 +160,15 @@ Public Class ShopJobTests
         Choose(5, 19)
         Assert.Null(Settled(Panel("fItem")))
         Click(Panel("BackButton", Panel("fItem")), 10, 10)
-        While hotel.dpd(1) < 8 OrElse hotel.dpd(6) < 4
+        While hotel.GetItemStock(1) < 8 OrElse hotel.GetItemStock(6) < 4
             Assert.True(F.gct < SceneRenderer.Cities.dvw(), "薬草 and 清水 are not both on sale within the trial")
-            If hotel.dpl(1) + hotel.dpl(6) = 0 Then
+            If hotel.GetPantryStock(1) + hotel.GetPantryStock(6) = 0 Then
                 TestGame.Answer(DialogResult.OK)
                 Assert.NotNull(Settled(Sub() Choose(7, TextCatalog.ActionType.Rest)))
             Else
                 Choose(5, 20)
                 For Each item In {1, 6}
-                    If hotel.dpl(item) > 0 Then Pick(item, hotel.dpl(item))
+                    If hotel.GetPantryStock(item) > 0 Then Pick(item, hotel.GetPantryStock(item))
                 Next
                 Assert.NotNull(Settled(Panel("fItem")))
             End If
@@ -179,11 +179,11 @@ Public Class ShopJobTests
             Assert.NotNull(Settled(Pick(research(0), research(1))))
             BackToMain()
         Next
-        Assert.True(F.dgk(143))
-        Dim gold = F.gcs, energy = F.gcu - F.dha(TextCatalog.ActionType.Alchemy, 1, 1), herbs = hotel.dpd(1), water = hotel.dpd(6)
+        Assert.True(F.HasMilestone(143))
+        Dim gold = F.gcs, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Alchemy, 1, 1), herbs = hotel.GetItemStock(1), water = hotel.GetItemStock(6)
         Choose(5, 19)
         Dim shop = Pick(21, 1)
-        Assert.Equal({gold, energy, 1, herbs - 3, water - 1}, Settled(shop, Function() {hotel.dpd(21), hotel.dpd(1), hotel.dpd(6)}))
+        Assert.Equal({gold, energy, 1, herbs - 3, water - 1}, Settled(shop, Function() {hotel.GetItemStock(21), hotel.GetItemStock(1), hotel.GetItemStock(6)}))
         BackToMain()
     End Sub
 
@@ -191,13 +191,13 @@ Public Class ShopJobTests
     Public Sub BuyingFromTheDaysPantryStocksTheItem()
         NewGame()
         Dim hotel = SceneRenderer.Facilities
-        F.dgj(142)
+        F.AddMilestone(142)
         Run(TestGame.Main, "musicMenuAct")
         BackToMain()
-        Dim pantry = hotel.dpl(1), gold = F.gcs - 5 * SceneRenderer.Cities.dyk(1).gjr, energy = F.gcu - F.dha(TextCatalog.ActionType.Buy, 1)
+        Dim pantry = hotel.GetPantryStock(1), gold = F.gcs - 5 * SceneRenderer.Cities.FindDialog(1).gjr, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Buy, 1)
         Choose(5, 20)
         Dim shop = Pick(1, 1)
-        Assert.Equal({gold, energy, 1, pantry - 1}, Settled(shop, Function() {hotel.dpd(1), hotel.dpl(1)}))
+        Assert.Equal({gold, energy, 1, pantry - 1}, Settled(shop, Function() {hotel.GetItemStock(1), hotel.GetPantryStock(1)}))
         BackToMain()
     End Sub
 
@@ -206,18 +206,18 @@ Public Class ShopJobTests
         NewGame()
         Dim hotel = SceneRenderer.Facilities
         Build(1)
-        hotel.dos(1, 7)
-        hotel.dpq(1, 5)
+        hotel.AddItemStock(1, 7)
+        hotel.ActivateItem(1, 5)
         F.Energy = 100
         Choose(5, 30)
         Dim shop = Pick(1)
         Assert.Null(Settled(shop))
-        Assert.Equal({100 + SceneRenderer.Cities.dyk(1).gju, 1}, {F.gcu, hotel.dpd(1)})
+        Assert.Equal({100 + SceneRenderer.Cities.FindDialog(1).gju, 1}, {F.gcu, hotel.GetItemStock(1)})
         Assert.True(F.gda)
         Assert.False(shop.Visible)
         Choose(5, 30)
         Assert.False(shop.Visible)
-        Assert.Equal(1, hotel.dpd(1))
+        Assert.Equal(1, hotel.GetItemStock(1))
     End Sub
 
     <Fact>
@@ -235,7 +235,7 @@ Public Class ShopJobTests
     Public Sub ALotBeyondTheGoldIsRefusedAndNothingChanges()
         NewGame()
         Dim town = SceneRenderer.Progress
-        F.dde(F.gcs - town.dtn(CType(town.dtj()(0), ExtendedStatSet)) + 1)
+        F.SpendGold(F.gcs - town.CalculateLotCost(CType(town.GetVacantLotsList()(0), ExtendedStatSet)) + 1)
         Dim gold = F.gcs
         Choose(3, 11)
         Dim shop = Panel("fStore")

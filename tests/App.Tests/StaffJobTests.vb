@@ -31,7 +31,7 @@ Public Class StaffJobTests
     <Fact>
     Public Sub AppointingALeaderPaysManaAndEndsTheDay()
         NewGame()
-        Dim screen = Choose(6, ActionType.Appoint), mana = F.dha(ActionType.Appoint, H.dqs())
+        Dim screen = Choose(6, ActionType.Appoint), mana = F.ComputeActionCost(ActionType.Appoint, H.CountAssignedStaff())
         Click(CType(TestGame.Field(screen, "_leaderButtons"), PictureBox())(1), 10, 10)   ' 接客リーダー
         Assert.True(CType(Panel("Menu", screen), SelectableGrid).IndexOfItem(1) > 0)
         Pick(screen, 2)
@@ -43,11 +43,11 @@ Public Class StaffJobTests
     <Fact>
     Public Sub TrainingAMemberPaysManaGainsExperienceAndEndsTheDay()
         NewGame()
-        Dim screen = Choose(6, ActionType.Training), member = H.djy(2)
+        Dim screen = Choose(6, ActionType.Training), member = H.FindStaff(2)
         Click(Panel("cTeaching", screen), 10, 10)
         Pick(screen, 1)   ' 接客
         Click(screen, 400, 180)   ' ティア
-        Dim mana = F.dha(ActionType.Training, 1, member(1))
+        Dim mana = F.ComputeActionCost(ActionType.Training, 1, member(1))
         TestGame.Answer(DialogResult.OK)
         Assert.Equal({8000, 30 - mana, 60 + 3 * 4}, Execute(screen, Function() member.ReadSlot(1)))   ' aptitude 3
         BackToMain()
@@ -61,7 +61,7 @@ Public Class StaffJobTests
     <Fact>
     Public Sub HiringAnApplicantOnceTheDormIsBuiltInPlayPaysManaAndEndsTheDay()
         NewGame()
-        While Not (F.dgk(16) AndAlso F.dgk(147))
+        While Not (F.HasMilestone(16) AndAlso F.HasMilestone(147))
             Assert.True(F.gct < SceneRenderer.Cities.dvw(), "the dorm is not offered within the trial")
             TestGame.Answer(DialogResult.OK)
             Assert.NotNull(Settled(Sub() TestGame.Choose(7, ActionType.Rest)))
@@ -77,11 +77,11 @@ Public Class StaffJobTests
         Run(backyard, "HandleSelectionChanged", grid.IndexOfItem(BuildingWing.StaffDorm), True)
         Assert.NotNull(Settled(Sub() Click(Panel("ExecuteButton", backyard), 10, 10)))
         BackToMain()
-        Assert.True(H.dmk(BuildingWing.StaffDorm))
-        Dim screen = Choose(6, ActionType.StaffHire), mana = F.dha(ActionType.StaffHire, 2), wages = H.CalculateRevenue(), day = F.gct
+        Assert.True(H.HasRoomKind(BuildingWing.StaffDorm))
+        Dim screen = Choose(6, ActionType.StaffHire), mana = F.ComputeActionCost(ActionType.StaffHire, 2), wages = H.CalculateRevenue(), day = F.gct
         Click(screen, 180, 180)   ' the first applicant, メル
-        Assert.Equal({F.gcs, F.gcu - mana, 3}, Execute(screen, Function() H.dqs()))
-        Assert.True(H.dqj(3))
+        Assert.Equal({F.gcs, F.gcu - mana, 3}, Execute(screen, Function() H.CountAssignedStaff()))
+        Assert.True(H.IsAssigned(3))
         Assert.True(H.CalculateRevenue() > wages)
         Assert.Equal(day + 1, F.gct)
         BackToMain()
@@ -101,28 +101,28 @@ Public Class StaffJobTests
         Assert.False(Panel("ExecuteButton", screen).Enabled)
         Click(Panel("BackButton", screen), 10, 10)
         F(6) = 1
-        Assert.Equal("沈黙のため、この行動はできません", F.dhb(ActionType.Appoint))
+        Assert.Equal("沈黙のため、この行動はできません", F.GetBlockReason(ActionType.Appoint))
         TestGame.Answer(DialogResult.OK)
         Run(TestGame.Main, "mouseclickSub", 6)
         Run(TestGame.Main, "plSubMenu_MouseClick", 3, True)   ' 任命
         Assert.False(screen.Visible)
-        Assert.Equal({2, 10, 0}, {H.dqs(), F.gcu, F.gct})
+        Assert.Equal({2, 10, 0}, {H.CountAssignedStaff(), F.gcu, F.gct})
         BackToMain()
     End Sub
 
     <Fact>
     Public Sub AMeetingPaysGoldAndManaRaisesInfluenceAndEndsTheDay()
         NewGame()
-        F.dgj(35)
+        F.AddMilestone(35)
         Dim screen = Choose(6, ActionType.Meeting)
         F.Energy = 11
         Click(screen, 530, 240)   ' 商人: 12 mana
         Assert.False(Panel("ExecuteButton", screen).Enabled)
         F.Energy = 30
         Click(screen, 750, 240)   ' 冒険者
-        Dim fee = SceneRenderer.Progress.dsy(), mana = F.dha(ActionType.Meeting, 100, 0, 100, 0)
+        Dim fee = SceneRenderer.Progress.CalculateMeetingGold(), mana = F.ComputeActionCost(ActionType.Meeting, 100, 0, 100, 0)
         TestGame.Answer(DialogResult.OK)
-        Dim influence As Func(Of Integer) = Function() {0, 1, 2, 3}.Sum(Function(k) SceneRenderer.Progress.dsr(k) * 10 ^ k)
+        Dim influence As Func(Of Integer) = Function() {0, 1, 2, 3}.Sum(Function(k) SceneRenderer.Progress.GetFactionInfluence(k) * 10 ^ k)
         Assert.Equal({8000 - fee, 30 - mana, 20 + 20 * 100}, Execute(screen, influence))   ' 商人 and 冒険者 0 -> 20
         BackToMain()
     End Sub
@@ -132,11 +132,11 @@ Public Class StaffJobTests
         NewGame()
         F.AddQuest(21)
         F.AddQuest(1)
-        Dim screen = Choose(6, ActionType.Proposal), mana = F.dif(21)
+        Dim screen = Choose(6, ActionType.Proposal), mana = F.ComputeTravelReward(21)
         Pick(screen, 1)   ' 商人 10, 冒険者 5 influence: none yet
         Assert.False(Panel("ExecuteButton", screen).Enabled)
         Pick(screen, 21)
-        Assert.Equal({8000, 30 - mana, F.dij(21)}, Execute(screen, Function() F.FindQuest(21).gky))
+        Assert.Equal({8000, 30 - mana, F.GetMissionDuration(21)}, Execute(screen, Function() F.FindQuest(21).gky))
         Assert.Equal(0, F.FindQuest(1).gky)
         BackToMain()
     End Sub

@@ -18,8 +18,8 @@ Public Class StartTests
         Dim pressed = Scenes.Presses
         TestGame.Answer(DialogResult.OK)
         main.ShowDisplay()
-        Assert.True(SceneRenderer.Finance.dgk(1))
-        Assert.True(Scenes.Presses - pressed >= SceneRenderer.Calendar.fqj(1))
+        Assert.True(SceneRenderer.Finance.HasMilestone(1))
+        Assert.True(Scenes.Presses - pressed >= SceneRenderer.Calendar.CountLevels(1))
         Dim disp = CType(TestGame.Field(main, "Disp"), PictureBox)
         For Each buttons In {"arEvent", "arSystem"}
             For Each button As PictureBox In CType(TestGame.Field(main, buttons), PictureBox())
@@ -56,14 +56,14 @@ Public Class StartTests
             Dim pressAndRelease = GetType(MessageDialog).GetMethod("mouse_event", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
             pressAndRelease.Invoke(Nothing, {2, 0, 0, 0, 0})
             pressAndRelease.Invoke(Nothing, {4, 0, 0, 0, 0})
-            Pump(Function() SceneRenderer.Finance.dgk(1))
+            Pump(Function() SceneRenderer.Finance.HasMilestone(1))
             Pump(Function() False, 1000)
         Finally
             RemoveHandler Application.ThreadException, record
         End Try
         Assert.Empty(failures)
         Assert.False(title.Visible)
-        Assert.True(SceneRenderer.Finance.dgk(1))
+        Assert.True(SceneRenderer.Finance.HasMilestone(1))
         Assert.True(TestGame.Panel("Disp").Visible AndAlso TestGame.Panel("Disp").Enabled)
     End Sub
 

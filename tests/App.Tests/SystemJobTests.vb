@@ -45,15 +45,15 @@ Public Class SystemJobTests
             Assert.True(CType(report, Control).Visible)
             Assert.NotEmpty(CType(TestGame.Field(report, "_items"), Collection))
             Assert.Equal(d, SceneRenderer.Finance.gct)
-            Dim due = SceneRenderer.Finance.dgl()
+            Dim due = SceneRenderer.Finance.GetAvailableHires()
             Dim steps = 0
             For Each id As Integer In due
-                steps += SceneRenderer.Calendar.fqj(id)
+                steps += SceneRenderer.Calendar.CountLevels(id)
             Next
             Dim pressed = Scenes.Presses
             TestGame.Run(report, "CancelAndHide")
             For Each id As Integer In due
-                Assert.True(SceneRenderer.Finance.dgk(id))
+                Assert.True(SceneRenderer.Finance.HasMilestone(id))
             Next
             Assert.True(Scenes.Presses - pressed >= steps)
             played += due.Count
@@ -84,7 +84,7 @@ Public Class SystemJobTests
         TestGame.NewGame()
         SceneRenderer.Finance.Gold = -100000
         Call TestGame.Run(Main, "musicMenuAct")
-        Assert.True(SceneRenderer.Finance.dfy() > SceneRenderer.Finance.gcs)
+        Assert.True(SceneRenderer.Finance.SumDailyCounts() > SceneRenderer.Finance.gcs)
         Dim report = TestGame.Field(Main, "fResult")
         Assert.False(CType(TestGame.Field(report, "BackButton"), Control).Visible)
         TestGame.Run(report, "OnExecuteButtonClick", Nothing, Nothing)
@@ -135,7 +135,7 @@ Public Class SystemJobTests
         If File.Exists(SlotFile("4")) Then File.Delete(SlotFile("4"))
         Scenes.Start()
         EndDay()
-        Dim state = SceneRenderer.Finance.dfv()
+        Dim state = SceneRenderer.Finance.SaveState()
         Dim list = CType(TestGame.Field(TestGame.Field(Main, "fSaveLoad"), "Disp"), Control)
         For Each damaged In {saved.Take(480).ToArray(), saved.Take(saved.Length - 1).ToArray()}
             File.WriteAllBytes(SlotFile("3"), damaged)
@@ -143,7 +143,7 @@ Public Class SystemJobTests
             TestGame.Answer(DialogResult.OK)
             ClickSlot(3)
             ClickSlot(4)
-            Assert.Equal(state, SceneRenderer.Finance.dfv())
+            Assert.Equal(state, SceneRenderer.Finance.SaveState())
             Assert.True(list.Visible AndAlso list.Enabled)
         Next
         TestGame.Run(TestGame.Field(Main, "fSaveLoad"), "cBack_Click")
@@ -158,9 +158,9 @@ Public Class SystemJobTests
         Assert.True(CType(panel, Control).Visible)
         Dim pages = CType(TestGame.Field(panel, "_pageButtons"), PictureBox())
         TestGame.Run(panel, "OnPageButtonClick", pages(6), Nothing)
-        Assert.Equal(SceneRenderer.Progress.dub().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
+        Assert.Equal(SceneRenderer.Progress.GetShopEntries().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
         TestGame.Run(panel, "OnPageButtonClick", pages(1), Nothing)
-        Assert.Equal(SceneRenderer.Facilities.dno().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
+        Assert.Equal(SceneRenderer.Facilities.GetFacilityList().Count, CType(TestGame.Field(panel, "_items"), ArrayList).Count)
         TestGame.Run(panel, "CancelAndHide")
         Assert.True(MainShown)
     End Sub

@@ -183,8 +183,8 @@ Public Module TestGame
 
     ''' <summary>Marks the day's scenes seen, so that none waits for a click, then closes the report if it is open.</summary>
     Public Sub CloseReport()
-        For Each scene As Integer In F.dgl()
-            F.dgj(scene)
+        For Each scene As Integer In F.GetAvailableHires()
+            F.AddMilestone(scene)
         Next
         If Panel("fResult").Visible Then Click(Panel("fResult"), 600, 300, MouseButtons.Right)
     End Sub

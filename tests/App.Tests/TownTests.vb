@@ -6,17 +6,17 @@ Public Class TownTests
         Dim town As Town = SceneRenderer.Progress, finance As CityState = SceneRenderer.Finance
         finance.Gold = 100000
         finance.Energy = 100
-        Dim lot As ExtendedStatSet = town.dtj()(0)
-        Dim price = town.dtn(lot), mana = finance.dha(TextCatalog.ActionType.店舗屋台購入, 0)
-        town.dtl(lot.FirstStat)
+        Dim lot As ExtendedStatSet = town.GetVacantLotsList()(0)
+        Dim price = town.CalculateLotCost(lot), mana = finance.ComputeActionCost(TextCatalog.ActionType.店舗屋台購入, 0)
+        town.MoveLot(lot.FirstStat)
         Assert.Equal(1, town.LotCount())
-        Assert.False(town.dtj().Contains(lot))
-        Assert.True(town.dtk().Contains(lot))
+        Assert.False(town.GetVacantLotsList().Contains(lot))
+        Assert.True(town.GetUnassignedLots().Contains(lot))
         Assert.Equal(100000 - price, finance.Gold)
         Assert.Equal(100 - mana, finance.Energy)
-        Dim refund = town.dtn(lot, True), sellMana = finance.dha(TextCatalog.ActionType.店舗売却, 1)
+        Dim refund = town.CalculateLotCost(lot, True), sellMana = finance.ComputeActionCost(TextCatalog.ActionType.店舗売却, 1)
         Assert.Equal(price \ 2, refund)
-        town.dtm(lot.FirstStat)
+        town.DemolishLot(lot.FirstStat)
         Assert.Equal(0, town.LotCount())
         Assert.Equal(100000 - price + refund, finance.Gold)
         Assert.Equal(100 - mana - sellMana, finance.Energy)
@@ -26,22 +26,22 @@ Public Class TownTests
     Public Sub ALotIsNotBoughtWithoutMoneyOrManaNorSoldWithoutMana()
         TestGame.NewGame()
         Dim town As Town = SceneRenderer.Progress, finance As CityState = SceneRenderer.Finance
-        Dim lot As ExtendedStatSet = town.dtj()(0)
-        Dim price = town.dtn(lot), mana = finance.dha(TextCatalog.ActionType.店舗屋台購入, 0)
+        Dim lot As ExtendedStatSet = town.GetVacantLotsList()(0)
+        Dim price = town.CalculateLotCost(lot), mana = finance.ComputeActionCost(TextCatalog.ActionType.店舗屋台購入, 0)
         finance.Gold = price - 1
         finance.Energy = mana
-        town.dtl(lot.FirstStat)
+        town.MoveLot(lot.FirstStat)
         finance.Gold = price
         finance.Energy = mana - 1
-        town.dtl(lot.FirstStat)
+        town.MoveLot(lot.FirstStat)
         Assert.Equal(0, town.LotCount())
-        Assert.True(town.dtj().Contains(lot))
+        Assert.True(town.GetVacantLotsList().Contains(lot))
         Assert.Equal(price, finance.Gold)
         finance.Energy = mana
-        town.dtl(lot.FirstStat)
+        town.MoveLot(lot.FirstStat)
         Assert.Equal(1, town.LotCount())
-        finance.Energy = finance.dha(TextCatalog.ActionType.店舗売却, 1) - 1
-        town.dtm(lot.FirstStat)
+        finance.Energy = finance.ComputeActionCost(TextCatalog.ActionType.店舗売却, 1) - 1
+        town.DemolishLot(lot.FirstStat)
         Assert.Equal(1, town.LotCount())
         Assert.Equal(0, finance.Gold)
     End Sub
@@ -51,8 +51,8 @@ Public Class TownTests
         TestGame.NewGame()
         Dim town As Town = SceneRenderer.Progress, finance As CityState = SceneRenderer.Finance
         ' Tools come with finished town plans (CityState.CompleteQuest).
-        town.duk(2)
-        town.duk(4)
+        town.AddResearch(2)
+        town.AddResearch(4)
         Assert.Equal(2, town.PurchasableTools().Count)
         finance.Gold = town.ToolPrice(2)
         finance.Energy = 100
@@ -88,12 +88,12 @@ Public Class TownTests
         Next
         ' The callers' short names reach the same records, with their values.
         Assert.Equal(CInt(TextCatalog.RoomTheme.DiningHall), data.dxx(37).Luck)
-        Assert.Equal(data.dxx(37).Level, data.dyy(37))
+        Assert.Equal(data.dxx(37).Level, data.GetItemValue1(37))
         Assert.True(data.dvw() > 0)
         Assert.Equal("", data.GetItemName(9999))
-        Assert.Equal(0, data.dyy(9999))
-        Assert.Equal(0, data.dyn(9999).git)
-        Assert.Equal("", data.dyk(9999).gjo)
+        Assert.Equal(0, data.GetItemValue1(9999))
+        Assert.Equal(0, data.FindScene(9999).git)
+        Assert.Equal("", data.FindDialog(9999).gjo)
         Assert.False(data.GetQuestFlag(9999))
         Assert.Equal("", data.GetMonsterName(9999))
     End Sub
