@@ -1279,9 +1279,7 @@ Public Class SaveManager
         Try : value = DirectCast(ranks.Item("ID" & id), RankRecord).Name : Catch : End Try
         GetRankName = value
     End Function
-    ' Names the callers use, in declaration order: LoadSaveData = dvv, GetProgress = dvw, the
-    ' loaders dvx..dww, ItemCollection = dwx .. RankCollection = dxw, FindItem = dxx .. FindRank =
-    ' dyw, GetItemName = dyx, GetItemValue1 = dyy.
+    ' Names the callers use, in declaration order.
     Public Function dvv(password As String) As Boolean
         Return LoadSaveData(password)
     End Function

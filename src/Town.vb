@@ -2476,7 +2476,7 @@ Public Class Town
 #Region "呼び出し側の名前"
 
     ' Names the callers use: the short names follow declaration order (Get and Set of Fame and
-    ' Population count as methods, New does not), so FindLot = dro ... RemoveResearch = dut.
+    ' Population count as methods, New does not).
     Public Function dse() As String
         Return Serialize()
     End Function
