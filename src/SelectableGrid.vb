@@ -980,74 +980,8 @@ Public Class SelectableGrid
         ' mSelectionOrder holds item indexes in the order they were selected; 0 marks an empty
         ' slot. Without compaction a deselect leaves a hole and the next selection fills the first
         ' hole. Example: [3,7,9], deselect 7 gives [3,0,9], and selecting 5 then gives [3,5,9].
-        If mLockSelection Then
-        ElseIf mCompactSelection = False Then
-
-          If mSelected(mHoverIndex) Then
-
-            For i As Integer = 1 To mSelectionOrder.Count - 1
-
-              If mSelectionOrder(i) = 0 Then
-                mSelectionOrder(i) = mHoverIndex
-                Exit For
-              End If
-
-            Next
-
-          Else
-
-            For i As Integer = 1 To mSelectionOrder.Count - 1
-
-              If mSelectionOrder(i) = mHoverIndex Then
-                mSelectionOrder(i) = 0
-                Exit For
-              End If
-
-            Next
-
-          End If
-
-        Else
-
-          If mSelected(mHoverIndex) Then
-
-            For i As Integer = 1 To mSelectionOrder.Count - 1
-
-              If mSelectionOrder(i) = 0 Then
-                mSelectionOrder(i) = mHoverIndex
-                Exit For
-              End If
-
-            Next
-
-          Else
-
-            Dim CT As Integer = 0
-
-            For i As Integer = 1 To mSelectionOrder.Count - 1
-
-              If mSelectionOrder(i) = mHoverIndex Then
-                mSelectionOrder(i) = 0
-                CT = i
-                Exit For
-              End If
-
-            Next
-
-            ' Compact mode shifts later entries down one place so the order stays contiguous.
-            ' Example: [3,7,9] minus 7 gives [3,9,0].
-            If CT > 0 Then
-
-              For i As Integer = CT To mSelectionOrder.Count - 2
-                mSelectionOrder(i) = mSelectionOrder(i + 1)
-              Next
-
-              mSelectionOrder(mSelectionOrder.Count - 1) = 0
-
-            End If
-
-          End If
-        End If
+        ' Compact mode shifts later entries down one place instead: [3,7,9] minus 7 gives [3,9,0].
+        If mLockSelection = False Then UpdateSelectionOrder(mHoverIndex, mSelected(mHoverIndex))
 
         If WW Then
           ' This turns the absolute item index into its slot on the visible screen, which is what
