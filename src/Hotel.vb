@@ -666,7 +666,7 @@ Public Class Hotel
         SceneRenderer.Finance.dcz(2) = CalculateFoodIncome()
         guests.Clear()
         Dim roomRevenue As Integer = 0
-        Dim cleaningLoad As Double = SumRoomCost() / SumStaffSkill(TextCatalog.DutyType.Cleaning)
+        Dim cleaningLoad As Double = SumRoomCost() / Math.Max(1, SumStaffSkill(TextCatalog.DutyType.Cleaning))
         SceneRenderer.AddReport(report, "hotel", "宿屋情報", False, "ffffff", 0, "", "")
         Dim priceScale As Double = GetScaleFactor()
         Dim fame As Integer = SceneRenderer.Progress.dsm(TextCatalog.TownStat.Fame, False)
@@ -770,7 +770,7 @@ Public Class Hotel
             End If
             lodging = Nothing
         Next
-        Dim demandRatio As Double = totalDemand / cookingSkill
+        Dim demandRatio As Double = totalDemand / Math.Max(1, cookingSkill)
         Dim lateCount As Integer = 0
         Dim unhappyCount As Integer = 0
         If menu.Count > 0 Then

@@ -61,6 +61,17 @@ Public Class HotelTests
         Assert.Equal(guests, Today(TextCatalog.ReportItem.Guests))
         Assert.Equal(fees, Today(TextCatalog.ReportItem.RoomRevenue))
         Assert.Equal(gold + fees + Today(TextCatalog.ReportItem.FoodRevenue), finance.Gold)
+        ' With no cooking skill among the staff the dishes are late; with no cleaning skill the rooms stay dirty.
+        For Each staffId In {1, 2}
+            hotel.FindStaff(staffId)(TextCatalog.DutyType.Cooking) = 0
+        Next
+        RunDay()
+        Assert.True(Today(TextCatalog.ReportItem.DishesServed) > 0)
+        For Each staffId In {1, 2}
+            hotel.FindStaff(staffId)(TextCatalog.DutyType.Cleaning) = 0
+        Next
+        RunDay()
+        Assert.Equal(0, Today(TextCatalog.ReportItem.Guests))
     End Sub
 
     <Fact>
