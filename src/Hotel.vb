@@ -1142,7 +1142,7 @@ Public Class Hotel
                 End If
             Next
         Next
-        If menu.Count = 1 OrElse GraphicsHelper.RandomRange(1, 100) Mod 2 = 0 Then
+        If menu.Count = 1 OrElse ranked.Count = 0 OrElse GraphicsHelper.RandomRange(1, 100) Mod 2 = 0 Then
             chosen = CType(menu(GraphicsHelper.RandomRange(1, menu.Count)), DishData).giq
         Else
             chosen = CInt(CType(ranked(GraphicsHelper.PickFavoringFirst(ranked.Count) - 1), ListItem).uo(0))

@@ -72,6 +72,16 @@ Public Class HotelTests
         Next
         RunDay()
         Assert.Equal(0, Today(TextCatalog.ReportItem.Guests))
+        ' Dishes with no popularity this season are still ordered, by chance alone.
+        Dim plain As New Collection
+        For Each line In {"900,a,10,0,1,0,0,0,0,0,0,0,0,1,0,0", "901,b,10,0,1,0,0,0,0,0,0,0,0,1,0,0"}
+            Dim dish As New DishData
+            dish.Load(line)
+            plain.Add(dish)
+        Next
+        For i = 1 To 20
+            Assert.Contains(hotel.ChooseMenuDish(plain), {900, 901})
+        Next
     End Sub
 
     <Fact>
