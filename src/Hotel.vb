@@ -3048,7 +3048,6 @@ Public Class Hotel
                     Dim crop As CropInfo = SceneRenderer.Cities.FindDialog(itemId)
                     income += crop.gjr * quantity
                     soldCount += quantity
-                    item.Agility -= quantity
                 End If
             End If
         Next
@@ -3056,6 +3055,15 @@ Public Class Hotel
         If SceneRenderer.Finance.gcu >= manaCost Then
             SceneRenderer.Finance.UseEnergy(manaCost)
             SceneRenderer.Finance.AddGold(income)
+            For Each entry As ListItem In selection
+                If IsNumeric(entry.uo(4)) Then
+                    Dim quantity As Integer = CInt(entry.uo(4))
+                    Dim item As FlagRecord = FindItem(CInt(entry.uo(0)), True)
+                    If quantity > 0 AndAlso item.Agility >= quantity Then
+                        item.Agility -= quantity
+                    End If
+                End If
+            Next
         End If
     End Sub
     Public Function GetCraftCost(ByVal itemId As Integer, ByVal count As Integer) As Integer

@@ -128,6 +128,12 @@ Public Class ShopJobTests
         Dim gold = F.gcs + 3 * SceneRenderer.Cities.FindDialog(1).gjr, energy = F.gcu - F.ComputeActionCost(TextCatalog.ActionType.Sell, 3)
         Choose(5, 17)
         Dim shop = Pick(1, 3)
+        ' Short of the sale's mana the inn keeps its items and is paid nothing.
+        Dim mana = F.gcu, money = F.gcs
+        F.Energy = mana - energy - 1
+        hotel.ApplyItemUsage(CType(TestGame.Field(shop, "pItemList"), ArrayList))
+        Assert.Equal({money, 5, 3}, {F.gcs, hotel.GetItemStock(1), hotel.GetItemStock(4)})
+        F.Energy = mana
         Assert.Equal({gold, energy, 2, 3}, Settled(shop, Function() {hotel.GetItemStock(1), hotel.GetItemStock(4)}))
         BackToMain()
     End Sub
