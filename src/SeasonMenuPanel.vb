@@ -439,7 +439,7 @@ Public Class SeasonMenuPanel
 		Me._menuEntries = SceneRenderer.Facilities.dor(_season)
 
 		For i As Integer = 0 To SceneRenderer.Facilities.GetKitchenCapacity - 1
-
+			_menu(i) = 0
 			For Each bt As StatSet In Me._menuEntries
 				If bt.SecondValue = _season AndAlso bt.ThirdValue = i + 1 Then
 					_menu(i) = bt.FourthValue
