@@ -166,9 +166,8 @@ Partial Public Class ItemShopPanel
             pItemList = SceneRenderer.Facilities.ListItemActions(pType)
         End If
 
+        pSortList.Clear()
         If pItemList.Count > 0 Then
-
-            pSortList.Clear()
 
             Dim iPage(pItemList.Count - 1) As Integer
             Dim mIndex As Integer = 0

@@ -230,8 +230,15 @@ Public Class ShopJobTests
     Public Sub NothingToSellLeavesTheScreenWithoutAChoice()
         NewGame()
         Dim gold = F.gcs
+        ' Items sold since the screen last listed them do not come back through its sort buttons.
+        SceneRenderer.Facilities.AddItemStock(1, 5)
+        Choose(5, 17)
+        BackToMain()
+        SceneRenderer.Facilities.FindItem(1).Agility = 0
         Choose(5, 17)
         Dim shop = Panel("fItem")
+        Click(CType(TestGame.Field(shop, "pSortButtonPicture"), PictureBox())(0), 10, 10)
+        Assert.False(Panel("Menu", shop).Visible)
         Assert.True(shop.Visible)
         Assert.Null(Settled(shop))
         Assert.Equal(gold, F.gcs)
