@@ -29,8 +29,8 @@ Public Class RoomRebuildPanel
 			.ItemHeight = 90
 			.Location = New Point _
 			(
-				(1280 - .ItemWidth * .Rows + .HorizontalGap * (.Rows - 1)) \ 2,
-				(720 - .ItemHeight * .Columns + .VerticalGap * (.Columns - 1)) \ 2
+				(1280 - .ItemWidth * .Rows - .HorizontalGap * (.Rows - 1)) \ 2,
+				(720 - .ItemHeight * .Columns - .VerticalGap * (.Columns - 1)) \ 2
 			)
 			.LockSelection = True
 		End With

@@ -29,6 +29,8 @@ Public Class BuildJobTests
         NewGame()
         Dim price = SceneRenderer.Cities.dxx(1).Power, mana = F.ComputeActionCost(TextCatalog.ActionType.Rebuild, 1), gold = F.gcs, energy = F.gcu
         Dim screen = Rebuild(840, 200, 1, 1)   ' room 106, empty
+        ' The designs offered, 3 across and 4 down, are centred: (1280 - 3 * 300 - 2 * 5) / 2, (720 - 4 * 90 - 3 * 5) / 2.
+        Assert.Equal({185, 172}, {Panel("Menu", screen).Left, Panel("Menu", screen).Top})
         Assert.Equal({gold - price, energy - mana}, Settled(Sub() Click(Panel("ExecuteButton", screen), 10, 10)))
         Assert.Equal(1, H.FindCellAt(1, 6).Stamina)
         BackToMain()
