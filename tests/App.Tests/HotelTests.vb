@@ -61,7 +61,7 @@ Public Class HotelTests
         Assert.Equal(guests, Today(TextCatalog.ReportItem.Guests))
         Assert.Equal(fees, Today(TextCatalog.ReportItem.RoomRevenue))
         Assert.Equal(gold + fees + Today(TextCatalog.ReportItem.FoodRevenue), finance.Gold)
-        ' With no cooking skill among the staff the dishes are late; with no cleaning skill the rooms stay dirty.
+        ' With no cooking skill among the staff the dishes are still served; with no cleaning skill the rooms stay dirty.
         For Each staffId In {1, 2}
             hotel.FindStaff(staffId)(TextCatalog.DutyType.Cooking) = 0
         Next
